@@ -1,0 +1,109 @@
+Partial Public Class CTextManageTemplatesDialog
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents DeleteButton As System.Windows.Forms.Button
+    Friend WithEvents BtnCancel As System.Windows.Forms.Button
+    Friend WithEvents BtnOK As System.Windows.Forms.Button
+    Friend WithEvents BtnDown As System.Windows.Forms.Button
+    Friend WithEvents BtnUp As System.Windows.Forms.Button
+    Friend WithEvents LBTemplates As System.Windows.Forms.ListBox
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(CTextManageTemplatesDialog))
+        Me.DeleteButton = New System.Windows.Forms.Button()
+        Me.BtnCancel = New System.Windows.Forms.Button()
+        Me.BtnOK = New System.Windows.Forms.Button()
+        Me.BtnDown = New System.Windows.Forms.Button()
+        Me.BtnUp = New System.Windows.Forms.Button()
+        Me.LBTemplates = New System.Windows.Forms.ListBox()
+        Me.SuspendLayout()
+        '
+        'DeleteButton
+        '
+        Me.DeleteButton.Location = New System.Drawing.Point(160, 104)
+        Me.DeleteButton.Name = "DeleteButton"
+        Me.DeleteButton.Size = New System.Drawing.Size(64, 24)
+        Me.DeleteButton.TabIndex = 3
+        Me.DeleteButton.Text = "Delete"
+        '
+        'BtnCancel
+        '
+        Me.BtnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.BtnCancel.Location = New System.Drawing.Point(160, 304)
+        Me.BtnCancel.Name = "BtnCancel"
+        Me.BtnCancel.Size = New System.Drawing.Size(88, 32)
+        Me.BtnCancel.TabIndex = 5
+        Me.BtnCancel.Text = "&Cancel"
+        '
+        'BtnOK
+        '
+        Me.BtnOK.Location = New System.Drawing.Point(160, 264)
+        Me.BtnOK.Name = "BtnOK"
+        Me.BtnOK.Size = New System.Drawing.Size(88, 32)
+        Me.BtnOK.TabIndex = 4
+        Me.BtnOK.Text = "OK"
+        '
+        'BtnDown
+        '
+        Me.BtnDown.Enabled = False
+        Me.BtnDown.Image = CType(resources.GetObject("BtnDown.Image"), System.Drawing.Image)
+        Me.BtnDown.Location = New System.Drawing.Point(160, 56)
+        Me.BtnDown.Name = "BtnDown"
+        Me.BtnDown.Size = New System.Drawing.Size(32, 32)
+        Me.BtnDown.TabIndex = 2
+        '
+        'BtnUp
+        '
+        Me.BtnUp.Enabled = False
+        Me.BtnUp.Image = CType(resources.GetObject("BtnUp.Image"), System.Drawing.Image)
+        Me.BtnUp.Location = New System.Drawing.Point(160, 16)
+        Me.BtnUp.Name = "BtnUp"
+        Me.BtnUp.Size = New System.Drawing.Size(32, 32)
+        Me.BtnUp.TabIndex = 1
+        '
+        'LBTemplates
+        '
+        Me.LBTemplates.Location = New System.Drawing.Point(16, 8)
+        Me.LBTemplates.Name = "LBTemplates"
+        Me.LBTemplates.Size = New System.Drawing.Size(136, 329)
+        Me.LBTemplates.TabIndex = 0
+        '
+        'CTextManageTemplatesDialog
+        '
+        Me.AcceptButton = Me.BtnOK
+        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        Me.CancelButton = Me.BtnCancel
+        Me.ClientSize = New System.Drawing.Size(256, 342)
+        Me.ControlBox = False
+        Me.Controls.Add(Me.DeleteButton)
+        Me.Controls.Add(Me.BtnCancel)
+        Me.Controls.Add(Me.BtnOK)
+        Me.Controls.Add(Me.BtnDown)
+        Me.Controls.Add(Me.BtnUp)
+        Me.Controls.Add(Me.LBTemplates)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.Name = "CTextManageTemplatesDialog"
+        Me.ShowInTaskbar = False
+        Me.SizeGripStyle = System.Windows.Forms.SizeGripStyle.Hide
+        Me.Text = "Manage Text Field Templates"
+        Me.ResumeLayout(False)
+
+    End Sub
+
+End Class

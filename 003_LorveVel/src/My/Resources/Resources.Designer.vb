@@ -1,0 +1,83 @@
+Option Strict On
+Option Explicit On
+
+
+Namespace My.Resources
+    
+    '''<summary>
+    '''  A strongly-typed resource class, for looking up localized strings, etc.
+    '''</summary>
+    <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "4.0.0.0"), _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(), _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
+    Friend Module Resources
+
+        Private resourceMan As Global.System.Resources.ResourceManager
+
+        Private resourceCulture As Global.System.Globalization.CultureInfo
+
+        '''<summary>
+        '''  Returns the cached ResourceManager instance used by this class.
+        '''</summary>
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
+                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("LorveVel.Resources", GetType(Resources).Assembly)
+                    resourceMan = temp
+                End If
+                Return resourceMan
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Overrides the current thread's CurrentUICulture property for all
+        '''  resource lookups using this strongly typed resource class.
+        '''</summary>
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
+            Get
+                Return resourceCulture
+            End Get
+            Set(ByVal value As Global.System.Globalization.CultureInfo)
+                resourceCulture = value
+            End Set
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string similar to // If you change :
+        '''// The signature of the class "MF_xx_yyyy" --or--
+        '''// The signature of the constructor --or--
+        '''// The signature of a method -- or --
+        '''// Misplaced escape characters : / \ ' 
+        '''// You&apos;ll get a syntax error. ;-)
+        '''// 
+        '''// IE < 10 : You can use all language constructs.
+        '''// IE &gt;= 10 : Or you also can use the runtime engine s
+        '''</summary>
+        Friend ReadOnly Property ScriptClassSkeletonJS_legacy() As String
+            Get
+                Return ResourceManager.GetString("ScriptClassSkeletonJS_legacy", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string similar to } // MF_001_0000
+        '''</summary>
+        Friend ReadOnly Property ScriptClassSkeletonJSFooter() As String
+            Get
+                Return ResourceManager.GetString("ScriptClassSkeletonJSFooter", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string similar to let MF_001_0000 = function (me) { // don&apos;t change this line !!!
+        '''</summary>
+        Friend ReadOnly Property ScriptClassSkeletonJSHeader() As String
+            Get
+                Return ResourceManager.GetString("ScriptClassSkeletonJSHeader", resourceCulture)
+            End Get
+        End Property
+    End Module
+End Namespace

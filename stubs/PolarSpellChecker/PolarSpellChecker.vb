@@ -1,0 +1,1 @@
+' Stand-in for the outside library PolarSpellChecker, which can't be had here.

@@ -209,7 +209,7 @@ Partial Public Class FormView
                 MnuItmEditCut.Enabled = False
             End If
             ' Paste is offered only when the clipboard holds a bitmap or an enhanced metafile.
-            Dim xdata As IDataObject = SafeGetClipboardObject(SafeClipboardProgID.LorveVel)
+            Dim xdata As IDataObject = SafeGetClipboardObject()
             If Not (xdata Is Nothing) Then
                 If xdata.GetDataPresent(DataFormats.Bitmap) _
                  Or xdata.GetDataPresent(DataFormats.EnhancedMetafile) Then

@@ -594,7 +594,7 @@ ErrHandler:
     Public Function ExportPDF(ByVal bFAS As Boolean, ByVal bPDFForm As Boolean, ByVal bShow As Boolean, Optional ByVal strFilename As String = "", Optional ByVal xPageAry As ArrayList = Nothing) As String
 
         Dim bMakeFAS As Boolean
-        Dim frmStatus As New FrmPDFExportStatus()
+        Dim frmStatus As New FrmUploadStatus()
         Dim fi As System.Reflection.FieldInfo
         Dim strResult As String = ""
         Dim acroApp As Acrobat.CAcroApp

@@ -9,7 +9,7 @@ Partial Public Class FormView
     'AND IS ADDITIVE WITH THE FORMSERVER.  THIS WAY WE HAVE ONE FORM LIBRARY -- BOTH
     'since essentially designer is the superset that includes server browsing
 
-    Private Sub BuildPDFForm(ByVal strFilename As String, ByVal bFAS As Boolean, ByVal bInsertDLD As Boolean, ByRef frmStatus As FrmPDFExportStatus)
+    Private Sub BuildPDFForm(ByVal strFilename As String, ByVal bFAS As Boolean, ByVal bInsertDLD As Boolean, ByRef frmStatus As FrmUploadStatus)
 
         Dim acrobatApp As Acrobat.CAcroAVDoc
         Dim pdfDoc As Acrobat.CAcroPDDoc
@@ -149,7 +149,7 @@ Partial Public Class FormView
     ''' </summary>
     ''' <param name="xfile">XML file to write form in MFT format to</param>
     ''' <remarks></remarks>
-    Private Sub WriteMFForm(ByRef xfile As XmlTextWriter, ByRef frmStatus As FrmMFTExportStatus, ByVal wpfExport As Boolean)
+    Private Sub WriteMFForm(ByRef xfile As XmlTextWriter, ByRef frmStatus As FrmUploadStatus, ByVal wpfExport As Boolean)
         xfile.Indentation = 4
         xfile.Formatting = Formatting.Indented
         ' A missing or zero resolution falls back to 300 and is written back, so the registry
@@ -473,7 +473,7 @@ Partial Public Class FormView
     ''' <returns>True if successful; false otherwise</returns>
     ''' <remarks></remarks>
     Public Function ExportMFForm(ByRef filename As String, wpfExport As Boolean) As Boolean
-        Dim frmStatus As New FrmMFTExportStatus
+        Dim frmStatus As New FrmUploadStatus
         frmStatus.Owner = Me
         frmStatus.Show()
         frmStatus.lblStatus.Text = String.Format(rm.GetString("MFTStatus_Export"), rm.GetBrandedString("ProductFamily")) 'if this string is ever modified, OpenFile method 'needs to be updated with new string.

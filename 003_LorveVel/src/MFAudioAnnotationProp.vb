@@ -21,7 +21,7 @@ Public Class MFAudioAnnotationProp
         lblWebDisplayTextBox.Enabled = True
         CBWebDisplayTextBox.Enabled = True
     End Sub
-    Public Overrides Sub LoadFormValues(ByRef xctl As TalroVel.ElroVel.MFFormControl, ByRef xform As TalroVel.ElroVel.MFForm, ByRef xformview As FormView)
+    Public Overrides Sub LoadFormValues(ByRef xctl As MFFormControl, ByRef xform As MFForm, ByRef xformview As FormView)
         MyBase.LoadFormValues(xctl, xform, xformview)
         Dim aac As MFAudioAnnotation
         ' Implicit narrowing; throws InvalidCastException if xctl is not an MFAudioAnnotation.
@@ -49,7 +49,7 @@ Public Class MFAudioAnnotationProp
         If aac.Stereo = True Then CBStereo.Checked = True
         cbShowButtons.Checked = aac.ShowButtons
     End Sub
-    Public Overrides Sub SaveFormValues(ByRef xctl As TalroVel.ElroVel.MFFormControl)
+    Public Overrides Sub SaveFormValues(ByRef xctl As MFFormControl)
         MyBase.SaveFormValues(xctl)
         Dim aac As MFAudioAnnotation
         aac = xctl

@@ -12,7 +12,7 @@ Public Class MFBarcodeProp
         Me.Text = rm.GetString("FS_Barcode")
         m_strHelpTopic = "ft_barcode.htm"
     End Sub
-    Public Overrides Sub LoadFormValues(ByRef xctl As TalroVel.ElroVel.MFFormControl, ByRef xform As TalroVel.ElroVel.MFForm, ByRef xformview As FormView)
+    Public Overrides Sub LoadFormValues(ByRef xctl As MFFormControl, ByRef xform As MFForm, ByRef xformview As FormView)
         MyBase.LoadFormValues(xctl, xform, xformview)
         ' CType throws InvalidCastException if xctl is not an MFBarcode.
         Dim bc As MFBarcode = CType(xctl, MFBarcode)
@@ -21,7 +21,7 @@ Public Class MFBarcodeProp
         MEDataSeparator.SetMask("*")
         MEDataSeparator.Text = bc.DataSeparator
     End Sub
-    Public Overrides Sub SaveFormValues(ByRef xctl As TalroVel.ElroVel.MFFormControl)
+    Public Overrides Sub SaveFormValues(ByRef xctl As MFFormControl)
         MyBase.SaveFormValues(xctl)
         Dim bc As MFBarcode = CType(xctl, MFBarcode)
         bc.MultipleInput = CBMultInput.Checked

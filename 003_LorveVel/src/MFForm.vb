@@ -1713,7 +1713,7 @@ Public Class MFForm
     End Sub
 
     Public Sub BuildPDFForm(ByRef xfields As AFORMAUTLib.Fields, ByRef xpd As AxPOLARDRAW20Lib.AxPOLARDraw, _
-                            ByRef frmStatus As FrmPDFExportStatus)
+                            ByRef frmStatus As FrmUploadStatus)
         Dim i As Integer
 
         For i = 0 To m_pages.Count - 1
@@ -1759,7 +1759,7 @@ Public Class MFForm
         Return strVer
     End Function
 
-    Public Sub WriteXML(ByVal xfile As System.Xml.XmlTextWriter, ByRef xpd As AxPOLARDRAW20Lib.AxPOLARDraw, ByVal nImgRes As Long, ByVal bUseTiff As Boolean, ByRef frmStatus As FrmMFTExportStatus, ByVal wpfExport As Boolean)
+    Public Sub WriteXML(ByVal xfile As System.Xml.XmlTextWriter, ByRef xpd As AxPOLARDRAW20Lib.AxPOLARDraw, ByVal nImgRes As Long, ByVal bUseTiff As Boolean, ByRef frmStatus As FrmUploadStatus, ByVal wpfExport As Boolean)
         'Write XML version
         Dim i As Integer
         Dim dtJan1970, dtUTC As System.DateTime

@@ -13,7 +13,7 @@ Partial Public Class MFFormProp
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
         ' create the mapping of version to property control.
-        Dim dictVersionHasPropertyMapping As New Generic.Dictionary(Of TalroVel.MiForms.MFForm.SystemVersions, Integer)
+        Dim dictVersionHasPropertyMapping As New Generic.Dictionary(Of MFForm.SystemVersions, Integer)
         ' Indices run 0 to 9 in ascending version order with no gaps. A new SystemVersions value
         ' gets no index unless it is added here, and Add throws ArgumentException if a version is
         ' listed twice.

@@ -39,7 +39,7 @@ Public Class MFGridProp
 
         ' CType throws if xctl is not an MFGrid, so this dialog must only be opened for grid
         ' controls.
-        With CType(xctl, MiFormsComponent.MFGrid)
+        With CType(xctl, MFGrid)
             Me.cbAllowAdd.Checked = .AllowAdd
             Me.cbAllowDelete.Checked = .AllowDelete
             Me.cbAllowEdit.Checked = .AllowEdit
@@ -57,7 +57,7 @@ Public Class MFGridProp
 
         ' Writes back every field read in LoadFormValues, so a new grid option needs a line in
         ' both methods.
-        With CType(xctl, MiFormsComponent.MFGrid)
+        With CType(xctl, MFGrid)
             .AllowAdd = Me.cbAllowAdd.Checked
             .AllowDelete = Me.cbAllowDelete.Checked
             .AllowEdit = Me.cbAllowEdit.Checked

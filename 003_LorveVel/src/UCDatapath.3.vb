@@ -24,7 +24,7 @@ Partial Public Class UCDatapath
 
 #Region " Load - Save "
 
-    Private Sub LoadCombo(ByRef xform As TalroVel.MiForms.MFForm)
+    Private Sub LoadCombo(ByRef xform As MFForm)
 
         Dim x As Integer = 0
         Dim z As Integer = 0
@@ -219,7 +219,7 @@ Partial Public Class UCDatapath
 
     End Sub
 
-    Public Sub LoadDatapaths(ByRef xlist As ArrayList, ByRef xform As TalroVel.MiForms.MFForm)
+    Public Sub LoadDatapaths(ByRef xlist As ArrayList, ByRef xform As MFForm)
 
         ' Entries are copied into this control's own list, so reorders and deletions do not touch
         ' the caller's list until SaveDatapaths.
@@ -327,7 +327,7 @@ Partial Public Class UCDatapath
             End If
 
             ' WorkplaceForms datapaths can never be deleted, whatever the lock state.
-            If Not m_dp Is Nothing AndAlso m_dp.Type = TalroVel.MiForms.MFDatapath.DPType.WorkplaceForms Then BtnDPDelete.Enabled = False
+            If Not m_dp Is Nothing AndAlso m_dp.Type = MFDatapath.DPType.WorkplaceForms Then BtnDPDelete.Enabled = False
         End If
 
     End Sub

@@ -52,7 +52,7 @@ Public Class FrmInstanceTree
                 Me.rbServer.Enabled = False
 
                 ' Any scope other than msClient is shown as Server.
-                If _DataPalette.Scope = MFSCOPE.msClient Then
+                If _DataPalette.Scope = MFBusinessRule.ScopeType.Client Then
                     Me.rbClient.Checked = True
                 Else
                     Me.rbServer.Checked = True
@@ -138,13 +138,13 @@ Public Class FrmInstanceTree
     ''' </summary>
     Private Sub rbClient_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbClient.CheckedChanged
         If Me.rbClient.Checked Then
-            _DataPalette.Scope = MFSCOPE.msClient
+            _DataPalette.Scope = MFBusinessRule.ScopeType.Client
         End If
     End Sub
 
     Private Sub rbServer_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbServer.CheckedChanged
         If Me.rbServer.Checked Then
-            _DataPalette.Scope = MFSCOPE.msServer
+            _DataPalette.Scope = MFBusinessRule.ScopeType.Server
         End If
     End Sub
 

@@ -599,17 +599,27 @@ Public Class FrmValidationRules
 
     End Sub
 
+    Private Sub FrmValidationRules_Load(sender As Object, e As EventArgs)
+        ' Restores the bounds saved on close; nothing is stored before the first close.
+        If RegMgr.ReadDwordValue("ValidationForm_Width") > 0 Then
+            Me.StartPosition = FormStartPosition.Manual
+            Me.Bounds = New Rectangle(RegMgr.ReadDwordValue("ValidationForm_X"), RegMgr.ReadDwordValue("ValidationForm_Y"), _
+                                      RegMgr.ReadDwordValue("ValidationForm_Width"), RegMgr.ReadDwordValue("ValidationForm_Height"))
+        End If
+        If RegMgr.ReadStrValue("ValidationForm_Maximized") = CStr(True) Then Me.WindowState = FormWindowState.Maximized
+    End Sub
+
     Private Sub FrmValidationRules_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' When the window is maximized, only the flag is written, so the stored bounds keep their
         ' values from the last normal close.
         If Me.WindowState = FormWindowState.Maximized Then
-            WriteStrValue("ValidationForm_Maximized", True, "")
+            RegMgr.WriteStrValue("ValidationForm_Maximized", True, "")
         Else
-            WriteStrValue("ValidationForm_Maximized", False, "")
-            WriteDwordValue("ValidationForm_X", Me.Location.X, "")
-            WriteDwordValue("ValidationForm_Y", Me.Location.Y, "")
-            WriteDwordValue("ValidationForm_Height", Me.Height, "")
-            WriteDwordValue("ValidationForm_Width", Me.Width, "")
+            RegMgr.WriteStrValue("ValidationForm_Maximized", False, "")
+            RegMgr.WriteDwordValue("ValidationForm_X", Me.Location.X, "")
+            RegMgr.WriteDwordValue("ValidationForm_Y", Me.Location.Y, "")
+            RegMgr.WriteDwordValue("ValidationForm_Height", Me.Height, "")
+            RegMgr.WriteDwordValue("ValidationForm_Width", Me.Width, "")
         End If
     End Sub
 

@@ -80,6 +80,11 @@ Module Globals
     Public AcrobatPrintDriverName As String = "Adobe PDF"
 
     Public Const SchemaUnboundedValue As Double = 7.922816251426434E+28
+    Public Const TwipsPerPoint As Integer = 20
+
+    Public Enum PageType
+        FirstPage = 0
+    End Enum
     Public Logger As Logger
 
     Public Function GetHelpFile() As String

@@ -45,6 +45,8 @@ Public Class MFForm
         ImageAnnotation
         Grid
         Region
+        Checkbox
+        RadioButton
     End Enum
 
     Enum AnotoModeType

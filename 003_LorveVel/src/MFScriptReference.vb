@@ -110,12 +110,12 @@ Public Class MFScriptReference
                     Dim xopen As New OpenFileDialog
                     xopen.Filter = rm.GetString("assembly_files")
                     xopen.RestoreDirectory = True
-                    Dim strOpendir As String = ReadDir("OpenAssembly")
+                    Dim strOpendir As String = RegMgr.ReadDir("OpenAssembly")
                     If strOpendir <> "" Then
                         xopen.InitialDirectory = strOpendir
                     End If
                     If xopen.ShowDialog() = DialogResult.OK Then
-                        WriteDir("OpenAssembly", xopen.FileName)
+                        RegMgr.WriteDir("OpenAssembly", xopen.FileName)
                         FullPath = xopen.FileName
                         ' Recurses with the chosen file, which prompts again if that file cannot
                         ' be read either.

@@ -9,7 +9,7 @@ Imports System.Drawing.Printing
 Imports System.Collections.Generic
 Imports System.Text
 
-Imports SandBar
+Imports TD.SandBar
 Imports POLARDRAW20Lib
 Imports TalroVel.MiForms.Designer.UnitConversion
 Imports System.IO

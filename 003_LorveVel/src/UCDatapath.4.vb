@@ -7,7 +7,7 @@ Imports System.Resources
 Imports System.Text
 Imports System.Drawing.Printing
 
-Imports SandBar
+Imports TD.SandBar
 
 Imports System.Data.OleDb
 Imports System.Data.SqlClient

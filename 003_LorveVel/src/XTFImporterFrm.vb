@@ -10,7 +10,7 @@ Imports TalroVel.MiForms.BizRules
 Imports TalroVel.MiForms.Cloud
 Imports TalroVel.MiForms.Designer
 Imports TalroVel.MiForms.Designer.Utilities
-Imports SandBar
+Imports TD.SandBar
 
 Imports System.Web
 Imports TalroVel.MiForms.Scripting

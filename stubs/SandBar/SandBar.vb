@@ -300,6 +300,12 @@ Namespace TD.SandBar
         Inherits ToolbarItemBase
         Public Sub New()
             MyBase.New(New ToolStripButton())
+            AddHandler Item.Click, AddressOf OnClick
+        End Sub
+
+        Private Sub OnClick(sender As Object, e As EventArgs)
+            Dim bar = If(Coll Is Nothing, Nothing, TryCast(Coll.Owner, ToolBar))
+            If bar IsNot Nothing Then bar.OnButtonClick(Me)
         End Sub
 
         Public Property Checked As Boolean
@@ -482,10 +488,8 @@ Namespace TD.SandBar
             End Set
         End Property
 
-        Protected Overrides Sub OnItemClicked(e As ToolStripItemClickedEventArgs)
-            MyBase.OnItemClicked(e)
-            Dim b = TryCast(e.ClickedItem.Tag, ButtonItem)
-            If b IsNot Nothing Then RaiseEvent ButtonClick(Me, New ToolBarItemEventArgs(b))
+        Friend Sub OnButtonClick(b As ButtonItem)
+            RaiseEvent ButtonClick(Me, New ToolBarItemEventArgs(b))
         End Sub
     End Class
 

@@ -44,13 +44,13 @@ Public Class KeyChordMapping
             _pending = -1
             e.Handled = True
             Dim seq = _maps.FirstOrDefault(Function(x) x.Item1 = first AndAlso x.Item2 = c)
-            If seq IsNot Nothing Then seq.Item3(sender)
+            If seq IsNot Nothing Then seq.Item3.Invoke(sender)
         ElseIf _maps.Any(Function(x) x.Item1 = c AndAlso x.Item2 >= 0) Then
             _pending = c
             e.Handled = True
         Else
             Dim one = _maps.FirstOrDefault(Function(x) x.Item1 = c AndAlso x.Item2 < 0)
-            If one IsNot Nothing Then e.Handled = one.Item3(sender)
+            If one IsNot Nothing Then e.Handled = one.Item3.Invoke(sender)
         End If
     End Sub
 End Class

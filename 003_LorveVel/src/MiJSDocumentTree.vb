@@ -101,7 +101,7 @@ Public Class MiJSDocumentTree
             open.RemoveAll(Function(f) f.DocumentEndOffset <= m.Index)
             Dim node As New MiJSDocumentTreeNode With {.DocumentStartOffset = m.Index, .IsInUse = True}
             If m.Groups(1).Success Then
-                Dim params = From p In m.Groups(2).Value.Split(","c) Select p.Trim() Where p.Trim() <> ""
+                Dim params = m.Groups(2).Value.Split(","c).Select(Function(p) p.Trim()).Where(Function(p) p <> "")
                 node.NodeType = NodeType.FunctionExpression
                 node.NodeText = "function " & m.Groups(1).Value & "(" & String.Join(", ", params) & ")"
                 node.DocumentEndOffset = BodyEnd(text, m.Index + m.Length)

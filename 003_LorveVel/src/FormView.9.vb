@@ -393,13 +393,14 @@ Partial Public Class FormView
             ' attached to a new instance.
             If _JSIDE Is Nothing OrElse Not _JSIDE.IsLoaded Then
                 ' assign the current view as a shell to be used by the JSIDE
-                _JSIDE = New FrmScriptJSEditor(Me)
+                Dim frmJSIDE As New FrmScriptJSEditor(Me)
+                _JSIDE = frmJSIDE
 
                 ' enable KB interop
                 System.Windows.Forms.Integration.ElementHost.EnableModelessKeyboardInterop(_JSIDE)
 
                 ' add handler for IDE closed notifications
-                AddHandler _JSIDE.OnIDEClosed, AddressOf JSIDEClosed
+                AddHandler frmJSIDE.OnIDEClosed, AddressOf JSIDEClosed
 
                 ' The editor is seeded with the form's current script before the sync event is
                 ' raised and before the window is shown.

@@ -1,1 +1,0 @@
-' Stand-in for the outside library PolarDraw, which can't be had here.

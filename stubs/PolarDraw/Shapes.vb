@@ -759,6 +759,18 @@ Namespace POLARDRAW20Lib
     <Serializable()>
     Public Class Font
         Inherits IPDFont
+        Public Sub New()
+        End Sub
+        ' Files importing this namespace write "New Font(name, size, style)" for a drawing font.
+        Public Sub New(name As String, size As Single, Optional style As FontStyle = FontStyle.Regular)
+            m_name = name : m_size = size
+            m_bold = (style And FontStyle.Bold) <> 0 : m_italic = (style And FontStyle.Italic) <> 0
+            m_underline = (style And FontStyle.Underline) <> 0 : m_strike = (style And FontStyle.Strikeout) <> 0
+        End Sub
+        Public Shared Widening Operator CType(f As Font) As System.Drawing.Font
+            Dim st = If(f.m_bold, 1, 0) Or If(f.m_italic, 2, 0) Or If(f.m_underline, 4, 0) Or If(f.m_strike, 8, 0)
+            Return New System.Drawing.Font(f.m_name, f.m_size, CType(st, FontStyle))
+        End Operator
     End Class
 
     Public Class Vertex
@@ -974,6 +986,13 @@ Namespace POLARDRAW20Lib
         End Sub
     End Class
 
+    Public Class Selection
+        Inherits IPDSelection
+        Friend Sub New(p As IPDPage)
+            MyBase.New(p)
+        End Sub
+    End Class
+
     <Serializable()>
     Public Class Guidelines
         <NonSerialized()> Friend P As IPDPage
@@ -1023,9 +1042,9 @@ Namespace POLARDRAW20Lib
                 Return New IPDShapes(Me)
             End Get
         End Property
-        Public ReadOnly Property Selection As IPDSelection
+        Public ReadOnly Property Selection As Selection
             Get
-                Return New IPDSelection(Me)
+                Return New Selection(Me)
             End Get
         End Property
 

@@ -383,15 +383,16 @@ Namespace POLARDRAW20Lib
         Private Sub Apply(a As Action(Of IPDLine))
             If O Is Nothing Then a(Me) Else O.Style(Sub(s) a(s.m_line))
         End Sub
-        ' For text shapes the line colour is the text colour.
+        ' For text shapes the line colour is the text colour (a group's colour leaves its texts alone).
         Public Property Color As UInteger
             Get
                 Return If(O IsNot Nothing AndAlso O.IsText, O.m_textColor, m_color)
             End Get
             Set(value As UInteger)
                 If O Is Nothing Then m_color = value : Return
+                Dim o1 = O
                 O.Style(Sub(s)
-                            If s.IsText Then s.m_textColor = value Else s.m_line.m_color = value
+                            If Not s.IsText Then s.m_line.m_color = value Else If s Is o1 Then s.m_textColor = value
                         End Sub)
             End Set
         End Property
@@ -438,8 +439,9 @@ Namespace POLARDRAW20Lib
             End Get
             Set(value As UInteger)
                 If O Is Nothing Then m_color = value : Return
+                Dim o1 = O
                 O.Style(Sub(s)
-                            If s.IsText Then s.m_textColor = value Else s.m_fill.m_color = value
+                            If Not s.IsText Then s.m_fill.m_color = value Else If s Is o1 Then s.m_textColor = value
                         End Sub)
             End Set
         End Property

@@ -182,7 +182,7 @@ Partial Public Class FormView
             ' Rendering is switched on only for the print call and switched off again, so the
             ' scratch control does not paint at other times.
             m_scratchPD.EnableRendering = True
-            m_scratchPD.PrintToHDC(hDC.ToInt32, xdpi)
+            m_scratchPD.PrintToHDC(hDC.ToInt64, xdpi)
             m_scratchPD.EnableRendering = False
         End If
         g.ReleaseHdc(hDC)

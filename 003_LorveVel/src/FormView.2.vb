@@ -324,7 +324,7 @@ Partial Public Class FormView
 
             PDCtl = ctl
 
-            PDCtl.SetPrinterDC(m_hDefPrinterDC.ToInt32)
+            PDCtl.SetPrinterDC(m_hDefPrinterDC.ToInt64)
             PDCtl.EnableRendering = False
             PDCtl.ShowPaper = True
             PDCtl.Appearance = polAppearance.polAppearanceFlat

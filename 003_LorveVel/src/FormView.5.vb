@@ -64,7 +64,7 @@ Partial Public Class FormView
         'Set currently active image to shp (the one just added)
         shp.Select()
 
-        pic = Microsoft.VisualBasic.Compatibility.VB6.Support.ImageToIPicture(bm)
+        pic = ImageConverter.ImageToIPicture(bm)
 
         shp.IsFilled = True
         shp.Fill.SetPictureFromObject(pic)

@@ -10,7 +10,8 @@ Public Class ImageConverter
     End Sub
 
     Public Shared Function ImageToIPicture(Image As System.Drawing.Image) As stdole.StdPicture
-        Return CType(GetIPictureFromPicture(Image), stdole.StdPicture)
+        ' The picture wraps the image itself; AxHost's OLE conversion is not there under Mono.
+        Return New stdole.StdPicture(Image)
     End Function
 
     Public Shared Function IPictureToImage(Image As stdole.StdPicture) As System.Drawing.Image

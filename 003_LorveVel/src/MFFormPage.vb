@@ -485,7 +485,7 @@ Imports TalroVel.MiForms
 		Dim hdc As IntPtr = g.GetHdc()
 		' Rendering is on only around PrintToHDC and is always left False afterwards.
 		xpd.EnableRendering = True
-		xpd.PrintToHDC(hdc.ToInt32, nImgRes)
+		xpd.PrintToHDC(hdc.ToInt64, nImgRes)
 		xpd.EnableRendering = False
 		g.ReleaseHdc(hdc)
 		g.Dispose()
@@ -523,7 +523,7 @@ Imports TalroVel.MiForms
 
 		Dim hdc As IntPtr = g.GetHdc()
 		xpd.EnableRendering = True
-		xpd.PrintToHDC(hdc.ToInt32, nImgRes)
+		xpd.PrintToHDC(hdc.ToInt64, nImgRes)
 		xpd.EnableRendering = False
 		g.ReleaseHdc(hdc)
 		g.Dispose()

@@ -148,7 +148,7 @@ Public Class SVGExporter
 
         'print page to buffer
         xpd.EnableRendering = True
-        xpd.PrintToHDC(oH.ToInt32, nImgRes)
+        xpd.PrintToHDC(oH.ToInt64, nImgRes)
         xpd.EnableRendering = False
 
         'release the device context so that the buffer is usable

@@ -348,7 +348,7 @@ Public Class XTFFormImporter
 			shapeImage = _PDControl.ActivePage.Shapes.Add(POLARDRAW20Lib.polShapeType.pdsRectangle, CMToTwips(ImagexPos), CMToTwips(ImageyPos), Math.Round(CMToTwips(ImagexPos)) + Math.Round(CMToTwips(Imagewd)), Math.Round(CMToTwips(ImageyPos)) + Math.Round(CMToTwips(Imageht)))
 			' The bitmap is converted to an IPicture for the fill before it is disposed.
 			imageBitmap = New Bitmap(Path.GetFullPath(imagePath))
-			imageIPicture = CType(Microsoft.VisualBasic.Compatibility.VB6.Support.ImageToIPicture(imageBitmap), stdole.StdPicture)
+			imageIPicture = CType(ImageConverter.ImageToIPicture(imageBitmap), stdole.StdPicture)
 			shapeImage.IsFilled = True
 			shapeImage.Fill.SetPictureFromObject(imageIPicture)
 			shapeImage.Lock.AgainstRotation = True

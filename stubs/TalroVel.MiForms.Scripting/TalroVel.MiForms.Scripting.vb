@@ -52,13 +52,13 @@ Namespace TalroVel.MiForms.Scripting
 
         ' A reference by path, else by file name from the engine's folders, the program's folder and the running framework.
         ' One that can't be found (e.g. TalroVel.MiApp.Server.ServerInterface.dll) is left out.
-        Private Function FindReference(ByVal strRef As String) As String
+        Private Function FindReference(ByVal strRef As String, ByVal strPrivateBinPath As String) As String
             Dim strPath = strRef.Replace("\"c, Path.DirectorySeparatorChar)
             If File.Exists(strPath) Then Return Path.GetFullPath(strPath)
             Dim strName = Path.GetFileName(strPath)
             If Not strName.EndsWith(".dll", StringComparison.OrdinalIgnoreCase) Then strName &= ".dll"
             Dim strFramework = Path.GetDirectoryName(GetType(Object).Assembly.Location)
-            For Each strDir In m_aDirs.Concat({Directory.GetCurrentDirectory(), AppDomain.CurrentDomain.BaseDirectory, strFramework, Path.Combine(strFramework, "Facades")})
+            For Each strDir In m_aDirs.Concat({Directory.GetCurrentDirectory(), AppDomain.CurrentDomain.BaseDirectory, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, If(strPrivateBinPath, "")), strFramework, Path.Combine(strFramework, "Facades")})
                 If strDir <> "" AndAlso File.Exists(Path.Combine(strDir, strName)) Then Return Path.Combine(strDir, strName)
             Next
             Return Nothing
@@ -66,13 +66,12 @@ Namespace TalroVel.MiForms.Scripting
 
         ' Compiles into <cClassName>.dll in the current folder; options are vbc's (/optionstrict+, /imports:, /rootnamespace:, ...).
         Public Function CompileAssembly(ByVal strSource As String, ByVal strOptions As String, ByVal strPrivateBinPath As String) As Boolean
-            If strPrivateBinPath <> "" Then m_aDirs.Add(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, strPrivateBinPath))
             Dim xArgs = VisualBasicCommandLineParser.Default.Parse(CommandLineParser.SplitCommandLineIntoArguments(If(strOptions, ""), False), Directory.GetCurrentDirectory(), Nothing)
             Dim xOptions = xArgs.CompilationOptions.WithOutputKind(OutputKind.DynamicallyLinkedLibrary)
             If xOptions.RootNamespace = "" Then xOptions = xOptions.WithRootNamespace(If(cAssemblyNamespace, ""))
             Dim aRefs As New Dictionary(Of String, MetadataReference)(StringComparer.OrdinalIgnoreCase)
             For Each strRef In m_aRefs.Concat({"mscorlib", "System", "System.Core", "System.Data", "System.Drawing", "System.Windows.Forms", "System.Xml", "Microsoft.VisualBasic"})
-                Dim strFile = FindReference(strRef)
+                Dim strFile = FindReference(strRef, strPrivateBinPath)
                 If strFile IsNot Nothing AndAlso Not aRefs.ContainsKey(Path.GetFileName(strFile)) Then aRefs(Path.GetFileName(strFile)) = MetadataReference.CreateFromFile(strFile)
             Next
             Dim strName = If(cClassName <> "", cClassName, "FormScript")

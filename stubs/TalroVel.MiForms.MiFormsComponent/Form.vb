@@ -12,7 +12,8 @@ Namespace TalroVel.MiForms
     Public Class Form
         Public FormID As String = "", Name As String = "", Description As String = ""
         Public ReadOnly Pages As New ArrayList, DataPaths As New ArrayList
-        Public ScriptSource As String = "", ScriptAssembly As Byte()
+        Public ScriptSource As String = "", ScriptOptions As String = "", ScriptAssembly As Byte()
+        Public ReadOnly ScriptReferences As New Dictionary(Of String, Byte())   ' DLL_NAME -> embedded bytes or Nothing
 
         Public Function Load(ByVal strXML As String) As Boolean
             Try
@@ -28,6 +29,10 @@ Namespace TalroVel.MiForms
                         Case "DATAPATH" : DataPaths.Add(DataPath.Create(x))
                         Case "SCRIPT"
                             Dim strText = String.Concat(x.ChildNodes.OfType(Of XmlText)().Select(Function(t) t.Value)).Trim()
+                            ScriptOptions = x.GetAttribute("COMPILER_OPTIONS")
+                            For Each xr As XmlElement In x.SelectNodes("REFERENCE")
+                                ScriptReferences(xr.GetAttribute("DLL_NAME")) = If(xr.InnerText.Trim() <> "", Convert.FromBase64String(xr.InnerText), Nothing)
+                            Next
                             If x.GetAttribute("COMPILED") = "YES" Then ScriptAssembly = Convert.FromBase64String(strText) Else ScriptSource = strText
                     End Select
                 Next

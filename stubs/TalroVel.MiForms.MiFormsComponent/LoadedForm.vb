@@ -36,8 +36,11 @@ Namespace TalroVel.MiForms
                     xAsm = [Assembly].LoadFrom(strAssembly)
                 ElseIf Form.ScriptAssembly IsNot Nothing Then
                     xAsm = [Assembly].Load(Form.ScriptAssembly)
+                ElseIf Form.ScriptSource <> "" Then
+                    xAsm = CompileScript()
+                    If xAsm Is Nothing Then Return
                 Else
-                    Log(If(Form.ScriptSource <> "", "The form's script is not compiled; no script runs", "The form has no script"))
+                    Log("The form has no script")
                     Return
                 End If
             Catch ex As Exception
@@ -61,6 +64,29 @@ Namespace TalroVel.MiForms
             Next
             Log("Script class " & xType.FullName & " loaded")
         End Sub
+
+        ' Compiles the template's script source with its references (embedded ones are written to a temporary folder).
+        Private Function CompileScript() As [Assembly]
+            Dim strDir = Path.Combine(Path.GetTempPath(), "MFR_" & Guid.NewGuid().ToString("N")), strCurrent = Directory.GetCurrentDirectory()
+            Directory.CreateDirectory(strDir)
+            Dim xEngine As New Scripting.ScriptEngine("VB", True) With {.cClassName = "FormBehavior_" & Form.FormID}
+            xEngine.CreateAppDomain("MFR", Form.Name, AppDomain.CurrentDomain.BaseDirectory, strDir, "")
+            xEngine.AddAssembly(GetType(Form).Assembly.Location)
+            For Each xRef In Form.ScriptReferences
+                If xRef.Value IsNot Nothing Then File.WriteAllBytes(Path.Combine(strDir, Path.GetFileName(xRef.Key)), xRef.Value)
+                xEngine.AddAssembly(xRef.Key)
+            Next
+            Try
+                Directory.SetCurrentDirectory(strDir)
+                If xEngine.CompileAssembly(Form.ScriptSource, Form.ScriptOptions, "") Then Log("Script compiled") : Return xEngine.Results.CompiledAssembly
+                For Each xErr As CodeDom.Compiler.CompilerError In xEngine.Results.Errors
+                    If Not xErr.IsWarning Then Log("Script line " & xErr.Line & ": " & xErr.ErrorText)
+                Next
+                Return Nothing
+            Finally
+                Directory.SetCurrentDirectory(strCurrent)
+            End Try
+        End Function
 
         ' Calls the script's handlers of an event (a page or control event names its page or control).
         Public Function RaiseScriptEvent(ByVal xType As [Enum], ByVal strName As String, ByVal e As ScriptEventArgs) As ScriptEventArgs

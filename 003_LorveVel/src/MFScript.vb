@@ -1029,7 +1029,7 @@ Imports TalroVel.MiForms.Validation
     Dim strUniqueDirectory As String = IO.Path.Combine(Path.GetTempPath(), "MFD")
     strUniqueDirectory = IO.Path.Combine(strUniqueDirectory, "MFDS_" & Guid.NewGuid.ToString)
     Dim strExecPath As String = Application.ExecutablePath
-    strExecPath = strExecPath.Substring(0, strExecPath.LastIndexOf("\"))
+    strExecPath = Path.GetDirectoryName(strExecPath)
 
     ' Create directory
     Try

@@ -96,9 +96,8 @@ Partial Public Class ScriptEditorActipro
         m_pws.RegistryPath = RegMgr.m_strRootKey & "\ScriptEditor"
 
         m_strAppPath = Application.ExecutablePath
-        ' Keeps the folder and drops the file name and its backslash, e.g. "C:\Tools\App.exe"
-        ' becomes "C:\Tools".
-        m_strAppPath = m_strAppPath.Substring(0, m_strAppPath.LastIndexOf("\"))
+        ' Keeps the folder and drops the file name, e.g. "C:\Tools\App.exe" becomes "C:\Tools".
+        m_strAppPath = System.IO.Path.GetDirectoryName(m_strAppPath)
     End Sub
 
 End Class

@@ -113,7 +113,7 @@ Public Class UCSubForms
             ' A template whose file is still at its stored path is reloaded only when the file on
             ' disk is newer than the stored date; a browsed file is always reloaded.
             If dtLastWrite > subform.UpdateDate Then
-                Dim form As New TalroVel.ElroVel.Form
+                Dim form As New TalroVel.MiForms.Form
                 Dim strReader As System.IO.TextReader
                 Dim strBuffer As String
                 Dim attachdata As MFAttachmentData
@@ -137,7 +137,7 @@ Public Class UCSubForms
 
             End If
         Else
-            Dim form As New TalroVel.ElroVel.Form
+            Dim form As New TalroVel.MiForms.Form
             Dim strReader As System.IO.TextReader
             Dim strBuffer As String
             Dim attachdata As MFAttachmentData
@@ -206,7 +206,7 @@ Public Class UCSubForms
         If opendlg.ShowDialog = DialogResult.OK Then
             newdata.Location = opendlg.FileName
 
-            Dim form As New TalroVel.ElroVel.Form
+            Dim form As New TalroVel.MiForms.Form
             Dim strReader As System.IO.TextReader
             Dim strBuffer As String
 

@@ -20,7 +20,7 @@ Namespace ExpBuilder
       Public Fld As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Width = 170}
       Public Cmp As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Width = 150}
       Public Val As New TextBox With {.Width = 200}
-      Public Del As New Button With {.Text = "X", .Width = 24, .Height = 21}
+      Public Del As New Button With {.Text = "X", .Width = 30, .Height = 23}
       Public ReadOnly Property All As Control()
         Get
           Return {Conj, Fld, Cmp, Val, Del}

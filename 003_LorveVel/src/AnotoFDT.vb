@@ -1,3 +1,5 @@
+Imports System.Text.RegularExpressions
+
 ''' <summary>
 ''' Imports pattern address ranges: a PAD file (XML with one page element per address,
 ''' a.b.c.d) or an address list (OAL, one range "a.b.c.d" or "a.b.c.d-e" per line).

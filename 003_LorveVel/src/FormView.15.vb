@@ -3,7 +3,7 @@
 Imports System.IO
 Imports System.Reflection
 Imports System.Resources
-Imports TalroVel.ElroVel
+Imports TalroVel.MiForms
 Imports TalroVel.ElroVel.Schema
 Imports TalroVel.ElroVel.BizRules
 Imports TalroVel.ElroVel.Designer.ExprBuilder

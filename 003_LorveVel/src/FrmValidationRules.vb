@@ -1,6 +1,6 @@
 Imports System.Text
 Imports ExpBuilder
-Imports TalroVel.ElroVel.Validation
+Imports TalroVel.MiForms.Validation
 
 
 Public Class FrmValidationRules

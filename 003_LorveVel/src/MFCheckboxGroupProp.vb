@@ -479,7 +479,7 @@ Public Class MFCheckboxGroupProp
 
         AdjustForSystemVersion(xform)
         Select Case FeatureLevel
-            Case TalroVel.ElroVel.LicenseLevel.Basic
+            Case TalroVel.MiForms.LicenseLevel.Basic
                 'Remove the Mobile tab.
                 TabControl1.TabPages.Remove(TPWebLayout)
         End Select

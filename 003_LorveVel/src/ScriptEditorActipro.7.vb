@@ -17,7 +17,7 @@ Imports ActiproSoftware.SyntaxEditor.Addons.CSharp
 Imports ActiproSoftware.SyntaxEditor.Addons.VB
 
 Partial Public Class ScriptEditorActipro
-    Inherits Form
+    Inherits System.Windows.Forms.Form
 
     ' We want to keep track if the last selected language was plain-text or not
 

@@ -23,7 +23,6 @@ Imports System.Reflection
 Partial Public Class ScriptEditorActipro
     Inherits System.Windows.Forms.Form
 
-    Private WithEvents m_pws As PersistWindowState
 
     Private m_xform As MFForm                   ' Reference to form
     Private m_engine As ScriptEngine

@@ -42,7 +42,7 @@ Public Class PersistWindowState
             key.SetValue("Top", bounds.Top)
             key.SetValue("Width", bounds.Width)
             key.SetValue("Height", bounds.Height)
-            key.SetValue("WindowState", If(m_parent.WindowState = FormWindowState.Maximized, FormWindowState.Maximized, FormWindowState.Normal))
+            key.SetValue("WindowState", If(m_parent.WindowState = FormWindowState.Maximized, CInt(FormWindowState.Maximized), CInt(FormWindowState.Normal)))
         End Using
     End Sub
 End Class

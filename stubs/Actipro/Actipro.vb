@@ -1516,6 +1516,11 @@ Namespace ActiproSoftware.SyntaxEditor
             Box.ForeColor = ForeColor
         End Sub
 
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            If disposing Then outliningTimer.Dispose()
+            MyBase.Dispose(disposing)
+        End Sub
+
         Public Sub SuspendPainting()
             Box.SuspendLayout()
         End Sub

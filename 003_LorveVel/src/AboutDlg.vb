@@ -147,7 +147,7 @@ Public Class AboutDlg
                 End If
                 If copyLicense Then
                     ' Check path of new license against DefaultLicensePath
-                    Dim newPath As String = License.DefaultLicensePath
+                    Dim newPath As String = TalroVel.MiForms.License.DefaultLicensePath
                     newPath = System.IO.Path.Combine(newPath, System.IO.Path.GetFileName(OpenFileDialog1.FileName))
                     ' If the chosen file is already at the target path, nothing is copied and the
                     ' shown license is not replaced.

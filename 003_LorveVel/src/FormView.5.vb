@@ -778,12 +778,12 @@ ErrHandler:
             avDoc = CreateObject("AcroExch.AVDoc")
             avDoc.Open(strFilename, "")
             acroApp.Show()
-            Marshal.ReleaseComObject(avDoc)
+            ReleaseComObject(avDoc)
         Else
             lngRet = acroApp.Exit()
         End If
 
-        Marshal.ReleaseComObject(acroApp)
+        ReleaseComObject(acroApp)
 
         frmStatus.pbStatus.PerformStep()
         frmStatus.Close()
@@ -857,16 +857,16 @@ ErrHandler:
             Globals.MFDMsgBox(String.Format(Globals.rm.GetString("Err_FileToPDFFailed_IO"), strPSFile, strPDFFile, ex.ToString), MsgBoxStyle.Critical)
             Utils.DumpException(ex)
             ' The distiller is released on every path.
-            Marshal.ReleaseComObject(distiller)
+            ReleaseComObject(distiller)
             Return False
         Catch ex As Exception
             Globals.MFDMsgBox(String.Format(Globals.rm.GetString("Err_FileToPDFFailed"), strPSFile, strPDFFile, ex.ToString), MsgBoxStyle.Critical)
             Utils.DumpException(ex)
-            Marshal.ReleaseComObject(distiller)
+            ReleaseComObject(distiller)
             Return False
         End Try
 
-        Marshal.ReleaseComObject(distiller)
+        ReleaseComObject(distiller)
 
         Return True
 

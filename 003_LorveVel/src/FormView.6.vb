@@ -68,8 +68,8 @@ Partial Public Class FormView
             ' does not prompt to save it.
             pdfDoc.Save(1, strFilename)
             dtmpdoc.Close(1)
-            Runtime.InteropServices.Marshal.ReleaseComObject(dtmpdoc)
-            Runtime.InteropServices.Marshal.ReleaseComObject(dtmpPDDoc)
+            ReleaseComObject(dtmpdoc)
+            ReleaseComObject(dtmpPDDoc)
             If Not frmStatus Is Nothing Then
                 frmStatus.pbStatus.PerformStep()
             End If
@@ -86,7 +86,7 @@ Partial Public Class FormView
             ' m_form fills the Acrobat field collection from the scratch drawing control. The
             ' AFormAut app is released once the fields are built.
             m_form.BuildPDFForm(vbd, m_scratchPD, frmStatus)
-            Runtime.InteropServices.Marshal.ReleaseComObject(iMe)
+            ReleaseComObject(iMe)
 
             If bInsertDLD Then
                 'add DLD annotations
@@ -102,8 +102,8 @@ Partial Public Class FormView
                 ' The copied annotations are saved and the document closed before reopening, so
                 ' the page deletion works on the file that already holds them.
                 acrobatApp.Close(1)
-                Runtime.InteropServices.Marshal.ReleaseComObject(acrobatApp)
-                Runtime.InteropServices.Marshal.ReleaseComObject(pdfDoc)
+                ReleaseComObject(acrobatApp)
+                ReleaseComObject(pdfDoc)
 
                 'reopen the new form and delete the temp pages
                 acrobatApp = CreateObject("AcroExch.AVDoc")
@@ -131,8 +131,8 @@ Partial Public Class FormView
             pdfDoc.Save(1, strFilename)
             acrobatApp.Close(1)
 
-            Runtime.InteropServices.Marshal.ReleaseComObject(acrobatApp)
-            Runtime.InteropServices.Marshal.ReleaseComObject(pdfDoc)
+            ReleaseComObject(acrobatApp)
+            ReleaseComObject(pdfDoc)
             If Not frmStatus Is Nothing Then
                 frmStatus.pbStatus.PerformStep()
             End If

@@ -22,34 +22,12 @@ Namespace Acrobat
         Function Close(bNoSave As Integer) As Boolean
     End Interface
 
-    Public Interface CAcroPDDoc
-        Function InsertPages(nInsertPageAfter As Integer, iPDDocSource As Object, nStartPage As Integer, nNumPages As Integer, bBookmarks As Integer) As Integer
-        Function DeletePages(nStartPage As Integer, nEndPage As Integer) As Integer
-        Function GetNumPages() As Integer
-        Function AcquirePage(nPage As Integer) As Object
-        Function Save(nType As Short, szFullPath As String) As Integer
-    End Interface
-
-    Public Interface CAcroPDPage
-        Function GetAnnot(nIndex As Integer) As Object
-        Function AddNewAnnot(nIndexAddAfter As Integer, szSubType As String, rect As Object) As Object
-        Function AddAnnot(nIndexAddAfter As Integer, i As Object) As Integer
-        Function GetNumAnnots() As Integer
-    End Interface
-
     Public Interface CAcroPDAnnot
         Function GetSubtype() As String
         Function GetContents() As String
         Function SetContents(szContents As String) As Boolean
         Function GetTitle() As String
         Function SetTitle(szTitle As String) As Boolean
-    End Interface
-
-    Public Interface CAcroRect
-        Property Left As Short
-        Property Top As Short
-        Property right As Short
-        Property bottom As Short
     End Interface
 
     <ProgId("AcroExch.App")> Public Class AcroApp

@@ -1,3 +1,4 @@
+' Interfaces of the outside PDF application's automation library, kept by the designer and built with its stand-in.
 Imports LorveVel
 Namespace Global.Acrobat
 ''' <summary>

@@ -391,6 +391,13 @@ Module Globals
     End Function
 
     ''' <summary>
+    ''' Releases a COM object; an automation stand-in that is a plain managed object needs none.
+    ''' </summary>
+    Public Sub ReleaseComObject(ByVal xobj As Object)
+        If xobj IsNot Nothing AndAlso Marshal.IsComObject(xobj) Then Marshal.ReleaseComObject(xobj)
+    End Sub
+
+    ''' <summary>
     ''' Uses the same back-off as SafeGetClipboardObject. After the last failure it returns without
     ''' raising, so the caller cannot tell the set failed. bCopy True keeps the data on the
     ''' clipboard after the application exits.

@@ -526,4 +526,27 @@ Partial Public Class FormView
 
 #End Region
 
+    ''' <summary>
+    ''' Keeps the position and size of each managed shape on the page in its control, so that a
+    ''' locked form can put moved or resized fields back (PDCtls_MouseUpEvent).
+    ''' </summary>
+    Private Sub RecordPositionOfAllShapes()
+        For i As Integer = 1 To PDCtl.ActivePage.Shapes.Count
+            RecordPositionOfShape(PDCtl.ActivePage.Shapes.Item(i))
+        Next
+    End Sub
+
+    Private Sub RecordPositionOfSelectedShapes()
+        For i As Integer = 1 To PDCtl.ActivePage.Selection.ShapeRange.Count
+            RecordPositionOfShape(PDCtl.ActivePage.Selection.ShapeRange.Item(i))
+        Next
+    End Sub
+
+    Private Sub RecordPositionOfShape(ByVal shp As POLARDRAW20Lib.Shape)
+        If Not shp.Managed Then Exit Sub
+        Dim ctl As MFFormControl = m_shapeToControl(m_form.PageNum)(shp.ID)
+        If ctl Is Nothing Then Exit Sub
+        ctl.FormLock_LockedPosition = New Point(shp.Left, shp.Top)
+        ctl.FormLock_LockedSize = New Size(shp.Width, shp.Height)
+    End Sub
 End Class

@@ -2,7 +2,7 @@ Imports System.Text
 Imports System.Drawing.Text
 Imports System.Xml
 Imports System.Text.RegularExpressions
-Imports TalroVel.ElroVel
+Imports TalroVel.MiForms
 
 ''' <summary>
 ''' Draws one cell per template char spec, split across Rows rows. Literal cells are drawn as fixed

@@ -488,7 +488,7 @@ Partial Public Class MFFormProp
     End Sub
 
 
-    Private Sub UpdateCheckboxState(ByRef cb As CheckBox, ByVal bEnable As Boolean)
+    Private Sub UpdateCheckboxState(ByRef cb As System.Windows.Forms.CheckBox, ByVal bEnable As Boolean)
         cb.Enabled = bEnable
         ' Writing CheckState back from Checked turns an Indeterminate box (Checked is True) into a
         ' fully Checked one. Only Checked and Unchecked remain after this call.

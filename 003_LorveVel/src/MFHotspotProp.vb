@@ -150,7 +150,7 @@ Public Class MFHotspotProp
             xpage = CType(xform.Pages(i), MFFormPage)
             For j = 0 To xpage.ControlList.Count - 1
                 xctl = CType(xpage.ControlList(j), MFFormControl)
-                If xctl.ShapeType = ShapeType.AudioAnnotation Then
+                If xctl.ShapeType = MFForm.ShapeType.AudioAnnotation Then
                     xAudioAnnotationNames.Add(xctl.Name)
                 End If
             Next

@@ -45,7 +45,7 @@ Public Class UCBusinessRules
             Return False
         End If
 
-        If (CBType.SelectedIndex = MFBusinessRule.BusinessRuleType.DBAssignment) And (CBExtension.SelectedItem = "") Then
+        If (CBType.SelectedIndex = MFBusinessRule.BusinessRuleType.Extension) And (CBExtension.SelectedItem = "") Then
             MFDMsgBox(rm.GetString("ValErr_ExtRequired"), vbOKOnly)
             Return False
         End If
@@ -401,7 +401,7 @@ Public Class UCBusinessRules
                 CBSourceField.Visible = False
                 CBScope.Visible = True
                 CBNonCritical.Visible = True
-            Case MFBusinessRule.BusinessRuleType.DoAction
+            Case MFBusinessRule.BusinessRuleType.Action
                 CBExtension.Visible = False
                 CBResultField.Visible = False
                 CBSourceField.Visible = False
@@ -419,7 +419,7 @@ Public Class UCBusinessRules
                 CBSourceField.Visible = True
                 CBScope.Visible = False
                 CBNonCritical.Visible = False
-            Case MFBusinessRule.BusinessRuleType.DBAssignment
+            Case MFBusinessRule.BusinessRuleType.Extension
                 CBExtension.Visible = True
                 CBResultField.Visible = False
                 CBSourceField.Visible = False

@@ -1,4 +1,4 @@
-Imports TalroVel.ElroVel
+Imports TalroVel.MiForms
 
 Partial Public Class UCDatapath
     Inherits System.Windows.Forms.UserControl

@@ -866,7 +866,7 @@ Public Class XMLInstanceElement
     Dim c As ControlTypePriority
     For Each c In _xControlTypePriorities
       If c.ControlType = strctltype Then
-        c.Priority() += prioritydelta
+        c.Priority += prioritydelta
         Exit Sub
       End If
     Next

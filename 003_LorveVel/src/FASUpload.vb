@@ -73,5 +73,6 @@ Public Class FASUpload
         If TBServiceControllerPort.Text = "" Then
             TBServiceControllerPort.Text = "8080"
         End If
+        MyBase.OnLoad(e)
     End Sub
 End Class

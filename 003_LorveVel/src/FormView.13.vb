@@ -84,20 +84,25 @@ Partial Public Class FormView
         Dim physOffsetY As Single
         Dim physWidth As Single
         Dim physHeight As Single
-
-        physOffsetX = Convert.ToSingle(GetDeviceCaps(hDC, PHYSICALOFFSETX))
-        physOffsetY = Convert.ToSingle(GetDeviceCaps(hDC, PHYSICALOFFSETY))
-        physWidth = Convert.ToSingle(GetDeviceCaps(hDC, PHYSICALWIDTH))
-        physHeight = Convert.ToSingle(GetDeviceCaps(hDC, PHYSICALHEIGHT))
-
-        '' get the total details fromt he device cpas to calculate the scaling to 14.4
-        '' has to be cast as single otherwise we get a integer divide bug!
         Dim xPixPerMM, yPixPerMM As Single
         Dim xres, yres As Single
-        xres = Convert.ToSingle(GetDeviceCaps(hDC, 8))
-        yres = Convert.ToSingle(GetDeviceCaps(hDC, VERTRES))
-        xPixPerMM = Convert.ToSingle(GetDeviceCaps(hDC, 4)) / 25.4F
-        yPixPerMM = Convert.ToSingle(GetDeviceCaps(hDC, 6)) / 25.4F
+
+        Try
+            physOffsetX = Convert.ToSingle(GetDeviceCaps(hDC, PHYSICALOFFSETX))
+            physOffsetY = Convert.ToSingle(GetDeviceCaps(hDC, PHYSICALOFFSETY))
+            physWidth = Convert.ToSingle(GetDeviceCaps(hDC, PHYSICALWIDTH))
+            physHeight = Convert.ToSingle(GetDeviceCaps(hDC, PHYSICALHEIGHT))
+
+            '' get the total details fromt he device cpas to calculate the scaling to 14.4
+            '' has to be cast as single otherwise we get a integer divide bug!
+            xres = Convert.ToSingle(GetDeviceCaps(hDC, 8))
+            yres = Convert.ToSingle(GetDeviceCaps(hDC, VERTRES))
+            xPixPerMM = Convert.ToSingle(GetDeviceCaps(hDC, 4)) / 25.4F
+            yPixPerMM = Convert.ToSingle(GetDeviceCaps(hDC, 6)) / 25.4F
+        Catch ex As Exception ' no gdi32 GetDeviceCaps off Windows: no hard margins, dpi of the DC's Graphics
+            Dim gDC As Graphics = Graphics.FromHdc(hDC)
+            xres = gDC.DpiX : yres = gDC.DpiY : xPixPerMM = 1 : yPixPerMM = 1
+        End Try
         xdpi = Math.Ceiling(xres / xPixPerMM)
         ydpi = Math.Ceiling(yres / yPixPerMM)
         Dim commondpi() As Integer = {300, 600, 1200}

@@ -368,7 +368,7 @@ Partial Public Class FormView
 
     End Function
 
-    Private Sub FormView_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub FormView_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
         ' Only tree nodes tagged with a DataPaletteItem from one of this form's own palettes are
         ' accepted. The match is by reference, so an equal item from another form's palette is not
         ' accepted.
@@ -390,7 +390,7 @@ Partial Public Class FormView
         End If
         e.Effect = System.Windows.Forms.DragDropEffects.None
     End Sub
-    Private Sub FormView_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub FormView_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
         'Get location relative to PDCtl
         Dim dropPoint As New System.Drawing.Point(e.X, e.Y)
 

@@ -15,6 +15,13 @@ Partial Public Class FormView
 
     Private Const VERTRES As Integer = 10 ' device-specific vertical resolution
 
+    Public Sub New()
+        InitializeComponent()
+        InitializeFormView()
+        ' Needs only the designer's PDCtl, and must run before the first GotoPage.
+        SetupView()
+    End Sub
+
     Private Sub InitializeFormView()
         ' to allow us to construct object graphs
         Dim aryTypes(82) As Type
@@ -132,13 +139,16 @@ Partial Public Class FormView
 
         ' Without a valid default printer, a display DC is used, so SetPrinterDC in GotoPage still
         ' gets a handle.
-        If pagesetup.PrinterSettings.IsValid Then
-            m_hDefPrinterDC = CreateDC(Nothing, sPrinterName, Nothing, Nothing)
-        Else
-            Globals.LogLine("creating DISPLAY-based printer DC...")
-            m_hDefPrinterDC = CreateDC("DISPLAY", "", "", Nothing)
-            Globals.LogLine("m_hDefPrinterDC = " & CStr(m_hDefPrinterDC.ToInt32))
-        End If
+        Try
+            If pagesetup.PrinterSettings.IsValid Then
+                m_hDefPrinterDC = CreateDC(Nothing, sPrinterName, Nothing, Nothing)
+            Else
+                Globals.LogLine("creating DISPLAY-based printer DC...")
+                m_hDefPrinterDC = CreateDC("DISPLAY", "", "", Nothing)
+                Globals.LogLine("m_hDefPrinterDC = " & CStr(m_hDefPrinterDC.ToInt32))
+            End If
+        Catch ex As Exception ' no gdi32 CreateDC off Windows: the canvas gets no printer DC (0)
+        End Try
 
         Dim s As String
         For Each s In m_aryVBResWords
@@ -390,6 +400,7 @@ Partial Public Class FormView
 
         AddHandler PDCtl.BeforeShapeAdded, AddressOf PDCtls_BeforeShapeAdded
         AddHandler PDCtl.ShapeAdded, AddressOf PDCtls_ShapeAdded
+        AddHandler PDCtl.ShapeStarted, AddressOf PDCtls_ShapeStarted
 
         ' remove old handlers to be tidy
         RemoveHandler oldPD.MouseUpEvent, AddressOf PDCtls_MouseUpEvent
@@ -414,6 +425,7 @@ Partial Public Class FormView
 
         RemoveHandler oldPD.BeforeShapeAdded, AddressOf PDCtls_BeforeShapeAdded
         RemoveHandler oldPD.ShapeAdded, AddressOf PDCtls_ShapeAdded
+        RemoveHandler oldPD.ShapeStarted, AddressOf PDCtls_ShapeStarted
 
         ' The new control takes the old one's place before docking; the old control is undocked so
         ' it no longer competes for the panel.

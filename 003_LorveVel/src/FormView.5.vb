@@ -702,7 +702,7 @@ ErrHandler:
         ' The output file is set through the non-public outputPort field of PrinterSettings, since
         ' PrintToFile alone names no target; the PostScript goes to strPSFile.
         fi = t.GetField("outputPort", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic)
-        fi.SetValue(m_PrintDoc.PrinterSettings, strPSFile)
+        If fi Is Nothing Then m_PrintDoc.PrinterSettings.PrintFileName = strPSFile Else fi.SetValue(m_PrintDoc.PrinterSettings, strPSFile) ' Mono has no outputPort
 
         strTmp = RegMgr.ReadStrValue("EmptyPDFs", "")
         ' EmptyPDFs set to "1" leaves the form background out of this print only; it is turned

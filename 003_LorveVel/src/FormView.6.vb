@@ -436,7 +436,7 @@ Partial Public Class FormView
                 ' Each page is printed as its own job to its own temp .eps file. FromPage, ToPage
                 ' and _PrintPageList all hold this one 1-based page number.
                 Dim zfile As String = System.IO.Path.GetTempFileName & ".eps"
-                info.SetValue(m_PrintDoc.PrinterSettings, zfile)
+                If info Is Nothing Then m_PrintDoc.PrinterSettings.PrintFileName = zfile Else info.SetValue(m_PrintDoc.PrinterSettings, zfile) ' Mono has no outputPort
                 _PrintPageList = New ArrayList
                 _PrintPageList.Add(page)
                 m_PrintDoc.Print()

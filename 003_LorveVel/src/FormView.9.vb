@@ -443,7 +443,7 @@ Partial Public Class FormView
 #End Region
 
 #Region "View forms event handlers"
-    Private Sub FormView_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FormView_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ' The position is computed from the window's size before the resize below.
         Me.Left = ((Me.ParentForm.Width - Me.Width) / 2)
         Me.Top = ((Me.ParentForm.Height - Me.Height) / 2)
@@ -476,7 +476,7 @@ Partial Public Class FormView
         Cursor.Current = System.Windows.Forms.Cursors.Default
     End Sub
 
-    Private Sub FormView_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub FormView_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         If (e.Modifiers And Keys.Control) = 0 Then Return
 
         Select Case e.KeyCode
@@ -493,7 +493,7 @@ Partial Public Class FormView
 
     End Sub
 
-    Private Sub FormView_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub FormView_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         If Dirty Then
             Select Case Globals.MFDMsgBox(String.Format(rm.GetString("Ques_SaveChanges"), m_form.Name), _
                                             MsgBoxStyle.YesNoCancel)
@@ -525,7 +525,7 @@ Partial Public Class FormView
         End If
     End Sub
 
-    Private Sub FormView_Closed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub FormView_Closed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         If Not m_form Is Nothing Then
             Dim i As Integer
 

@@ -674,6 +674,7 @@ Public Class MFCheckboxGroupProp
 
         ' Needed to add this here to get the feild name mask to load
         MEFieldName.SetMask(FieldNameMask)
+        MyBase.OnLoad(e)
     End Sub
 
     Public Shared Function GetCheckboxGroupGeometryNames() As ArrayList

@@ -497,18 +497,18 @@ Imports System.Xml
     Protected m_nShapeID As Integer
     Protected m_strRuntimeTypeName As String
     Protected m_nIconIndex As Integer
-    Protected m_strName As String
-    Protected m_strCaption As String
-    Protected m_strDescription As String
+    Protected m_strName As String = ""
+    Protected m_strCaption As String = ""
+    Protected m_strDescription As String = ""
     Protected m_bCarryover As Boolean
     Protected m_nTabOrder As Integer
     Protected m_bRequired As Boolean
     Protected m_strWebGroup As String
-    Protected m_strPrefill As String
+    Protected m_strPrefill As String = PrefillDelimiter
     Protected m_xForm As MFForm
-    Protected m_aryDatapaths As ArrayList
-    Protected m_aryBusinessRules As ArrayList
-    Protected m_aryFeedback As ArrayList
+    Protected m_aryDatapaths As New ArrayList
+    Protected m_aryBusinessRules As New ArrayList
+    Protected m_aryFeedback As New ArrayList
     Protected m_nX As Integer
     Protected m_nY As Integer
     Protected m_nW As Integer

@@ -9,6 +9,139 @@ Partial Public Class MFFormProp
 
 #Region "Form Property Values"
 
+    ''' <summary>
+    ''' Fills every control SaveFormValues reads. The Anoto ranges and lexica are edited in working
+    ''' lists that SaveFormValues copies back.
+    ''' </summary>
+    Public Sub LoadFormValues(ByRef xform As MFForm, ByRef xformview As FormView)
+        m_xForm = xform
+        m_FormView = xformview
+        m_nNumPages = xform.PageCount
+        m_AnotoInfo = New ArrayList(xform.AnotoInfo)
+        m_aryCustomLexica = New ArrayList
+        m_aryLexiconNameChanges = New ArrayList
+        _xUsedLex = New Hashtable
+        m_nSelectedLexicon = -1
+
+        MEFormID.Text = xform.FormID
+        TBName.Text = xform.Name
+        TBDescription.Text = xform.Description
+        TBVersion.Text = xform.Version
+        CBRelease.Checked = xform.ReleaseTime > Now
+        DTRelease.Enabled = CBRelease.Checked
+        If CBRelease.Checked Then DTRelease.Value = xform.ReleaseTime
+        TBRecoThreshold.Text = xform.RecoThreshold
+        CBBarcodeStartChar.SelectedIndex = xform.BarcodeStartChar
+        CBBarcodeStopChar.SelectedIndex = xform.BarcodeStopChar
+        ' The descriptor choices are the fields, as in the form's property grid.
+        For Each xpage As MFFormPage In xform.Pages
+            For Each xctl As MFFormControl In xpage.ControlList
+                CBDescriptor.Items.Add("[" & xctl.Name & "]")
+            Next
+        Next
+        CBDescriptor.Text = xform.Descriptor
+        CBSharedSessions.Checked = xform.AllowSharedSessions
+        CBAutoAnotoInk.SelectedIndex = xform.AutoAnotoInk
+        CBPicklistExpired.SelectedIndex = xform.PicklistExpired
+        CBHTTPS.SelectedIndex = xform.HTTPS
+        CBAuthType.SelectedIndex = xform.AuthType
+        CBAuthOnStart.Checked = xform.AuthOnStart
+        CBAuthOnFinish.Checked = xform.AuthOnFinish
+        CBAllowErase.Checked = xform.AllowErase
+
+        ' The datapath types offered depend on the version, so they are set up before the load.
+        ucd.SetUpForVersion(xform)
+        ucd.LoadDatapaths(xform.Datapaths, xform)
+        ucbr.LoadBusinessRules(xform.BusinessRules, xform)
+        ucext.LoadExtensions(xform)
+        ucSubForms.LoadSubforms(xform)
+        LoadAnotoInfo(xform)
+        LoadLexica(xform)
+
+        CBCustomSize.Checked = xform.CustomPageSize
+        TBCustomWidth.Text = m_FormView.ConvertFromTwips(xform.CustomWidth).ToString("0.000")
+        TBCustomHeight.Text = m_FormView.ConvertFromTwips(xform.CustomHeight).ToString("0.000")
+        LBCustomSizeUnits.Text = m_FormView.GetRulerUnitsName()
+        If xform.Script IsNot Nothing Then
+            TBCompilerOptions.Text = xform.Script.CompilerOptions
+            TBScriptAssemblyPath.Text = xform.Script.PrivateBinPath
+        End If
+
+        CBBGRes72.Checked = xform.BGResolutions.Contains(72)
+        CBBGRes96.Checked = xform.BGResolutions.Contains(96)
+        CBBGRes125.Checked = xform.BGResolutions.Contains(125)
+        CBBGRes150.Checked = xform.BGResolutions.Contains(150)
+        CBBGRes200.Checked = xform.BGResolutions.Contains(200)
+        CBBGRes300.Checked = xform.BGResolutions.Contains(300)
+        CBBGRes600.Checked = xform.BGResolutions.Contains(600)
+        cbPrecompile.Checked = xform.PrecompileScript
+        cbWebSVG.Checked = xform.AlloweWebSVG
+
+        ' The lock boxes are set with their handlers held back, so loading pushes no lock onto the
+        ' pages, fields, datapaths or ranges.
+        SetFormLockLoading(True)
+        Dim fl As FormLock = xform.FormLock
+        cbLockForm.Checked = fl.IsLocked
+        cbLockFormID.Checked = fl.FormIDLocked
+        cbLockFormName.Checked = fl.FormNameLocked
+        cbLockFormDescription.Checked = fl.FormDescriptionLocked
+        cbLockFormDescriptor.Checked = fl.FormDescriptorLocked
+        cbLockFormRevision.Checked = fl.FormRevisionLocked
+        cbLockCustomPageSize.Checked = fl.FormCustomPageSizeLocked
+        cbLockBGImageResolutions.Checked = fl.FormBGImageResolutionsLocked
+        cbLockAddDatapath.Checked = fl.FormAddDatapathLocked
+        cbLockEditCurrentDatapaths.Checked = fl.FormEditCurrentDatapathsLocked
+        cbLockRemoveDatapath.Checked = fl.FormRemoveDatapathLocked
+        cbLockAddPADFile.Checked = fl.FormAddPADFileLocked
+        cbLockEditCurrentPatternRanges.Checked = fl.FormEditCurrentPatternRangesLocked
+        cbLockDeletePatternRange.Checked = fl.FormDeletePatternRangeLocked
+        cbLockPrintOnDemandFunctionality.Checked = fl.FormPODFunctionalityLocked
+        cbLockSubFormsTab.Checked = fl.FormSubFormsTabLocked
+        cbLockSessionsTab.Checked = fl.FormSessionsTabLocked
+        cbLockSecurityTab.Checked = fl.FormSecurityTabLocked
+        cbLockAttachmentsTab.Checked = fl.FormAttachmentsTabLocked
+        cbLockLexicaTab.Checked = fl.FormLexicaTabLocked
+        cbLockAdvancedTab.Checked = fl.FormAdvancedTabLocked
+        cbLockDeleteCurrentPages.Checked = fl.PageDeleteCurrentLocked
+        cbLockEditCurrentPages.Checked = fl.PageEditCurrentLocked
+        cbLockAddNewPage.Checked = fl.PageAddNewLocked
+        cbLockCurrentPageOrder.Checked = fl.PageOrderLocked
+        cbLockAddNewFields.Checked = fl.FieldAddNewFieldsLocked
+        cbLockMoveCurrentFields.Checked = fl.FieldMoveCurrentFieldsLocked
+        cbLockResizeCurrentFields.Checked = fl.FieldResizeCurrentFieldsLocked
+        cbLockEditCurrentFields.Checked = fl.FieldEditCurrentFieldsLocked
+        cbLockDeleteCurrentFields.Checked = fl.FieldDeleteCurrentFieldsLocked
+        cbLockCurrentTabOrder.Checked = fl.FieldTabOrderCurrentFieldsLocked
+        cbLockScriptingModify.Checked = fl.ScriptingModifyLocked
+        cbLockValidationModify.Checked = fl.ValidationModifyLocked
+        SetFormLockLoading(False)
+        UpdateFormLockStatus()
+        UpdateFormLockFormProperties()
+        ' A password must be confirmed before the lock settings can be changed.
+        EnableFormLockTabControls(fl.Password = "")
+        ' Selecting the version runs AdjustForSystemVersion, after the lock has set the Advanced tab.
+        If FormVersionPropertyVersionMapping.ContainsKey(xform.SystemVersion) Then CBSystemVersion.SelectedIndex = FormVersionPropertyVersionMapping(xform.SystemVersion)
+    End Sub
+
+    Private Sub SetFormLockLoading(ByVal b As Boolean)
+        bSkipFormLockFormPropertiesCheck = b : bWaitFormLockRemoveDP = b : bWaitFormLockEditDP = b
+        bWaitLockDeletePatternRange = b : bWaitLockEditCurrentPatternRanges = b : bWaitLockEditCurrentPages = b
+        bWaitLockDeleteCurrentPages = b : bWaitLockPageOrderCurrentPages = b : bWaitLockMoveCurrentFields = b
+        bWaitLockResizeCurrentFields = b : bWaitLockEditCurrentFields = b : bWaitLockDeleteCurrentFields = b
+        bWaitLockTabOrderCurrentFields = b
+    End Sub
+
+    Private Sub BtnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnOK.Click
+        ' The lexicon, datapath and business rule being edited are committed first; a failed check
+        ' keeps the dialog open.
+        ucatt.UpdateNameAndLocked()
+        If SaveLexicon(-1) AndAlso ucd.SaveDatapath(-1) AndAlso ucbr.SaveBusinessRule(-1) Then Me.DialogResult = DialogResult.OK
+    End Sub
+
+    Private Sub BtnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnCancel.Click
+        Me.DialogResult = DialogResult.Cancel
+    End Sub
+
     Public Sub SaveFormValues(ByRef xform As MFForm)
         Dim cl As MFCustomLexicon
         Dim i As Integer
@@ -125,6 +258,7 @@ Partial Public Class MFFormProp
             BtnAddLicenseFile.Visible = False
             BtnGeneratePS.Visible = False
         End If
+        MyBase.OnLoad(e)
     End Sub
 
 #End Region

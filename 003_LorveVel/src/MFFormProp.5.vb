@@ -103,6 +103,18 @@ Partial Public Class MFFormProp
         AdjustForSystemVersion()
     End Sub
 
+    Private Sub AdjustForSystemVersion()
+        ' Business rules belong to 4.x forms; the script options that SaveFormValues writes to the
+        ' later versions only.
+        Dim b4x As Boolean = CBSystemVersion.SelectedIndex = FormVersionPropertyVersionMapping(MFForm.SystemVersions.Version4_x)
+        Dim bScript As Boolean = Not b4x AndAlso FeatureLevel <> LicenseLevel.DesignerOnly AndAlso Not (m_xForm.FormLock.IsLocked AndAlso m_xForm.FormLock.FormAdvancedTabLocked)
+        ucbr.Enabled = b4x
+        lblCompilerOptions.Enabled = bScript
+        TBCompilerOptions.Enabled = bScript
+        lblScriptAssembliesPath.Enabled = bScript
+        TBScriptAssemblyPath.Enabled = bScript
+    End Sub
+
 
     Private Sub BtnDelLexicon_Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles BtnDelLexicon.Click
         If LBLexica.SelectedIndex > -1 Then
@@ -390,6 +402,7 @@ Partial Public Class MFFormProp
     End Sub
 
     Private Sub cbLockForm_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles cbLockForm.CheckedChanged
+        If bSkipFormLockFormPropertiesCheck Then Exit Sub
         ' Enable or disable the entire form
         m_xForm.FormLock.IsLocked = cbLockForm.Checked
 

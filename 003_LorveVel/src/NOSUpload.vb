@@ -39,6 +39,7 @@ Public Class NOSUpload
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         'Fill initial data
         TBFASServer.Text = RegMgr.ReadStrValue("FASServer", "FAS")
+        MyBase.OnLoad(e)
     End Sub
 #End Region
 

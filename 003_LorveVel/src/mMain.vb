@@ -82,6 +82,7 @@ Module mMain
     End Sub
 
 	Public Sub AppException(ByVal sender As Object, ByVal t As Threading.ThreadExceptionEventArgs)
+		Utils.DumpException(t.Exception)
 	End Sub
 	Public Sub DoClose(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
 		' Every close request this handler receives is cancelled.
@@ -145,6 +146,7 @@ Module mMain
 				AllocConsole()
 			End If
 
+			AddHandler Application.ThreadException, AddressOf AppException
 			Try
 				g_mainForm = New MainForm()
 				' Reference to the main application window must be set before this function is called
@@ -363,6 +365,8 @@ Module mMain
 			' mutex, and that becomes the first-instance flag.
 			SingleInstance.oMutex = New System.Threading.Mutex(True, (SingleInstance._mcThisAppID & "_APPLICATION_MUTEX"), SingleInstance._MutexOwned)
 
+			' Off Windows there is no user32 to find the other window with, so this instance runs on its own.
+			If Environment.OSVersion.Platform <> PlatformID.Win32NT Then SingleInstance._MutexOwned = True
 			If SingleInstance._MutexOwned = False Then
 				' The problem with this code is that if the Mutex has existed
 				' for a period then we want to give it plenty of time so that

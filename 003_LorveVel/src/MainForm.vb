@@ -151,13 +151,12 @@ Public Class MainForm
         End Get
     End Property
 
-    ' A hidden view with its window (Dirty invokes on it) and its scratch canvas set up.
+    ' A hidden view (its constructor sets up the canvas) with its window, which Dirty invokes on.
     Private Function CreateView() As FormView
         Dim fv As New FormView()
         fv.MdiParent = Me
         m_views.Add(fv)
         Dim h As IntPtr = fv.Handle
-        fv.SetupView()
         Return fv
     End Function
 

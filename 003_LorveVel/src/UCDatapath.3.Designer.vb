@@ -681,7 +681,6 @@ Partial Class UCDatapath
         Me.DGDatamap.PreferredRowHeight = 20
         Me.DGDatamap.Size = New System.Drawing.Size(296, 256)
         Me.DGDatamap.TabIndex = 0
-        Me.DGDatamap.TableStyles.AddRange(New System.Windows.Forms.DataGridTableStyle() {Me.DGTSDatamap1, Me.DGTSDatamap1p, Me.DGTSDatamap2, Me.DGTSDatamap2p, Me.DGTSDatamap3})
         '
         'DGTSDatamap1
         '
@@ -810,6 +809,8 @@ Partial Class UCDatapath
         Me.DGTSDatamap3.GridColumnStyles.AddRange(New System.Windows.Forms.DataGridColumnStyle() {Me.DGCSMiField3, Me.DGCSCustField3, Me.DGCSUnique3, Me.DGCSValue3, Me.DGCSType3, Me.DGCSSize3})
         Me.DGTSDatamap3.HeaderForeColor = System.Drawing.SystemColors.ControlText
         Me.DGTSDatamap3.MappingName = "Datamap3"
+        ' Added once their mapping names are set: Mono refuses two styles with the same (empty) name.
+        Me.DGDatamap.TableStyles.AddRange(New System.Windows.Forms.DataGridTableStyle() {Me.DGTSDatamap1, Me.DGTSDatamap1p, Me.DGTSDatamap2, Me.DGTSDatamap2p, Me.DGTSDatamap3})
         '
         'DGCSMiField3
         '

@@ -1,0 +1,53 @@
+Imports System.IO
+Imports LorveVel
+
+''' <summary>
+''' Starts the designer as mMain.Main does once its licence check has passed, and works its
+''' menus and modal dialogs the way a user does.
+''' </summary>
+Friend Module Designer
+    Friend ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "LorveVelTests")
+
+    Friend Function StartDesigner() As MainForm
+        Directory.CreateDirectory(Work)
+        Globals.Logger = New TalroVel.MiForms.Storage.Logger(Path.Combine(Work, "DesignerLog.txt"))
+        Dim mf As New MainForm()
+        mf.Show()
+        Application.DoEvents()
+        Return mf
+    End Function
+
+    ''' <summary>Clicks a menu item by its path of texts (without the &amp; marks).</summary>
+    Friend Sub ClickMenu(ByVal mf As MainForm, ByVal ParamArray path() As String)
+        Dim items As ToolStripItemCollection = CType(mf.MenuBar1, MenuStrip).Items
+        Dim it As ToolStripMenuItem = Nothing
+        For Each strText As String In path
+            it = items.OfType(Of ToolStripMenuItem)().First(Function(x) x.Text.Replace("&", "").TrimEnd("."c) = strText)
+            it.ShowDropDown()
+            items = it.DropDownItems
+        Next
+        it.HideDropDown()
+        it.PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' Runs the action on the next form of type T that opens (a modal dialog shown by the
+    ''' command that follows), from the dialog's own message loop.
+    ''' </summary>
+    Friend Sub OnDialog(Of T As Form)(ByVal action As Action(Of T))
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 Dim dlg As T = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                                 If dlg Is Nothing OrElse Not dlg.Visible Then Return
+                                 tmr.Stop()
+                                 tmr.Dispose()
+                                 action(dlg)
+                             End Sub
+        tmr.Start()
+    End Sub
+
+    Friend Function ActiveView(ByVal mf As MainForm) As FormView
+        Return DirectCast(mf.ActiveMdiChild, FormView)
+    End Function
+End Module

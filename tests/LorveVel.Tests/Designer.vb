@@ -47,6 +47,23 @@ Friend Module Designer
         tmr.Start()
     End Sub
 
+    ''' <summary>
+    ''' Answers the next message box (Mono's MessageBoxForm) with the given result and adds its text to texts, if given.
+    ''' </summary>
+    Friend Sub OnMessageBox(ByVal result As DialogResult, Optional ByVal texts As List(Of String) = Nothing)
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 Dim dlg As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible)
+                                 If dlg Is Nothing Then Return
+                                 tmr.Stop()
+                                 tmr.Dispose()
+                                 If texts IsNot Nothing Then texts.Add(CStr(dlg.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg)))
+                                 dlg.DialogResult = result
+                                 dlg.Close()
+                             End Sub
+        tmr.Start()
+    End Sub
+
     Friend Function ActiveView(ByVal mf As MainForm) As FormView
         Return DirectCast(mf.ActiveMdiChild, FormView)
     End Function

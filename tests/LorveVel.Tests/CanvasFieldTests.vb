@@ -1,0 +1,105 @@
+Imports System.Data
+Imports System.Reflection
+Imports LorveVel
+Imports AxPOLARDRAW20Lib
+
+<Collection("Designer")>
+Public Class CanvasFieldTests
+
+    ' Works the canvas with the mouse as a user does: down, move and up at client pixels.
+    Private Shared Sub Mouse(ByVal pd As AxPOLARDraw, ByVal name As String, ByVal x As Integer, ByVal y As Integer, Optional ByVal btn As MouseButtons = MouseButtons.Left)
+        pd.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(pd, New Object() {New MouseEventArgs(btn, 1, x, y, 0)})
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Sub Drag(ByVal pd As AxPOLARDraw, ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer)
+        Mouse(pd, "OnMouseDown", x1, y1)
+        Mouse(pd, "OnMouseMove", x2, y2)
+        Mouse(pd, "OnMouseUp", x2, y2)
+    End Sub
+
+    ' As Designer.ClickMenu, past the MDI child's merged items that have no text.
+    Private Shared Sub Menu(ByVal mf As MainForm, ByVal ParamArray path() As String)
+        Dim items As ToolStripItemCollection = CType(mf.MenuBar1, MenuStrip).Items
+        Dim it As ToolStripMenuItem = Nothing
+        For Each strText As String In path
+            it = items.OfType(Of ToolStripMenuItem)().First(Function(x) If(x.Text, "").Replace("&", "").TrimEnd("."c) = strText)
+            it.ShowDropDown()
+            items = it.DropDownItems
+        Next
+        it.HideDropDown()
+        it.PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Function NewForm(ByVal mf As MainForm) As FormView
+        OnDialog(Of MFFormProp)(Sub(dlg)
+                                    dlg.TBName.Text = "Intake"
+                                    dlg.BtnOK.PerformClick()
+                                End Sub)
+        ClickMenu(mf, "File", "New")
+        Return ActiveView(mf)
+    End Function
+
+    ' Visits every tab of a field's property dialog, sets its mobile-layout row and presses OK.
+    Private Shared Sub Accept(ByVal tc As TabControl, ByVal row As NumericUpDown, ByVal ok As Button)
+        For Each tp As TabPage In tc.TabPages
+            tc.SelectedTab = tp
+            Application.DoEvents()
+        Next
+        row.Value = 3
+        ok.PerformClick()
+    End Sub
+
+    Private Shared Sub AcceptProp(ByVal d As MFFormControlProp)
+        Accept(d.TabControl1, d.rowNumber, d.BtnOK)
+    End Sub
+
+    <Fact>
+    Public Sub EachFieldToolOpensItsDialogAndPlacesTheField()
+        Dim tools As New List(Of Tuple(Of String, Action, Boolean, Type)) From {
+            Tuple.Create(Of String, Action, Boolean, Type)("Text Field", Sub() OnDialog(Of MFCTextGroupProp)(Sub(d)
+                                                                                                                                   d.TBSizeX.Text = "0.5"
+                                                                                                                                   d.TBSizeY.Text = "0.6"
+                                                                                                                                   d.TBCustomTemplate.Text = "5A"
+                                                                                                                                   Accept(d.TabControl1, d.rowNumber, d.BtnOK)
+                                                                                                                               End Sub), False, GetType(MFCTextGroup)),
+            Tuple.Create(Of String, Action, Boolean, Type)("Checkbox Group", Sub() OnDialog(Of MFCheckboxGroupProp)(Sub(d)
+                                                                                                                                      d.TBSizeX.Text = "0.5"
+                                                                                                                                      d.TBSizeY.Text = "0.5"
+                                                                                                                                      If d.CBStyle.SelectedIndex < 0 Then d.CBStyle.SelectedIndex = 0
+                                                                                                                                      CType(d.DGCheckboxes.DataSource, DataTable).Rows.Add("Y", "Yes")
+                                                                                                                                      Accept(d.TabControl1, d.rowNumber, d.BtnOK)
+                                                                                                                                  End Sub), False, GetType(MFCheckboxGroup)),
+            Tuple.Create(Of String, Action, Boolean, Type)("Freeform", Sub() OnDialog(Of MFFreeformProp)(AddressOf AcceptProp), True, GetType(MFFreeform)),
+            Tuple.Create(Of String, Action, Boolean, Type)("Picklist", Sub() OnDialog(Of MFPicklistProp)(AddressOf AcceptProp), True, GetType(MFPicklist)),
+            Tuple.Create(Of String, Action, Boolean, Type)("Ink Edit", Sub() OnDialog(Of MFInkEditProp)(AddressOf AcceptProp), True, GetType(MFInkEdit)),
+            Tuple.Create(Of String, Action, Boolean, Type)("GPS", Sub() OnDialog(Of MFGPSProp)(AddressOf AcceptProp), False, GetType(MFGPS)),
+            Tuple.Create(Of String, Action, Boolean, Type)("Hidden Field", Sub() OnDialog(Of MFHiddenProp)(AddressOf AcceptProp), False, GetType(MFHidden)),
+            Tuple.Create(Of String, Action, Boolean, Type)("Hotspot", Sub() OnDialog(Of MFHotspotProp)(AddressOf AcceptProp), True, GetType(MFHotspot)),
+            Tuple.Create(Of String, Action, Boolean, Type)("Barcode", Sub() OnDialog(Of MFBarcodeProp)(AddressOf AcceptProp), True, GetType(MFBarcode)),
+            Tuple.Create(Of String, Action, Boolean, Type)("Image Annotation", Sub() OnDialog(Of MFImageAnnotationProp)(AddressOf AcceptProp), True, GetType(MFImageAnnotation)),
+            Tuple.Create(Of String, Action, Boolean, Type)("Audio Annotation", Sub() OnDialog(Of MFAudioAnnotationProp)(AddressOf AcceptProp), True, GetType(MFAudioAnnotation)),
+            Tuple.Create(Of String, Action, Boolean, Type)("Dynamic Label", Sub() OnDialog(Of MFDynamicLabelProp)(AddressOf AcceptProp), True, GetType(MFStatic)),
+            Tuple.Create(Of String, Action, Boolean, Type)("Grid", Sub() OnDialog(Of MFGridProp)(AddressOf AcceptProp), True, GetType(MFGrid)),
+            Tuple.Create(Of String, Action, Boolean, Type)("Region", Sub() OnDialog(Of MFRegionProp)(AddressOf AcceptProp), True, GetType(MFRegion))}
+        Using mf As MainForm = StartDesigner()
+            Dim fv As FormView = NewForm(mf)
+            Dim ctls As ArrayList = fv.Form.Pages(0).ControlList
+            Dim y As Integer = 20
+            For Each t In tools
+                t.Item2.Invoke()
+                Menu(mf, "Insert", t.Item1)
+                If t.Item3 Then Drag(fv.PDCtl, 40, y, 160, y + 20) Else Drag(fv.PDCtl, 40, y, 40, y)
+                y += 30
+                Dim ctl As MFFormControl = ctls.Cast(Of MFFormControl)().LastOrDefault()
+                Assert.True(ctl IsNot Nothing AndAlso ctl.GetType() Is t.Item4, t.Item1)
+                Assert.Equal(3, ctl.Row)
+                Assert.True(fv.PDCtl.ActivePage.Shapes.ItemFromID(ctl.ShapeID).Managed, t.Item1)
+                Assert.Contains(ctl.Name, fv.FieldList.Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+                Assert.Equal(POLARDRAW20Lib.polEditMode.polEditModeNormal, fv.PDCtl.CtlEditMode)
+            Next
+            Assert.Equal(tools.Count, ctls.Count)
+        End Using
+    End Sub
+End Class

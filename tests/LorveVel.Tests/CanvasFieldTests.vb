@@ -102,4 +102,73 @@ Public Class CanvasFieldTests
             Assert.Equal(tools.Count, ctls.Count)
         End Using
     End Sub
+    ' The freeform the tests edit, placed with the Freeform tool by a drag from (40, 40) to (200, 80).
+    Private Shared Function PlaceFreeform(ByVal mf As MainForm, ByVal fv As FormView) As MFFormControl
+        OnDialog(Of MFFreeformProp)(Sub(d) d.BtnOK.PerformClick())
+        Menu(mf, "Insert", "Freeform")
+        Drag(fv.PDCtl, 40, 40, 200, 80)
+        Return CType(fv.Form.Pages(0).ControlList, ArrayList).Cast(Of MFFormControl)().Last()
+    End Function
+
+    Private Shared Sub Rename(ByVal strName As String)
+        OnDialog(Of MFFreeformProp)(Sub(d)
+                                         d.MEFieldName.Text = strName
+                                         d.BtnOK.PerformClick()
+                                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FieldPropertiesOpenFromCanvasMenuAndListAndARenameFollowsThrough()
+        Using mf As MainForm = StartDesigner()
+            Dim fv As FormView = NewForm(mf)
+            OnDialog(Of MFPicklistProp)(Sub(d) d.BtnOK.PerformClick())
+            Menu(mf, "Insert", "Picklist")
+            Drag(fv.PDCtl, 40, 120, 200, 160)
+            Dim pl As MFPicklist = fv.Form.Pages(0).ControlList(0)
+            Dim ff As MFFormControl = PlaceFreeform(mf, fv)
+            Dim strOld As String = ff.Name
+            ' A rule, a form datapath, a picklist map and a script handler that name the freeform.
+            Dim rule As MFValidationRule = MFValidationRule.NewRequiredRule(ff)
+            rule.RuleType = 1
+            fv.Form.ValidationRules.Add(rule)
+            Dim dp As New MFDatapath With {.Name = "Export"}
+            dp.Datamaps.Add(New MFDatamap With {.MiField = strOld, .CustField = "C1"})
+            fv.Form.Datapaths.Add(dp)
+            CType(pl.Datapaths(0), MFDatapath).Datamaps.Add(New MFDatamap With {.MiField = strOld, .CustField = "C2"})
+            fv.Form.Script.Source = "<MiCode(ControlScriptEventType.Click, """ & strOld & """)> Sub A()" & vbLf & "End Sub"
+
+            ' Double-click on the field (after a click on blank paper drops the selection the placing left).
+            Mouse(fv.PDCtl, "OnMouseDown", 600, 550)
+            Mouse(fv.PDCtl, "OnMouseUp", 600, 550)
+            Mouse(fv.PDCtl, "OnMouseDown", 120, 60)
+            Mouse(fv.PDCtl, "OnMouseUp", 120, 60)
+            Rename("Comments")
+            fv.PDCtl.GetType().GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fv.PDCtl, New Object() {EventArgs.Empty})
+            Application.DoEvents()
+            Assert.Equal("Comments", ff.Name)
+            Assert.Equal("Comments", CType(rule.Exp.SubExps(0), TalroVel.MiForms.Validation.SubExp).Field.Name)
+            Assert.Equal("Comments", CType(dp.Datamaps(0), MFDatamap).MiField)
+            Assert.Equal("Comments", CType(CType(pl.Datapaths(0), MFDatapath).Datamaps(1), MFDatamap).MiField)
+            Assert.Contains("""Comments"")>", fv.Form.Script.Source)
+            Assert.Contains("Comments", fv.FieldList.Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+
+            ' The context menu of a right click.
+            Mouse(fv.PDCtl, "OnMouseDown", 120, 60, MouseButtons.Right)
+            Mouse(fv.PDCtl, "OnMouseUp", 120, 60, MouseButtons.Right)
+            Dim it As ToolStripItem = CType(GetType(TD.SandBar.ToolbarItemBase).GetField("Item", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fv.MnuItmEditProp), ToolStripItem)
+            Assert.True(it.Enabled AndAlso it.Owner.Visible)
+            Rename("Remarks")
+            it.PerformClick()
+            Application.DoEvents()
+            Assert.Equal("Remarks", ff.Name)
+
+            ' Enter on the field's node in the field list.
+            Rename("Notes")
+            fv.FieldList.SelectedNode = fv.FieldList.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Remarks")
+            fv.FieldList.GetType().GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fv.FieldList, New Object() {New KeyPressEventArgs(ChrW(Keys.Enter))})
+            Application.DoEvents()
+            Assert.Equal("Notes", ff.Name)
+            Assert.Contains("""Notes"")>", fv.Form.Script.Source)
+        End Using
+    End Sub
 End Class

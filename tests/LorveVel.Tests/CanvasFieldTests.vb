@@ -110,6 +110,16 @@ Public Class CanvasFieldTests
         Return CType(fv.Form.Pages(0).ControlList, ArrayList).Cast(Of MFFormControl)().Last()
     End Function
 
+    ' A click on blank paper drops the selection, a click selects the freeform, a double-click edits it.
+    Private Shared Sub DoubleClickFreeform(ByVal fv As FormView)
+        Mouse(fv.PDCtl, "OnMouseDown", 600, 550)
+        Mouse(fv.PDCtl, "OnMouseUp", 600, 550)
+        Mouse(fv.PDCtl, "OnMouseDown", 120, 60)
+        Mouse(fv.PDCtl, "OnMouseUp", 120, 60)
+        fv.PDCtl.GetType().GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fv.PDCtl, New Object() {EventArgs.Empty})
+        Application.DoEvents()
+    End Sub
+
     Private Shared Sub Rename(ByVal strName As String)
         OnDialog(Of MFFreeformProp)(Sub(d)
                                          d.MEFieldName.Text = strName
@@ -137,14 +147,8 @@ Public Class CanvasFieldTests
             CType(pl.Datapaths(0), MFDatapath).Datamaps.Add(New MFDatamap With {.MiField = strOld, .CustField = "C2"})
             fv.Form.Script.Source = "<MiCode(ControlScriptEventType.Click, """ & strOld & """)> Sub A()" & vbLf & "End Sub"
 
-            ' Double-click on the field (after a click on blank paper drops the selection the placing left).
-            Mouse(fv.PDCtl, "OnMouseDown", 600, 550)
-            Mouse(fv.PDCtl, "OnMouseUp", 600, 550)
-            Mouse(fv.PDCtl, "OnMouseDown", 120, 60)
-            Mouse(fv.PDCtl, "OnMouseUp", 120, 60)
             Rename("Comments")
-            fv.PDCtl.GetType().GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fv.PDCtl, New Object() {EventArgs.Empty})
-            Application.DoEvents()
+            DoubleClickFreeform(fv)
             Assert.Equal("Comments", ff.Name)
             Assert.Equal("Comments", CType(rule.Exp.SubExps(0), TalroVel.MiForms.Validation.SubExp).Field.Name)
             Assert.Equal("Comments", CType(dp.Datamaps(0), MFDatamap).MiField)
@@ -169,6 +173,47 @@ Public Class CanvasFieldTests
             Application.DoEvents()
             Assert.Equal("Notes", ff.Name)
             Assert.Contains("""Notes"")>", fv.Form.Script.Source)
+        End Using
+    End Sub
+    Private Shared Function Names(ByVal fv As FormView) As String
+        Return String.Join(",", CType(fv.Form.Pages(0).ControlList, ArrayList).Cast(Of MFFormControl)().Select(Function(c) c.Name)) & "|" &
+            String.Join(",", fv.FieldList.Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text)) & "|" & fv.PDCtl.ActivePage.Shapes.Count
+    End Function
+
+    <Fact>
+    Public Sub UndoAndRedoTakeBackPlacingMovingAndAPropertyEdit()
+        Using mf As MainForm = StartDesigner()
+            Dim fv As FormView = NewForm(mf)
+            Dim ff As MFFormControl = PlaceFreeform(mf, fv)
+            Dim strPlaced As String = Names(fv)
+            Menu(mf, "Edit", "Undo")
+            Assert.Equal("||0", Names(fv))
+            Menu(mf, "Edit", "Redo")
+            Assert.Equal(strPlaced, Names(fv))
+
+            ' A rename through the property dialog.
+            Rename("Comments")
+            DoubleClickFreeform(fv)
+            Dim strRenamed As String = Names(fv)
+            Assert.Contains("Comments", strRenamed)
+            Menu(mf, "Edit", "Undo")
+            Assert.Equal(strPlaced, Names(fv))
+            Menu(mf, "Edit", "Redo")
+            Assert.Equal(strRenamed, Names(fv))
+
+            ' Move the field with the mouse.
+            Dim shp As POLARDRAW20Lib.Shape = fv.PDCtl.ActivePage.Shapes.ItemFromID(ff.ShapeID)
+            Dim x0 As Integer = shp.Left
+            Mouse(fv.PDCtl, "OnMouseDown", 600, 550)
+            Mouse(fv.PDCtl, "OnMouseUp", 600, 550)
+            Mouse(fv.PDCtl, "OnMouseDown", 120, 60)
+            Mouse(fv.PDCtl, "OnMouseMove", 220, 60)
+            Mouse(fv.PDCtl, "OnMouseUp", 220, 60)
+            Assert.True(shp.Left > x0)
+            Menu(mf, "Edit", "Undo")
+            Assert.Equal(x0, fv.PDCtl.ActivePage.Shapes.ItemFromID(ff.ShapeID).Left)
+            Menu(mf, "Edit", "Redo")
+            Assert.True(fv.PDCtl.ActivePage.Shapes.ItemFromID(ff.ShapeID).Left > x0)
         End Using
     End Sub
 End Class

@@ -37,7 +37,7 @@ Public Class CanvasFieldTests
                                     dlg.TBName.Text = "Intake"
                                     dlg.BtnOK.PerformClick()
                                 End Sub)
-        ClickMenu(mf, "File", "New")
+        Menu(mf, "File", "New")
         Return ActiveView(mf)
     End Function
 
@@ -214,6 +214,47 @@ Public Class CanvasFieldTests
             Assert.Equal(x0, fv.PDCtl.ActivePage.Shapes.ItemFromID(ff.ShapeID).Left)
             Menu(mf, "Edit", "Redo")
             Assert.True(fv.PDCtl.ActivePage.Shapes.ItemFromID(ff.ShapeID).Left > x0)
+        End Using
+    End Sub
+    <Fact>
+    Public Sub FieldsCopyCutAndPasteWithinAFormAndIntoASecondOneUnderUniqueNames()
+        Using mf As MainForm = StartDesigner()
+            Dim fv As FormView = NewForm(mf)
+            OnDialog(Of MFPicklistProp)(Sub(d) d.BtnOK.PerformClick())
+            Menu(mf, "Insert", "Picklist")
+            Drag(fv.PDCtl, 40, 120, 200, 160)
+            PlaceFreeform(mf, fv)
+            Mouse(fv.PDCtl, "OnMouseDown", 600, 550)
+            Mouse(fv.PDCtl, "OnMouseUp", 600, 550)
+            Mouse(fv.PDCtl, "OnMouseDown", 120, 60)
+            Mouse(fv.PDCtl, "OnMouseUp", 120, 60)
+            Menu(mf, "Edit", "Copy")
+            Menu(mf, "Edit", "Paste")
+            Assert.Equal("Picklist,Freeform,Freeform_2|Picklist,Freeform,Freeform_2|5", Names(fv))
+
+            ' Cut the picklist and paste it back: it keeps its name, now free again.
+            Mouse(fv.PDCtl, "OnMouseDown", 600, 550)
+            Mouse(fv.PDCtl, "OnMouseUp", 600, 550)
+            Mouse(fv.PDCtl, "OnMouseDown", 120, 140)
+            Mouse(fv.PDCtl, "OnMouseUp", 120, 140)
+            Menu(mf, "Edit", "Cut")
+            Assert.Equal("Freeform,Freeform_2|Freeform,Freeform_2|4", Names(fv))
+            Menu(mf, "Edit", "Paste")
+            Assert.Equal("Freeform,Freeform_2,Picklist|Freeform,Freeform_2,Picklist|5", Names(fv))
+
+            ' Into a second form that has a picklist of that name: the copy is renamed, its own map too.
+            Dim fv2 As FormView = NewForm(mf)
+            OnDialog(Of MFPicklistProp)(Sub(d) d.BtnOK.PerformClick())
+            Menu(mf, "Insert", "Picklist")
+            Drag(fv2.PDCtl, 40, 120, 200, 160)
+            fv.Activate()
+            Menu(mf, "Edit", "Copy")
+            fv2.Activate()
+            Menu(mf, "Edit", "Paste")
+            Assert.Equal("Picklist,Picklist_2|Picklist,Picklist_2|3", Names(fv2))
+            Dim pl As MFPicklist = CType(fv2.Form.Pages(0).ControlList, ArrayList)(1)
+            Assert.Equal("Picklist_2", CType(CType(pl.Datapaths(0), MFDatapath).Datamaps(0), MFDatamap).MiField)
+            Assert.Equal(5, fv.PDCtl.ActivePage.Shapes.Count)
         End Using
     End Sub
 End Class

@@ -33,6 +33,7 @@ Partial Public Class UCDatapath
         Dim xListAll As New ArrayList
 
         CBIMPage.Items.Clear()
+        m_xListTabOrder.Clear()
 
         For x = 0 To xform.Pages.Count - 1
             ' Pages are offered numbered from 1, not 0.

@@ -257,4 +257,24 @@ Public Class CanvasFieldTests
             Assert.Equal(5, fv.PDCtl.ActivePage.Shapes.Count)
         End Using
     End Sub
+    <Fact>
+    Public Sub PicklistRenamedInItsDialogMapsEachFieldOnce()
+        Using mf As MainForm = StartDesigner()
+            Dim fv As FormView = NewForm(mf)
+            PlaceFreeform(mf, fv)
+            Dim fields As New List(Of String)
+            OnDialog(Of MFPicklistProp)(Sub(d)
+                                            d.MEFieldName.Text = "Colour"
+                                            d.MEFieldName.GetType().GetMethod("OnValidating", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(d.MEFieldName, New Object() {New System.ComponentModel.CancelEventArgs()})
+                                            d.TabControl1.SelectedTab = d.TPDatapath
+                                            d.UcDatapath1.TabControl1.SelectedTab = d.UcDatapath1.TPDatamap
+                                            d.UcDatapath1.BtnAddAllTabOrder.PerformClick()
+                                            fields.AddRange(CType(d.UcDatapath1.DGDatamap.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))))
+                                            d.BtnOK.PerformClick()
+                                        End Sub)
+            Menu(mf, "Insert", "Picklist")
+            Drag(fv.PDCtl, 40, 120, 200, 160)
+            Assert.Equal({"Colour", "Freeform"}, fields.OrderBy(Function(x) x).ToArray())
+        End Using
+    End Sub
 End Class

@@ -246,6 +246,7 @@ Public Class MFHotspotProp
 
         MyBase.LoadFormValues(xctl, xform, xformview)
         PNLWebKeys.Visible = False
+        CBSection.Items.AddRange(CBWebGroup.Items.Cast(Of Object)().ToArray())
         ' m_form must be set before CBType.SelectedIndex changes, because the change handler reads
         ' m_form.SystemVersion.
         m_form = xform
@@ -504,6 +505,9 @@ Public Class MFHotspotProp
                 LBPenColor.Visible = True
                 TBPenWidth.Visible = True
                 TBPenTransparency.Visible = True
+            Case Convert.ToInt32(_xTypesToIndices.Item("Section"))
+                lblSection.Visible = True
+                CBSection.Visible = True
         End Select
     End Sub
 

@@ -277,4 +277,29 @@ Public Class CanvasFieldTests
             Assert.Equal({"Colour", "Freeform"}, fields.OrderBy(Function(x) x).ToArray())
         End Using
     End Sub
+    <Fact>
+    Public Sub SectionHotspotOffersTheSectionsOfThePage()
+        Using mf As MainForm = StartDesigner()
+            Dim fv As FormView = NewForm(mf)
+            OnDialog(Of MFFreeformProp)(Sub(d)
+                                             d.CBWebGroup.Text = "Vitals"
+                                             d.BtnOK.PerformClick()
+                                         End Sub)
+            Menu(mf, "Insert", "Freeform")
+            Drag(fv.PDCtl, 40, 40, 200, 80)
+            Dim sections As New List(Of String)
+            OnDialog(Of MFHotspotProp)(Sub(d)
+                                           d.CBType.SelectedItem = "Section"
+                                           If d.CBSection.Visible Then sections.AddRange(d.CBSection.Items.Cast(Of String)())
+                                           d.CBSection.SelectedItem = "Vitals"
+                                           d.BtnOK.PerformClick()
+                                       End Sub)
+            Menu(mf, "Insert", "Hotspot")
+            Drag(fv.PDCtl, 40, 120, 200, 160)
+            Assert.Equal({"Vitals"}, sections.ToArray())
+            Dim hs As MFHotspot = CType(fv.Form.Pages(0).ControlList, ArrayList)(1)
+            Assert.Equal(MFHotspot.HotspotType.Section, hs.Type)
+            Assert.Equal("Vitals", hs.Value)
+        End Using
+    End Sub
 End Class

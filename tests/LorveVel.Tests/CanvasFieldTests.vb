@@ -55,22 +55,27 @@ Public Class CanvasFieldTests
         Accept(d.TabControl1, d.rowNumber, d.BtnOK)
     End Sub
 
+    ' The text and checkbox groups ask for their size, template and boxes.
+    Private Shared Sub AcceptTextGroup(ByVal d As MFCTextGroupProp)
+        d.TBSizeX.Text = "0.5"
+        d.TBSizeY.Text = "0.6"
+        d.TBCustomTemplate.Text = "5A"
+        Accept(d.TabControl1, d.rowNumber, d.BtnOK)
+    End Sub
+
+    Private Shared Sub AcceptCheckboxGroup(ByVal d As MFCheckboxGroupProp)
+        d.TBSizeX.Text = "0.5"
+        d.TBSizeY.Text = "0.5"
+        If d.CBStyle.SelectedIndex < 0 Then d.CBStyle.SelectedIndex = 0
+        CType(d.DGCheckboxes.DataSource, DataTable).Rows.Add("Y", "Yes")
+        Accept(d.TabControl1, d.rowNumber, d.BtnOK)
+    End Sub
+
     <Fact>
     Public Sub EachFieldToolOpensItsDialogAndPlacesTheField()
         Dim tools As New List(Of Tuple(Of String, Action, Boolean, Type)) From {
-            Tuple.Create(Of String, Action, Boolean, Type)("Text Field", Sub() OnDialog(Of MFCTextGroupProp)(Sub(d)
-                                                                                                                                   d.TBSizeX.Text = "0.5"
-                                                                                                                                   d.TBSizeY.Text = "0.6"
-                                                                                                                                   d.TBCustomTemplate.Text = "5A"
-                                                                                                                                   Accept(d.TabControl1, d.rowNumber, d.BtnOK)
-                                                                                                                               End Sub), False, GetType(MFCTextGroup)),
-            Tuple.Create(Of String, Action, Boolean, Type)("Checkbox Group", Sub() OnDialog(Of MFCheckboxGroupProp)(Sub(d)
-                                                                                                                                      d.TBSizeX.Text = "0.5"
-                                                                                                                                      d.TBSizeY.Text = "0.5"
-                                                                                                                                      If d.CBStyle.SelectedIndex < 0 Then d.CBStyle.SelectedIndex = 0
-                                                                                                                                      CType(d.DGCheckboxes.DataSource, DataTable).Rows.Add("Y", "Yes")
-                                                                                                                                      Accept(d.TabControl1, d.rowNumber, d.BtnOK)
-                                                                                                                                  End Sub), False, GetType(MFCheckboxGroup)),
+            Tuple.Create(Of String, Action, Boolean, Type)("Text Field", Sub() OnDialog(Of MFCTextGroupProp)(AddressOf AcceptTextGroup), False, GetType(MFCTextGroup)),
+            Tuple.Create(Of String, Action, Boolean, Type)("Checkbox Group", Sub() OnDialog(Of MFCheckboxGroupProp)(AddressOf AcceptCheckboxGroup), False, GetType(MFCheckboxGroup)),
             Tuple.Create(Of String, Action, Boolean, Type)("Freeform", Sub() OnDialog(Of MFFreeformProp)(AddressOf AcceptProp), True, GetType(MFFreeform)),
             Tuple.Create(Of String, Action, Boolean, Type)("Picklist", Sub() OnDialog(Of MFPicklistProp)(AddressOf AcceptProp), True, GetType(MFPicklist)),
             Tuple.Create(Of String, Action, Boolean, Type)("Ink Edit", Sub() OnDialog(Of MFInkEditProp)(AddressOf AcceptProp), True, GetType(MFInkEdit)),
@@ -102,6 +107,7 @@ Public Class CanvasFieldTests
             Assert.Equal(tools.Count, ctls.Count)
         End Using
     End Sub
+
     ' The freeform the tests edit, placed with the Freeform tool by a drag from (40, 40) to (200, 80).
     Private Shared Function PlaceFreeform(ByVal mf As MainForm, ByVal fv As FormView) As MFFormControl
         OnDialog(Of MFFreeformProp)(Sub(d) d.BtnOK.PerformClick())

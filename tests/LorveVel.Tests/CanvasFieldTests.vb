@@ -18,26 +18,12 @@ Public Class CanvasFieldTests
         Mouse(pd, "OnMouseUp", x2, y2)
     End Sub
 
-    ' As Designer.ClickMenu, past the MDI child's merged items that have no text.
-    Private Shared Sub Menu(ByVal mf As MainForm, ByVal ParamArray path() As String)
-        Dim items As ToolStripItemCollection = CType(mf.MenuBar1, MenuStrip).Items
-        Dim it As ToolStripMenuItem = Nothing
-        For Each strText As String In path
-            it = items.OfType(Of ToolStripMenuItem)().First(Function(x) If(x.Text, "").Replace("&", "").TrimEnd("."c) = strText)
-            it.ShowDropDown()
-            items = it.DropDownItems
-        Next
-        it.HideDropDown()
-        it.PerformClick()
-        Application.DoEvents()
-    End Sub
-
     Private Shared Function NewForm(ByVal mf As MainForm) As FormView
         OnDialog(Of MFFormProp)(Sub(dlg)
                                     dlg.TBName.Text = "Intake"
                                     dlg.BtnOK.PerformClick()
                                 End Sub)
-        Menu(mf, "File", "New")
+        ClickMenu(mf, "File", "New")
         Return ActiveView(mf)
     End Function
 
@@ -94,7 +80,7 @@ Public Class CanvasFieldTests
             Dim y As Integer = 20
             For Each t In tools
                 t.Item2.Invoke()
-                Menu(mf, "Insert", t.Item1)
+                ClickMenu(mf, "Insert", t.Item1)
                 If t.Item3 Then Drag(fv.PDCtl, 40, y, 160, y + 20) Else Drag(fv.PDCtl, 40, y, 40, y)
                 y += 30
                 Dim ctl As MFFormControl = ctls.Cast(Of MFFormControl)().LastOrDefault()
@@ -111,7 +97,7 @@ Public Class CanvasFieldTests
     ' The freeform the tests edit, placed with the Freeform tool by a drag from (40, 40) to (200, 80).
     Private Shared Function PlaceFreeform(ByVal mf As MainForm, ByVal fv As FormView) As MFFormControl
         OnDialog(Of MFFreeformProp)(Sub(d) d.BtnOK.PerformClick())
-        Menu(mf, "Insert", "Freeform")
+        ClickMenu(mf, "Insert", "Freeform")
         Drag(fv.PDCtl, 40, 40, 200, 80)
         Return CType(fv.Form.Pages(0).ControlList, ArrayList).Cast(Of MFFormControl)().Last()
     End Function
@@ -138,7 +124,7 @@ Public Class CanvasFieldTests
         Using mf As MainForm = StartDesigner()
             Dim fv As FormView = NewForm(mf)
             OnDialog(Of MFPicklistProp)(Sub(d) d.BtnOK.PerformClick())
-            Menu(mf, "Insert", "Picklist")
+            ClickMenu(mf, "Insert", "Picklist")
             Drag(fv.PDCtl, 40, 120, 200, 160)
             Dim pl As MFPicklist = fv.Form.Pages(0).ControlList(0)
             Dim ff As MFFormControl = PlaceFreeform(mf, fv)
@@ -192,9 +178,9 @@ Public Class CanvasFieldTests
             Dim fv As FormView = NewForm(mf)
             Dim ff As MFFormControl = PlaceFreeform(mf, fv)
             Dim strPlaced As String = Names(fv)
-            Menu(mf, "Edit", "Undo")
+            ClickMenu(mf, "Edit", "Undo")
             Assert.Equal("||0", Names(fv))
-            Menu(mf, "Edit", "Redo")
+            ClickMenu(mf, "Edit", "Redo")
             Assert.Equal(strPlaced, Names(fv))
 
             ' A rename through the property dialog.
@@ -202,9 +188,9 @@ Public Class CanvasFieldTests
             DoubleClickFreeform(fv)
             Dim strRenamed As String = Names(fv)
             Assert.Contains("Comments", strRenamed)
-            Menu(mf, "Edit", "Undo")
+            ClickMenu(mf, "Edit", "Undo")
             Assert.Equal(strPlaced, Names(fv))
-            Menu(mf, "Edit", "Redo")
+            ClickMenu(mf, "Edit", "Redo")
             Assert.Equal(strRenamed, Names(fv))
 
             ' Move the field with the mouse.
@@ -216,9 +202,9 @@ Public Class CanvasFieldTests
             Mouse(fv.PDCtl, "OnMouseMove", 220, 60)
             Mouse(fv.PDCtl, "OnMouseUp", 220, 60)
             Assert.True(shp.Left > x0)
-            Menu(mf, "Edit", "Undo")
+            ClickMenu(mf, "Edit", "Undo")
             Assert.Equal(x0, fv.PDCtl.ActivePage.Shapes.ItemFromID(ff.ShapeID).Left)
-            Menu(mf, "Edit", "Redo")
+            ClickMenu(mf, "Edit", "Redo")
             Assert.True(fv.PDCtl.ActivePage.Shapes.ItemFromID(ff.ShapeID).Left > x0)
         End Using
     End Sub
@@ -227,15 +213,15 @@ Public Class CanvasFieldTests
         Using mf As MainForm = StartDesigner()
             Dim fv As FormView = NewForm(mf)
             OnDialog(Of MFPicklistProp)(Sub(d) d.BtnOK.PerformClick())
-            Menu(mf, "Insert", "Picklist")
+            ClickMenu(mf, "Insert", "Picklist")
             Drag(fv.PDCtl, 40, 120, 200, 160)
             PlaceFreeform(mf, fv)
             Mouse(fv.PDCtl, "OnMouseDown", 600, 550)
             Mouse(fv.PDCtl, "OnMouseUp", 600, 550)
             Mouse(fv.PDCtl, "OnMouseDown", 120, 60)
             Mouse(fv.PDCtl, "OnMouseUp", 120, 60)
-            Menu(mf, "Edit", "Copy")
-            Menu(mf, "Edit", "Paste")
+            ClickMenu(mf, "Edit", "Copy")
+            ClickMenu(mf, "Edit", "Paste")
             Assert.Equal("Picklist,Freeform,Freeform_2|Picklist,Freeform,Freeform_2|5", Names(fv))
 
             ' Cut the picklist and paste it back: it keeps its name, now free again.
@@ -243,20 +229,20 @@ Public Class CanvasFieldTests
             Mouse(fv.PDCtl, "OnMouseUp", 600, 550)
             Mouse(fv.PDCtl, "OnMouseDown", 120, 140)
             Mouse(fv.PDCtl, "OnMouseUp", 120, 140)
-            Menu(mf, "Edit", "Cut")
+            ClickMenu(mf, "Edit", "Cut")
             Assert.Equal("Freeform,Freeform_2|Freeform,Freeform_2|4", Names(fv))
-            Menu(mf, "Edit", "Paste")
+            ClickMenu(mf, "Edit", "Paste")
             Assert.Equal("Freeform,Freeform_2,Picklist|Freeform,Freeform_2,Picklist|5", Names(fv))
 
             ' Into a second form that has a picklist of that name: the copy is renamed, its own map too.
             Dim fv2 As FormView = NewForm(mf)
             OnDialog(Of MFPicklistProp)(Sub(d) d.BtnOK.PerformClick())
-            Menu(mf, "Insert", "Picklist")
+            ClickMenu(mf, "Insert", "Picklist")
             Drag(fv2.PDCtl, 40, 120, 200, 160)
             fv.Activate()
-            Menu(mf, "Edit", "Copy")
+            ClickMenu(mf, "Edit", "Copy")
             fv2.Activate()
-            Menu(mf, "Edit", "Paste")
+            ClickMenu(mf, "Edit", "Paste")
             Assert.Equal("Picklist,Picklist_2|Picklist,Picklist_2|3", Names(fv2))
             Dim pl As MFPicklist = CType(fv2.Form.Pages(0).ControlList, ArrayList)(1)
             Assert.Equal("Picklist_2", CType(CType(pl.Datapaths(0), MFDatapath).Datamaps(0), MFDatamap).MiField)
@@ -278,7 +264,7 @@ Public Class CanvasFieldTests
                                             fields.AddRange(CType(d.UcDatapath1.DGDatamap.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))))
                                             d.BtnOK.PerformClick()
                                         End Sub)
-            Menu(mf, "Insert", "Picklist")
+            ClickMenu(mf, "Insert", "Picklist")
             Drag(fv.PDCtl, 40, 120, 200, 160)
             Assert.Equal({"Colour", "Freeform"}, fields.OrderBy(Function(x) x).ToArray())
         End Using
@@ -291,7 +277,7 @@ Public Class CanvasFieldTests
                                              d.CBWebGroup.Text = "Vitals"
                                              d.BtnOK.PerformClick()
                                          End Sub)
-            Menu(mf, "Insert", "Freeform")
+            ClickMenu(mf, "Insert", "Freeform")
             Drag(fv.PDCtl, 40, 40, 200, 80)
             Dim sections As New List(Of String)
             OnDialog(Of MFHotspotProp)(Sub(d)
@@ -300,7 +286,7 @@ Public Class CanvasFieldTests
                                            d.CBSection.SelectedItem = "Vitals"
                                            d.BtnOK.PerformClick()
                                        End Sub)
-            Menu(mf, "Insert", "Hotspot")
+            ClickMenu(mf, "Insert", "Hotspot")
             Drag(fv.PDCtl, 40, 120, 200, 160)
             Assert.Equal({"Vitals"}, sections.ToArray())
             Dim hs As MFHotspot = CType(fv.Form.Pages(0).ControlList, ArrayList)(1)

@@ -6,7 +6,7 @@ Imports LorveVel
 ''' menus and modal dialogs the way a user does.
 ''' </summary>
 Friend Module Designer
-    Friend ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "LorveVelTests")
+    Friend ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "LorveVelTests" & Process.GetCurrentProcess().Id)
 
     Friend Function StartDesigner() As MainForm
         Directory.CreateDirectory(Work)
@@ -22,7 +22,7 @@ Friend Module Designer
         Dim items As ToolStripItemCollection = CType(mf.MenuBar1, MenuStrip).Items
         Dim it As ToolStripMenuItem = Nothing
         For Each strText As String In path
-            it = items.OfType(Of ToolStripMenuItem)().First(Function(x) x.Text.Replace("&", "").TrimEnd("."c) = strText)
+            it = items.OfType(Of ToolStripMenuItem)().First(Function(x) If(x.Text, "").Replace("&", "").TrimEnd("."c) = strText)
             it.ShowDropDown()
             items = it.DropDownItems
         Next

@@ -126,9 +126,9 @@ Imports System.Text.RegularExpressions
 
         m_xModifiedDate = IO.File.GetLastWriteTime(filename)
         m_strLocation = filename
-        ' Strips everything up to the last backslash. For example, "C:\docs\a.pdf" becomes
+        ' Strips everything up to the last backslash or slash. For example, "C:\docs\a.pdf" becomes
         ' "a.pdf".
-        m_strOriginalFilename = Regex.Replace(filename, ".+\\", "")
+        m_strOriginalFilename = Regex.Replace(filename, ".+[\\/]", "")
         m_strName = m_strOriginalFilename
 
         'get mimetype

@@ -208,7 +208,7 @@ Public Class MFCTextGroupProp
             End If
         Next i
 
-        If xprefs.CBStyle > -1 And Me.CBStyle.Items.Count > xprefs.CTStyle Then
+        If xprefs.CTStyle > -1 And Me.CBStyle.Items.Count > xprefs.CTStyle Then
             Me.CBStyle.SelectedIndex = xprefs.CTStyle
         End If
     End Sub

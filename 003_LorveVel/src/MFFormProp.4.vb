@@ -435,7 +435,7 @@ Partial Public Class MFFormProp
             ' Instances are reduced so the range fits below 256. Begin 200 with 8 pages allows
             ' (256 - 200) / 8 = 7.
             If MEAnotoBeginOct4.Text > (256 - (m_xForm.PageCount * TBInstances.Text)) Then
-                TBInstances.Text = CInt((256 - AnotoInfo.BeginOct4) / m_xForm.PageCount)
+                TBInstances.Text = (256 - AnotoInfo.BeginOct4) \ m_xForm.PageCount
             End If
             AnotoInfo.Instances = TBInstances.Text
             LBAnotoEndOct4.Text = MEAnotoBeginOct4.Text + (m_nNumPages * AnotoInfo.Instances) - 1

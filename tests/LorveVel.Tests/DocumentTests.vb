@@ -198,6 +198,8 @@ Public Class DocumentTests
     Public Sub FormPropertiesShowsTheFormAndOkWritesItBackWhileCancelLeavesIt()
         Dim strPad As String = NewFile("range.pad")
         File.WriteAllText(strPad, "<pad><page address=""7.8.9.40""><a/></page><page address=""7.8.9.41""><a/></page></pad>")
+        Dim strOal As String = NewFile("ranges.oal")
+        File.WriteAllText(strOal, "7.8.10.100-103" & vbCrLf)
         Using mf As MainForm = StartDesigner()
             Dim fv As FormView = NewTestForm(mf)
             Dim xform As MFForm = fv.Form
@@ -226,23 +228,28 @@ Public Class DocumentTests
                         dlg.CBSharedSessions.Checked = False
                         dlg.CBAuthType.SelectedIndex = 1
                         dlg.CBBGRes150.Checked = True
+                        dlg.TabControl1.SelectedTab = dlg.TPLexica
                         dlg.BtnAddLexicon.PerformClick()
                         dlg.TBLexiconName.Text = "Rivers"
                         dlg.TBLexicon.Text = "Aire"
 
                         ' A pad file of one form's addresses; its range then moves to 7.8.9.253 and asks for five instances.
+                        dlg.TabControl1.SelectedTab = dlg.TPAnoto
                         OnFileDialog(strPad)
                         dlg.BtnAddPadFile.PerformClick()
                         dlg.LBAnotoInfo.SelectedIndex = 0
-                        dlg.MEAnotoBeginOct4.Text = "253"
+                        dlg.MEAnotoBeginOct4.TextBox.Text = "253"
                         dlg.TBInstances.Text = "5"
                         seen("range") = dlg.LBAnotoInfo.Items(0).ToString()
+                        OnFileDialog(strOal)
+                        dlg.btnAddOALFile.PerformClick()
 
                         OnDialog(Of FormLockEditPasswordDlg)(Sub(pw)
                                                                  pw.tbPWNew.Text = "s3cret"
                                                                  pw.tbPWConfirmNew.Text = "s3cret"
                                                                  pw.OK_Button.PerformClick()
                                                              End Sub)
+                        dlg.TabControl1.SelectedTab = dlg.tpFormLock
                         dlg.btnEditPassword.PerformClick()
                         seen("locked") = dlg.cbLockForm.Enabled.ToString()
                     Catch ex As Exception
@@ -266,9 +273,10 @@ Public Class DocumentTests
             Assert.Contains(150UI, xform.BGResolutions)
             Assert.Equal("Towns,Rivers", String.Join(",", xform.CustomLexica.Cast(Of MFCustomLexicon)().Select(Function(l) l.Name)))
             Assert.Equal("Aire", DirectCast(xform.CustomLexica(1), MFCustomLexicon).Wordlist)
-            Dim ai As MFAnotoInfo = xform.AnotoInfo.Cast(Of MFAnotoInfo)().Single()
+            Dim ai As MFAnotoInfo = xform.AnotoInfo(0), ai2 As MFAnotoInfo = xform.AnotoInfo(1)
             Assert.Equal("253 254 1", ai.BeginOct4 & " " & ai.EndOct4 & " " & ai.Instances)
             Assert.Contains("7.8.9.254", ai.PadData)
+            Assert.Equal("10 100 103 2", ai2.BeginOct3 & " " & ai2.BeginOct4 & " " & ai2.EndOct4 & " " & ai2.Instances)
             Assert.Equal("s3cret", xform.FormLock.Password)
             Assert.True(fv.Dirty)
             Assert.StartsWith("Survey 2", fv.Text)
@@ -276,6 +284,7 @@ Public Class DocumentTests
             OnDialog(Of MFFormProp)(Sub(dlg)
                                         dlg.TBName.Text = "Dropped"
                                         dlg.CBCustomSize.Checked = False
+                                        dlg.TabControl1.SelectedTab = dlg.TPLexica
                                         dlg.LBLexica.SelectedIndex = 1
                                         dlg.BtnDelLexicon.PerformClick()
                                         dlg.BtnCancel.PerformClick()

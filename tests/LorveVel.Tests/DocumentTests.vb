@@ -37,7 +37,7 @@ Public Class DocumentTests
         Dim strBackups As String = RegMgr.ReadStrValue("SaveBackups")
         Try
             RegMgr.WriteStrValue("SaveBackups", "")
-            Using mf As MainForm = StartDesigner()
+            Using mf As MainForm = Start()
                 Dim fv As FormView = NewTestForm(mf)
                 Assert.EndsWith(" *", fv.Text)
 
@@ -138,12 +138,15 @@ Public Class DocumentTests
         Dim strConfig As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
         Dim key As Microsoft.Win32.RegistryKey = RegMgr.OpenOrCreateMFDSubKey("AutoSave")
         Dim oldOn As Object = key.GetValue("AutoSave"), oldMinutes As Object = key.GetValue("AutoSave_Interval")
+        key.Close()
         Dim strFile As String = NewFile("closed.mfd")
         Dim strLeft As String = NewFile("left.mfd")
         Try
             ' Autosave files go under the user's application data, here a folder of this test's own.
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(DocDir, "config"))
+            key = RegMgr.OpenOrCreateMFDSubKey("AutoSave")
             key.SetValue("AutoSave", True) : key.SetValue("AutoSave_Interval", "1")
+            key.Close()
             Dim strAutoDir As String
             Using mf As MainForm = StartDesigner()
                 Dim tmr As Timer = DirectCast(GetType(MainForm).GetField("_m_autoSaveTimer", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(mf), Timer)
@@ -188,6 +191,7 @@ Public Class DocumentTests
             End Using
         Finally
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", strConfig)
+            key = RegMgr.OpenOrCreateMFDSubKey("AutoSave")
             If oldOn Is Nothing Then key.DeleteValue("AutoSave", False) Else key.SetValue("AutoSave", oldOn)
             If oldMinutes Is Nothing Then key.DeleteValue("AutoSave_Interval", False) Else key.SetValue("AutoSave_Interval", oldMinutes)
             key.Close()
@@ -297,6 +301,15 @@ Public Class DocumentTests
     End Sub
 
 #Region "Helpers"
+    ' StartDesigner, after dropping the recent-files items of main windows earlier tests left unclosed.
+    Private Shared Function Start() As MainForm
+        Dim ary As ArrayList = DirectCast(GetType(RegMgr).GetField("m_aryMRUMnuItms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), ArrayList)
+        For Each mi As TD.SandBar.MenuButtonItem In ary.ToArray()
+            RegMgr.DeleteMRUMenuItem(mi)
+        Next
+        Return StartDesigner()
+    End Function
+
     Private Shared Function NewFile(ByVal strName As String) As String
         Directory.CreateDirectory(DocDir)
         Dim strFile As String = Path.Combine(DocDir, strName)

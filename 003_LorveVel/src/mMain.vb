@@ -590,9 +590,9 @@ Public Class RegMgr
 		'Take the file name off to get the directory
 		Dim strDir As String
 
-		' This drops the last backslash and everything after it, so "C:\Forms\a.mfd" becomes
+		' This drops the last backslash (or slash) and everything after it, so "C:\Forms\a.mfd" becomes
 		' "C:\Forms". A name with no backslash is stored unchanged.
-		strDir = System.Text.RegularExpressions.Regex.Replace(strFilename, "\\[^\\]+$", "")
+		strDir = System.Text.RegularExpressions.Regex.Replace(strFilename, "[\\/][^\\/]+$", "")
 		WriteStrValue(strName, strDir, "Dirs")
 	End Sub
 

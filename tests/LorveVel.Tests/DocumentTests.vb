@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.IO.Compression
 Imports System.Reflection
 Imports LorveVel
 
@@ -12,6 +11,10 @@ Public Class DocumentTests
         Dim strFile As String = Path.Combine(Work, "newform.mfd")
         File.Delete(strFile)
         Using mf As MainForm = StartDesigner()
+            ' Cancelling the properties of a new form makes no form.
+            OnDialog(Of MFFormProp)(Sub(dlg) dlg.BtnCancel.PerformClick())
+            ClickMenu(mf, "File", "New")
+            Assert.Empty(mf.MdiChildren)
             OnDialog(Of MFFormProp)(Sub(dlg)
                                         dlg.TBName.Text = "Intake"
                                         dlg.TBDescription.Text = "Patient intake"
@@ -101,6 +104,7 @@ Public Class DocumentTests
                 Dim fv As FormView = ActiveView(mf)
                 Assert.Equal("Old survey - " & RegMgr.AbbreviatePath(strPlain), fv.Text)
                 Assert.Equal("Plain", DirectCast(fv.Form.Pages(0), MFFormPage).Name)
+                Assert.Equal(DocDir, RegMgr.ReadDir("OpenForm"))
 
                 ' The update is forced: declining closes the form.
                 OnMessageBox(DialogResult.No, texts)

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Reflection
 Imports LorveVel
 
 ''' <summary>
@@ -9,6 +10,11 @@ Friend Module Designer
     Friend ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "LorveVelTests" & Process.GetCurrentProcess().Id)
 
     Friend Function StartDesigner() As MainForm
+        ' Drops the recent-files items of main windows that earlier tests disposed without closing.
+        Dim ary As ArrayList = DirectCast(GetType(RegMgr).GetField("m_aryMRUMnuItms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), ArrayList)
+        For Each mi As TD.SandBar.MenuButtonItem In ary.ToArray()
+            RegMgr.DeleteMRUMenuItem(mi)
+        Next
         Directory.CreateDirectory(Work)
         Globals.Logger = New TalroVel.MiForms.Storage.Logger(Path.Combine(Work, "DesignerLog.txt"))
         Dim mf As New MainForm()
@@ -57,9 +63,25 @@ Friend Module Designer
                                  If dlg Is Nothing Then Return
                                  tmr.Stop()
                                  tmr.Dispose()
-                                 If texts IsNot Nothing Then texts.Add(CStr(dlg.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg)))
+                                 If texts IsNot Nothing Then texts.Add(CStr(dlg.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg)))
                                  dlg.DialogResult = result
                                  dlg.Close()
+                             End Sub
+        tmr.Start()
+    End Sub
+
+    ' Picks strFile in the next open or save file dialog (Mono's, a CommonDialog.DialogForm).
+    Friend Sub OnFileDialog(ByVal strFile As String)
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 Dim frm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible)
+                                 If frm Is Nothing Then Return
+                                 tmr.Stop()
+                                 tmr.Dispose()
+                                 Dim fd As Object = frm.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)
+                                 Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+                                 DirectCast(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(fd), ComboBox).Text = strFile
+                                 GetType(FileDialog).GetMethod("OnClickOpenSaveButton", flags).Invoke(fd, New Object() {Nothing, EventArgs.Empty})
                              End Sub
         tmr.Start()
     End Sub

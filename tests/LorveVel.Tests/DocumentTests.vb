@@ -40,12 +40,12 @@ Public Class DocumentTests
         Dim strBackups As String = RegMgr.ReadStrValue("SaveBackups")
         Try
             RegMgr.WriteStrValue("SaveBackups", "")
-            Using mf As MainForm = Start()
+            Using mf As MainForm = StartDesigner()
                 Dim fv As FormView = NewTestForm(mf)
                 Assert.EndsWith(" *", fv.Text)
 
                 OnFileDialog(strFile)
-                Menu(mf, "File", "Save As")
+                ClickMenu(mf, "File", "Save As")
                 Assert.Equal(strFile, fv.FileName)
                 Assert.Equal("Survey - " & RegMgr.AbbreviatePath(strFile), fv.Text)
                 Assert.Equal(New Byte() {31, 139}, File.ReadAllBytes(strFile).Take(2).ToArray())
@@ -55,15 +55,15 @@ Public Class DocumentTests
                 ' With SaveBackups the numbered backup stays beside the saved file.
                 RegMgr.WriteStrValue("SaveBackups", "1")
                 fv.Dirty = True
-                Menu(mf, "File", "Save")
+                ClickMenu(mf, "File", "Save")
                 Assert.False(fv.Dirty)
                 Assert.Equal(File.ReadAllBytes(strFile), File.ReadAllBytes(strFile & ".bak2"))
 
                 Dim xold As MFForm = fv.Form
                 Dim strScript As String = xold.Script.Source
-                Menu(mf, "File", "Close")
+                ClickMenu(mf, "File", "Close")
                 Assert.Null(ActiveView(mf))
-                Menu(mf, "File", "Recent Files", "1 " & RegMgr.AbbreviatePath(strFile))
+                ClickMenu(mf, "File", "Recent Files", "1 " & RegMgr.AbbreviatePath(strFile))
                 Dim xnew As MFForm = ActiveView(mf).Form
                 Assert.NotSame(xold, xnew)
                 Assert.Equal(2, xnew.PageCount)
@@ -100,7 +100,7 @@ Public Class DocumentTests
             RegMgr.WriteStrValue("EnableSystemVersioning", "")
             Using mf As MainForm = StartDesigner()
                 OnFileDialog(strPlain)
-                Menu(mf, "File", "Open")
+                ClickMenu(mf, "File", "Open")
                 Dim fv As FormView = ActiveView(mf)
                 Assert.Equal("Old survey - " & RegMgr.AbbreviatePath(strPlain), fv.Text)
                 Assert.Equal("Plain", DirectCast(fv.Form.Pages(0), MFFormPage).Name)
@@ -167,14 +167,14 @@ Public Class DocumentTests
 
                 Dim texts As New List(Of String)
                 OnMessageBox(DialogResult.Cancel, texts)
-                Menu(mf, "File", "Close")
+                ClickMenu(mf, "File", "Close")
                 Assert.Same(fv, ActiveView(mf))
                 Assert.Contains("Survey", texts(0))
 
                 ' Yes saves first, through the Save As dialog for a form never saved.
                 OnMessageBox(DialogResult.Yes)
                 OnFileDialog(strFile)
-                Menu(mf, "File", "Close")
+                ClickMenu(mf, "File", "Close")
                 Assert.Null(ActiveView(mf))
                 Assert.True(File.Exists(strFile))
                 Assert.False(File.Exists(strAuto))
@@ -189,7 +189,7 @@ Public Class DocumentTests
                 Assert.True(fv.Dirty)
                 Assert.Equal("", fv.FileName)
                 OnMessageBox(DialogResult.No)
-                Menu(mf, "File", "Close")
+                ClickMenu(mf, "File", "Close")
                 Assert.Null(ActiveView(mf))
                 Assert.Empty(Directory.GetFiles(strAutoDir))
             End Using
@@ -265,7 +265,7 @@ Public Class DocumentTests
                     End Try
                     dlg.BtnOK.PerformClick()
                 End Sub)
-            Menu(mf, "Form", "Form Properties")
+            ClickMenu(mf, "Form", "Form Properties")
             Assert.Null(err)
             Assert.Equal("Survey|Site survey|[Surname]|" & xform.FormID, seen("general"))
             Assert.Equal("Archive|Towns|Visit (17)|ext.dll|terms.txt", seen("lists"))
@@ -297,7 +297,7 @@ Public Class DocumentTests
                                         dlg.BtnDelLexicon.PerformClick()
                                         dlg.BtnCancel.PerformClick()
                                     End Sub)
-            Menu(mf, "Form", "Form Properties")
+            ClickMenu(mf, "Form", "Form Properties")
             Assert.Equal("Survey 2", xform.Name)
             Assert.True(xform.CustomPageSize)
             Assert.Equal(2, xform.CustomLexica.Count)
@@ -305,15 +305,6 @@ Public Class DocumentTests
     End Sub
 
 #Region "Helpers"
-    ' StartDesigner, after dropping the recent-files items of main windows earlier tests left unclosed.
-    Private Shared Function Start() As MainForm
-        Dim ary As ArrayList = DirectCast(GetType(RegMgr).GetField("m_aryMRUMnuItms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), ArrayList)
-        For Each mi As TD.SandBar.MenuButtonItem In ary.ToArray()
-            RegMgr.DeleteMRUMenuItem(mi)
-        Next
-        Return StartDesigner()
-    End Function
-
     Private Shared Function NewFile(ByVal strName As String) As String
         Directory.CreateDirectory(DocDir)
         Dim strFile As String = Path.Combine(DocDir, strName)
@@ -322,36 +313,6 @@ Public Class DocumentTests
         Next
         Return strFile
     End Function
-
-    ' Designer.ClickMenu, also past the text-less items an MDI child adds to the menu bar.
-    Private Shared Sub Menu(ByVal mf As MainForm, ByVal ParamArray path() As String)
-        Dim items As ToolStripItemCollection = CType(mf.MenuBar1, MenuStrip).Items
-        Dim it As ToolStripMenuItem = Nothing
-        For Each strText As String In path
-            it = items.OfType(Of ToolStripMenuItem)().First(Function(x) (x.Text & "").Replace("&", "").TrimEnd("."c) = strText)
-            it.ShowDropDown()
-            items = it.DropDownItems
-        Next
-        it.HideDropDown()
-        it.PerformClick()
-        Application.DoEvents()
-    End Sub
-
-    ' Picks strFile in the next open or save file dialog (Mono's, a CommonDialog.DialogForm).
-    Private Shared Sub OnFileDialog(ByVal strFile As String)
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 Dim frm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible)
-                                 If frm Is Nothing Then Return
-                                 tmr.Stop()
-                                 tmr.Dispose()
-                                 Dim fd As Object = frm.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)
-                                 Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-                                 DirectCast(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(fd), ComboBox).Text = strFile
-                                 GetType(FileDialog).GetMethod("OnClickOpenSaveButton", flags).Invoke(fd, New Object() {Nothing, EventArgs.Empty})
-                             End Sub
-        tmr.Start()
-    End Sub
 
     ' Each field of a page: name, type and shape.
     Private Shared Function Describe(ByVal p As MFFormPage) As String
@@ -374,7 +335,7 @@ Public Class DocumentTests
         cb.Checkboxes.Add(New MFCheckbox With {.Value = "yes", .Caption = "Yes"})
         cb.Checkboxes.Add(New MFCheckbox With {.Value = "no", .Caption = "No"})
         fv.AddCheckboxGroup(1440, 3000, cb)
-        Menu(mf, "Page", "Insert Page Last")
+        ClickMenu(mf, "Page", "Insert Page Last")
         fv.AddBasicShape(New MFFreeform(), "Notes", 1440, 1440, 5000, 3000, True)
         fv.AddBasicShape(New MFPicklist(), "Region", 1440, 4000, 5000, 4500, True)
         fv.Form.Descriptor = "[Surname]"

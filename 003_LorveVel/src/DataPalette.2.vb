@@ -235,6 +235,16 @@ End Class
 
 Public Class ODBCConnector
 
+    ' Mono's System.Data lacks the ODBC metadata GetSchema reads; there the same rows come from
+    ' the catalog calls (SQLTables, SQLColumns) that GetSchema makes on Windows.
+    Private Function GetSchema(ByVal odbc As OdbcConnection, ByVal strName As String) As DataTable
+        If Type.GetType("Mono.Runtime") Is Nothing Then Return odbc.GetSchema(strName)
+        Dim api As Object = [Enum].Parse(GetType(OdbcCommand).Assembly.GetType("System.Data.Odbc.ODBC32+SQL_API"), "SQL" & strName.ToUpper())
+        Dim ds As New DataSet With {.EnforceConstraints = False}
+        ds.Load(GetType(OdbcCommand).GetMethod("ExecuteReaderFromSQLMethod", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(odbc.CreateCommand(), New Object() {New Object(3) {}, api}), LoadOption.OverwriteChanges, strName)
+        Return ds.Tables(0)
+    End Function
+
     Public Function ReadODBCStructure(ByVal ODBCName As String, ByVal ODBCUsername As String, ByVal ODBCPassword As String) As DataPalette
         Dim odbc As New OdbcConnection
         ' Credentials go into the connection string only when at least one is given. Otherwise
@@ -251,7 +261,7 @@ Public Class ODBCConnector
             dp.Name = "ODBC (" & ODBCName & ")"
 
             'Read list of tables
-            Dim dt As DataTable = odbc.GetSchema("tables")
+            Dim dt As DataTable = GetSchema(odbc, "tables")
             For Each row As DataRow In dt.Rows
                 ' In the ODBC tables schema, column 3 is the table type and column 2 the table
                 ' name. Views and system tables are skipped here, so their columns find no
@@ -264,7 +274,7 @@ Public Class ODBCConnector
             Next
 
             'Read list of fields in the tables
-            dt = odbc.GetSchema("columns")
+            dt = GetSchema(odbc, "columns")
             ' In the ODBC columns schema, column 2 is the table name, column 3 the column name
             ' and column 5 the type name.
             For Each row As DataRow In dt.Rows

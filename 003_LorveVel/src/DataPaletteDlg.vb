@@ -139,7 +139,8 @@ Public Class DataPaletteDlg
     Public Sub UpdateNode(node As TreeNode, Optional parentControlID As Integer = 0)
         Dim dpItem As DataPaletteItem = CType(node.Tag, DataPaletteItem)
         Dim imageIndex As Integer = GetImageIndex(dpItem)
-        If parentControlID <> 0 Then
+        ' A sub item placed with its parent shares its ID and has the offset already.
+        If parentControlID <> 0 AndAlso dpItem.FormControlID = 0 Then
             imageIndex += disableImage
         End If
 
@@ -188,7 +189,7 @@ Public Class DataPaletteDlg
                     subNode.Tag = dpSubItem
                     nImageIndex = GetImageIndex(dpSubItem)
                     ' A subitem is drawn disabled when its parent item has been placed.
-                    If dpItem.FormControlID <> 0 Then
+                    If dpItem.FormControlID <> 0 AndAlso dpSubItem.FormControlID = 0 Then
                         nImageIndex += DisableImage
                     End If
                     subNode.ImageIndex = nImageIndex

@@ -67,7 +67,7 @@ Partial Public Class FormView
             ' Only the first matching palette is asked about. Yes marks it for replacement after
             ' the new one is added, and No aborts before any parsing.
             For Each dp As DataPalette In m_form.DataPalettes
-                If TypeOf dp Is XSDDataPalette Or m_form.XMLTree IsNot Nothing Then
+                If TypeOf dp Is XSDDataPalette Then
 
                     Dim currXSD As XSDDataPalette = DirectCast(dp, XSDDataPalette)
 

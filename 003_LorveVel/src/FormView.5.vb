@@ -509,6 +509,8 @@ ErrHandler:
             End If
 
             Return False
+        Finally
+            If Me.m_form.XMLTree IsNot Nothing Then Me.m_form.XMLTree.PostSerialize()
         End Try
 
 

@@ -159,6 +159,8 @@ Module Globals
 
         ' Intialize return string
         strResult = ""
+        ' Short names and drive letters are Windows things.
+        If Path.DirectorySeparatorChar <> "\"c Then Return strShortName
 
         ' Initialize working name and make sure it ends with '\'
         strWorking = strShortName & "\"

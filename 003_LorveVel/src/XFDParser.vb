@@ -614,6 +614,7 @@ Public Class XFDParser
             Return Nothing
         End If
 
+        Dim strName As String = System.IO.Path.GetFileName(fileName)
         Try
             Dim fileReader1 As System.IO.TextReader
             fileReader1 = System.IO.File.OpenText(fileName)
@@ -654,7 +655,7 @@ Public Class XFDParser
             xfdDoc.Load(fileName)
 
             Dim dp As New XFDDataPalette
-            dp.Name = rm.GetString("IBM_Workplace_Form") & " (" & System.IO.Path.GetFileName(fileName) & ")"
+            dp.Name = rm.GetString("IBM_Workplace_Form") & " (" & strName & ")"
 
             Dim root As XmlNode = xfdDoc.DocumentElement
             Dim formNode As XmlNode

@@ -53,6 +53,19 @@ Public Class XMLInstanceElement
       Else
         _bSimple = False
       End If
+      ' Set here rather than in New, so that a loaded element gets them too.
+      _strDefaultValue = _xse.DefaultValue
+      _strFixedValue = _xse.FixedValue
+      ' A fixed value replaces the derived list. The list becomes a single passive MFHidden
+      ' entry, which is also selected.
+      If _strFixedValue = "" Then Exit Property
+      _xControlTypePriorities.Clear()
+      Dim xtpHidden As ControlTypePriority = New ControlTypePriority()
+      xtpHidden.ControlType = "MFHidden"
+      xtpHidden.Passive = True
+      xtpHidden.Priority = 100
+      _xControlTypePriorities.Add(xtpHidden)
+      _xSelectedControlType = xtpHidden
     End Set
   End Property
 
@@ -123,7 +136,7 @@ Public Class XMLInstanceElement
     End Set
   End Property
 
-  <Browsable(False)> _
+  <Browsable(False), Xml.Serialization.XmlIgnore()> _
   Public ReadOnly Property ControlTypePriorities() As ArrayList
     Get
       Return _xControlTypePriorities
@@ -459,19 +472,6 @@ Public Class XMLInstanceElement
         _strXPath = _strXPath + "[" + CStr(nNodeSeq) + "]"
       End If
     End If
-
-    _strDefaultValue = xse.DefaultValue
-    _strFixedValue = xse.FixedValue
-    ' A fixed value replaces whatever the SchemaElement setter derived. The list becomes a
-    ' single passive MFHidden entry, which is also selected.
-    If _strFixedValue = "" Then Exit Sub
-    _xControlTypePriorities.Clear()
-    Dim xtpHidden As ControlTypePriority = New ControlTypePriority()
-    xtpHidden.ControlType = "MFHidden"
-    xtpHidden.Passive = True
-    xtpHidden.Priority = 100
-    _xControlTypePriorities.Add(xtpHidden)
-    _xSelectedControlType = xtpHidden
 
   End Sub
   Private Sub SetDateFormat()

@@ -209,7 +209,8 @@ Public Class DataPaletteDlg
         Dim height As Integer = RegMgr.ReadDwordValue("DataPaletteDialog_Height", "")
         Dim width As Integer = RegMgr.ReadDwordValue("DataPaletteDialog_Width", "")
 
-        Me.Size = New Size(width, height)
+        ' Nothing is stored before the first close; the designed size stands then.
+        If height > 0 AndAlso width > 0 Then Me.Size = New Size(width, height)
     End Sub
 
     Private Sub DataPaletteDlg_DragDrop(sender As Object, e As DragEventArgs) Handles Me.DragDrop

@@ -408,9 +408,10 @@ Partial Public Class FormView
             End If
         End If
 
-        ' DragEventArgs X and Y are screen coordinates. They become form-client coordinates here,
-        ' then relative to the drawing control's parent.
-        dropPoint = Me.PointToClient(dropPoint)
+        ' DragEventArgs X and Y are screen coordinates. They become client coordinates of the
+        ' parent's container here (the split panes lie between it and the form), then relative to
+        ' the drawing control's parent.
+        dropPoint = PDCtl.Parent.Parent.PointToClient(dropPoint)
         Dim pdX As Long = dropPoint.X - PDCtl.Parent.Location.X
         Dim pdY As Long = dropPoint.Y - PDCtl.Parent.Location.Y
         If m_bShowRuler Then

@@ -47,42 +47,6 @@ Public Class PaletteTests
         Return strFile
     End Function
 
-    ' As Designer.ClickMenu, passing over the MDI items (no text) a maximized view puts in the bar.
-    Private Shared Sub Menu(mf As MainForm, ParamArray path() As String)
-        Dim items As ToolStripItemCollection = CType(mf.MenuBar1, MenuStrip).Items
-        Dim it As ToolStripMenuItem = Nothing
-        For Each strText As String In path
-            it = items.OfType(Of ToolStripMenuItem)().First(Function(x) If(x.Text, "").Replace("&", "").TrimEnd("."c) = strText)
-            it.ShowDropDown()
-            items = it.DropDownItems
-        Next
-        it.HideDropDown()
-        it.PerformClick()
-        Application.DoEvents()
-    End Sub
-
-    ' Answers the next file dialog (Mono's own dialog form) with the given file.
-    Private Shared Sub OnFileDialog(strFile As String)
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 Dim dlg As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible)
-                                 If dlg Is Nothing Then Return
-                                 tmr.Stop()
-                                 tmr.Dispose()
-                                 Dim all As New List(Of Control)
-                                 Dim walk As Action(Of Control) = Sub(c)
-                                                                      all.Add(c)
-                                                                      For Each k As Control In c.Controls
-                                                                          walk(k)
-                                                                      Next
-                                                                  End Sub
-                                 walk(dlg)
-                                 all.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = strFile
-                                 all.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
-                             End Sub
-        tmr.Start()
-    End Sub
-
     Private Shared Sub Pump()
         For i = 1 To 10
             Application.DoEvents()
@@ -160,7 +124,7 @@ Public Class PaletteTests
                                              r.LBGlobalElements.SelectedItem = "visit"
                                              r.BtnOK.PerformClick()
                                          End Sub)
-            Menu(mf, "Data Palettes", "Add Data Palette", "XML Schema (XSD)")
+            ClickMenu(mf, "Data Palettes", "Add Data Palette", "XML Schema (XSD)")
             Pump()
             Assert.Equal({"note", "visit"}, roots.ToArray())
             Dim it As FrmInstanceTree = Application.OpenForms.OfType(Of FrmInstanceTree)().Single()
@@ -216,7 +180,7 @@ Public Class PaletteTests
                                              nodes = t.TVInstance.Nodes(0).GetNodeCount(True)
                                              t.BtnCancel.PerformClick()
                                          End Sub)
-            Menu(mf, "Form", "Edit XML Schema")
+            ClickMenu(mf, "Form", "Edit XML Schema")
             Assert.Equal(tv.Nodes(0).GetNodeCount(True), nodes)
         End Using
     End Sub
@@ -231,7 +195,7 @@ Public Class PaletteTests
                                              r.LBGlobalElements.SelectedItem = "visit"
                                              r.BtnOK.PerformClick()
                                          End Sub)
-            Menu(mf, "Data Palettes", "Add Data Palette", "XML Schema (XSD)")
+            ClickMenu(mf, "Data Palettes", "Add Data Palette", "XML Schema (XSD)")
             Pump()
             Application.OpenForms.OfType(Of FrmInstanceTree)().Single().BtnOK.PerformClick()
 
@@ -239,7 +203,7 @@ Public Class PaletteTests
             fv.Form.DataPalettes.Insert(0, New MCADataPalette With {.Name = "Intel MCA"})
             OnFileDialog(WriteFile("visit2.xsd", Xsd))
             OnMessageBox(DialogResult.Yes)
-            Menu(mf, "Data Palettes", "Add Data Palette", "XML Schema (XSD)")
+            ClickMenu(mf, "Data Palettes", "Add Data Palette", "XML Schema (XSD)")
             Pump()
             Application.OpenForms.OfType(Of FrmInstanceTree)().Single().BtnOK.PerformClick()
             Assert.Equal({"Intel MCA", "XML Schema (visit2.xsd)"}, fv.Form.DataPalettes.Select(Function(p) p.Name).ToArray())
@@ -255,7 +219,7 @@ Public Class PaletteTests
                                              strPath = DirectCast(seq.LastNode.Tag, XMLInstanceElement).XPath
                                              t.BtnCancel.PerformClick()
                                          End Sub)
-            Menu(mf, "Form", "Edit XML Schema")
+            ClickMenu(mf, "Form", "Edit XML Schema")
             Assert.Equal("/<0001>visit/<0005>phone[2]", strPath)
 
             ' Reopened, each element lists its control types once and the fixed attribute only as hidden.
@@ -276,7 +240,7 @@ Public Class PaletteTests
         Using mf As MainForm = StartDesigner()
             Dim fv As FormView = NewForm(mf)
             OnFileDialog(WriteFile("claim.xfd", Xfd))
-            Menu(mf, "Data Palettes", "Add Data Palette", "Workplace Forms (XFD)")
+            ClickMenu(mf, "Data Palettes", "Add Data Palette", "Workplace Forms (XFD)")
             Dim d As DataPaletteDlg = Palette(fv)
             Assert.Equal("XFD Form (claim.xfd)", d.Text)
             Assert.Equal({"Name", "Agree"}, Items(d.DataPalette).Select(Function(i) i.Name).ToArray())
@@ -292,7 +256,7 @@ Public Class PaletteTests
             End Using
             OnFileDialog(WriteFile("claim2.xfd", "application/vnd.xfdl;content-encoding=""base64-gzip""" & vbLf & Convert.ToBase64String(ms.ToArray(), Base64FormattingOptions.InsertLineBreaks)))
             OnMessageBox(DialogResult.OK)
-            Menu(mf, "Data Palettes", "Add Data Palette", "Workplace Forms (XFD)")
+            ClickMenu(mf, "Data Palettes", "Add Data Palette", "Workplace Forms (XFD)")
             Dim dp As DataPalette = fv.Form.DataPalettes.Single()
             Assert.Equal("XFD Form (claim2.xfd)", dp.Name)
             Assert.Equal("Surname", Items(dp).First().Name)
@@ -313,7 +277,7 @@ Public Class PaletteTests
                                                       tv.SelectedNode = forms(1)
                                                       t.AcceptButton.PerformClick()
                                                   End Sub)
-            Menu(mf, "Data Palettes", "Add Data Palette", "CDISC ODM")
+            ClickMenu(mf, "Data Palettes", "Add Data Palette", "CDISC ODM")
             Assert.DoesNotContain(Nothing, forms)
             Dim d As DataPaletteDlg = Palette(fv)
             Assert.Equal("Vitals", d.Text)
@@ -353,7 +317,7 @@ Public Class PaletteTests
                                             o.TBDSN.Text = "LorveVelClinic"
                                             o.BtnOK.PerformClick()
                                         End Sub)
-                Menu(mf, "Data Palettes", "Add Data Palette", "ODBC Data Source")
+                ClickMenu(mf, "Data Palettes", "Add Data Palette", "ODBC Data Source")
                 Dim d As DataPaletteDlg = Palette(fv)
                 Assert.Equal("ODBC (LorveVelClinic)", d.Text)
                 Assert.Equal({"patient", "visit"}, d.DataPalette.Pages.Select(Function(p) p.Name).ToArray())
@@ -373,7 +337,7 @@ Public Class PaletteTests
                                         End Sub)
                 OnMessageBox(DialogResult.Yes)
                 OnMessageBox(DialogResult.OK, texts)
-                Menu(mf, "Data Palettes", "Add Data Palette", "ODBC Data Source")
+                ClickMenu(mf, "Data Palettes", "Add Data Palette", "ODBC Data Source")
                 Assert.Single(texts)
                 Assert.Same(d.DataPalette, fv.Form.DataPalettes.Single())
             End Using
@@ -392,7 +356,7 @@ Public Class PaletteTests
         key.Close()
         Using mf As MainForm = StartDesigner()
             Dim fv As FormView = NewForm(mf)
-            Menu(mf, "Data Palettes", "Add Data Palette", "MCA")
+            ClickMenu(mf, "Data Palettes", "Add Data Palette", "MCA")
             Dim d As DataPaletteDlg = Palette(fv)
             Assert.Equal("Intel MCA", d.Text)
             Assert.InRange(d.tvDataPalette.Height, 100, 2000)
@@ -400,7 +364,7 @@ Public Class PaletteTests
             Assert.False(d.cbAutoExport.Visible)
             Dim texts As New List(Of String)
             OnMessageBox(DialogResult.OK, texts)
-            Menu(mf, "Data Palettes", "Add Data Palette", "MCA")
+            ClickMenu(mf, "Data Palettes", "Add Data Palette", "MCA")
             Assert.Single(texts)
             Assert.Single(fv.Form.DataPalettes)
         End Using
@@ -417,7 +381,7 @@ Public Class PaletteTests
         Using mf As MainForm = StartDesigner()
             Dim fv As FormView = NewForm(mf)
             OnFileDialog(WriteFile("claim.xfd", Xfd))
-            Menu(mf, "Data Palettes", "Add Data Palette", "Workplace Forms (XFD)")
+            ClickMenu(mf, "Data Palettes", "Add Data Palette", "Workplace Forms (XFD)")
             Dim d As DataPaletteDlg = Palette(fv)
             Dim tv As TreeView = d.tvDataPalette
             tv.ExpandAll()
@@ -455,7 +419,7 @@ Public Class PaletteTests
             Assert.Equal({"Agree"}, Entries(d.CMFields))
 
             ' Selecting the placed item from another page goes back to its field.
-            Menu(mf, "Page", "Insert Page After")
+            ClickMenu(mf, "Page", "Insert Page After")
             Assert.Equal(1, fv.Form.PageNum)
             tv.SelectedNode = Nothing
             tv.SelectedNode = Find(tv.Nodes, "Agree")
@@ -479,14 +443,14 @@ Public Class PaletteTests
         Using mf As MainForm = StartDesigner()
             Dim fv As FormView = NewForm(mf)
             OnFileDialog(WriteFile("claim.xfd", Xfd))
-            Menu(mf, "Data Palettes", "Add Data Palette", "Workplace Forms (XFD)")
+            ClickMenu(mf, "Data Palettes", "Add Data Palette", "Workplace Forms (XFD)")
             OnFileDialog(WriteFile("study.xml", Odm))
             OnDialog(Of CDISC_DataPalette.ODMtree)(Sub(t)
                                                       Dim tv As TreeView = t.Controls.OfType(Of TreeView)().Single()
                                                       tv.SelectedNode = Find(tv.Nodes, "Form: Vitals (F_VITALS)")
                                                       t.AcceptButton.PerformClick()
                                                   End Sub)
-            Menu(mf, "Data Palettes", "Add Data Palette", "CDISC ODM")
+            ClickMenu(mf, "Data Palettes", "Add Data Palette", "CDISC ODM")
             Dim d As DataPaletteDlg = Palette(fv)
             OnDialog(Of MFCTextGroupProp)(Sub(p) p.BtnOK.PerformClick())
             DropOnPage(fv, Find(d.tvDataPalette.Nodes, "Systolic"), New Point(fv.PDCtl.Width \ 2, fv.PDCtl.Height \ 3))
@@ -506,7 +470,7 @@ Public Class PaletteTests
             Assert.Equal("Systolic", fv.Form.GetFormControlByID(nId).Caption)
 
             ' The menu lists the palettes; choosing one opens its window (and greys its entry).
-            Menu(mf, "Data Palettes", "Vitals")
+            ClickMenu(mf, "Data Palettes", "Vitals")
             d = Palette(fv)
             Assert.Same(cdisc, d.DataPalette)
             Assert.Equal(11, Find(d.tvDataPalette.Nodes, "Systolic").ImageIndex)
@@ -517,10 +481,10 @@ Public Class PaletteTests
 
             ' Removing asks first, then drops the palette, its stored file and the open windows.
             OnMessageBox(DialogResult.No)
-            Menu(mf, "Data Palettes", "Remove Data Palette", "Vitals")
+            ClickMenu(mf, "Data Palettes", "Remove Data Palette", "Vitals")
             Assert.Equal(2, fv.Form.DataPalettes.Count)
             OnMessageBox(DialogResult.Yes)
-            Menu(mf, "Data Palettes", "Remove Data Palette", "Vitals")
+            ClickMenu(mf, "Data Palettes", "Remove Data Palette", "Vitals")
             Assert.Equal({"XFD Form (claim.xfd)"}, fv.Form.DataPalettes.Select(Function(p) p.Name).ToArray())
             Assert.Empty(fv.DataPaletteWindows)
             Assert.Equal({"claim.xfd"}, fv.Form.AttachmentData.Cast(Of MFAttachmentData).Select(Function(a) a.Name).ToArray())

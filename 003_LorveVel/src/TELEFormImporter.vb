@@ -2191,7 +2191,7 @@ BREAK:
         ' The image is looked for in a folder named after the form id, next to the imported XML.
         ' Example: C:\forms\a.xml with id 42 and image logo.bmp gives
         ' C:\forms\00042_files\logo.bmp.
-        strFilename = Text.RegularExpressions.Regex.Replace(m_strFilename, "[^\\]+$", strFormID & "_files\") & strFilename
+        strFilename = Text.RegularExpressions.Regex.Replace(m_strFilename, "[^\\/]+$", strFormID & "_files" & IO.Path.DirectorySeparatorChar) & strFilename
 
         ' A missing image file is skipped without a message.
         If (System.IO.File.Exists(strFilename)) Then

@@ -11,6 +11,7 @@ Namespace POLARDRAW20Lib
         pdShapeRectangle = 1
         polShapeTypeRectangle = 1
         polShapeArt = 1
+        polText = 1 ' MFCheckboxGroup draws its boxes with it
         polRoundRect = 2
         polShapeRoundedRectangle = 2
         pdsRoundedRectangle = 2
@@ -33,7 +34,6 @@ Namespace POLARDRAW20Lib
         polHexagon = 8
         polOctagon = 9
         polStar = 10
-        polText = 136
         polShapeText = 136
         polTextOnly = 136
         polTextBlock = 136

@@ -1498,6 +1498,7 @@ Public Class XTFFormImporter
 				End Select
 			Next
 		End If
+		If checkboxGroup.Checkboxes.Count = 0 Then Exit Sub ' a group without buttons draws nothing
 		checkboxGroup.SizeX = CMToTwips(w)
 		checkboxGroup.SizeY = CMToTwips(h)
 		checkboxGroup.StyleEx = MFCheckboxGroup.CBStyleType.Ellipses
@@ -2068,8 +2069,8 @@ Public Class XTFFormImporter
 		_FormView.Form.CustomHeight = CMToTwips(height)
 		' Both the form-wide custom size and the page's paper size are set before SetPageSize
 		' applies them.
-		CType(_FormView.Form.Pages.Item(pageNumber - 1), MFFormPage).PaperSizeWidth = CMToTwips(width)
-		CType(_FormView.Form.Pages.Item(pageNumber - 1), MFFormPage).PaperSizeHeight = CMToTwips(height)
+		CType(_FormView.Form.Pages.Item(pageNumber - 1 + _LayoutPagePrefix), MFFormPage).PaperSizeWidth = CMToTwips(width)
+		CType(_FormView.Form.Pages.Item(pageNumber - 1 + _LayoutPagePrefix), MFFormPage).PaperSizeHeight = CMToTwips(height)
 		_FormView.SetPageSize(_FormView.PDCtl)
 
 		_PDControl.EnableRendering = False
@@ -2123,14 +2124,14 @@ Public Class XTFFormImporter
 				For Each pageChildChildAttribute In pageChildChildElement.Attributes
 					Select Case pageChildChildAttribute.Name
 						Case "tab"
-							Dim p As MFFormPage = CType(_FormView.Form.Pages.Item(pageNumber - 1), MFFormPage)
+							Dim p As MFFormPage = CType(_FormView.Form.Pages.Item(pageNumber - 1 + _LayoutPagePrefix), MFFormPage)
 							tabTable.Add(p.ControlList.Item(p.ControlList.Count - 1).Name, Convert.ToInt32(pageChildChildAttribute.Value))
 					End Select
 				Next
 			Next
 		End If
 
-		Dim pg As MFFormPage = CType(_FormView.Form.Pages.Item(pageNumber - 1), MFFormPage)
+		Dim pg As MFFormPage = CType(_FormView.Form.Pages.Item(pageNumber - 1 + _LayoutPagePrefix), MFFormPage)
 		' Controls without a tab entry compare as Integer.MaxValue and so sort after every tabbed
 		' control.
 		pg.ControlList.Sort(New TabSorter(tabTable))

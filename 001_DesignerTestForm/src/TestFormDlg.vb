@@ -361,10 +361,11 @@ Public Class TestFormDlg
     End Sub
 
     ''' <summary>
-    ''' Loading waits for the first activation. LoadForm sets _bAttemptedLoad before it does
+    ''' Loading waits for the first activation, or the first showing where no window manager
+    ''' activates the window. LoadForm sets _bAttemptedLoad before it does
     ''' anything else, so a load that throws is not retried on every later activation.
     ''' </summary>
-    Private Sub TestFormDlg_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub TestFormDlg_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated, MyBase.Shown
         If Me._bAttemptedLoad = False Then
             LoadForm(FormToLoad)
         End If

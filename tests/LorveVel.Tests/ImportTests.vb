@@ -193,22 +193,4 @@ Public Class ImportTests
             Next
         End Using
     End Sub
-
-    ' Answers the next file dialog (Mono's CommonDialog.DialogForm) with the given file.
-    Private Shared Sub OnFileDialog(ByVal strFile As String)
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 Dim dlg As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible)
-                                 If dlg Is Nothing Then Return
-                                 tmr.Stop()
-                                 tmr.Dispose()
-                                 Dim bf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-                                 Dim fd As Object = dlg.GetType().GetField("owner", bf).GetValue(dlg)
-                                 Dim cb As ComboBox = GetType(FileDialog).GetField("fileNameComboBox", bf).GetValue(fd)
-                                 Dim btn As Button = GetType(FileDialog).GetField("openSaveButton", bf).GetValue(fd)
-                                 cb.Text = strFile
-                                 btn.PerformClick()
-                             End Sub
-        tmr.Start()
-    End Sub
 End Class

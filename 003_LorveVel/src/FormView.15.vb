@@ -286,7 +286,7 @@ Partial Public Class FormView
                     ' gives [A,D,B,C], and dropping A on C gives [B,A,C,D].
                     d.ControlList.Remove(draggedControl)
                     d.ControlList.Insert(d.ControlList.IndexOf(targetControl), draggedControl)
-                    m_bDirty = True
+                    Dirty = True
                     RefreshFieldList(Nothing)
                 Else
                     ' A drop on a node without a form control is reported with the same message as

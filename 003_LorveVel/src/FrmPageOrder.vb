@@ -41,7 +41,7 @@ Public Class FrmPageOrder
             ' PDControls is keyed by page position, so x must count every page, including pages
             ' without an entry.
             If _FormView.PDControls.ContainsKey(x) Then
-                _PolarHash.Add(pg.Name, _FormView.PDControls.Item(x))
+                _PolarHash.Add(s, _FormView.PDControls.Item(x))
             End If
             lbPages.Items.Add(s)
             x = x + 1

@@ -5,6 +5,7 @@ Public Class FrmPageOrder
     Private _FormView As FormView
     Private _PageHash As Hashtable = New Hashtable
     Private _PolarHash As Hashtable = New Hashtable
+    Private _MapHash As Hashtable = New Hashtable
 #End Region
 #Region "Properties"
     Property FormView() As FormView
@@ -42,6 +43,7 @@ Public Class FrmPageOrder
             ' without an entry.
             If _FormView.PDControls.ContainsKey(x) Then
                 _PolarHash.Add(s, _FormView.PDControls.Item(x))
+                _MapHash.Add(s, _FormView.m_shapeToControl.Item(x))
             End If
             lbPages.Items.Add(s)
             x = x + 1
@@ -116,11 +118,12 @@ Public Class FrmPageOrder
         lbPages.SelectedIndex = idx - 1
     End Sub
     ''' <summary>
-    ''' Pages and PDControls change only here; Cancel leaves the form as it was.
+    ''' Pages, PDControls and the views' shape-to-field maps change only here; Cancel leaves the form as it was.
     ''' </summary>
     Private Sub BtnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnOK.Click
         _FormView.Form.Pages.Clear()
         _FormView.PDControls.Clear()
+        _FormView.m_shapeToControl.Clear()
         Dim x As Integer = 0
         Dim pg As MFFormPage
         Dim s As String
@@ -131,6 +134,7 @@ Public Class FrmPageOrder
                 ' Entries are re-keyed by new position: a page moved from 0 to 2 takes its entry
                 ' from key 0 to key 2.
                 _FormView.PDControls.Add(x, _PolarHash.Item(s))
+                _FormView.m_shapeToControl.Add(x, _MapHash.Item(s))
             End If
             x = x + 1
         Next

@@ -348,13 +348,16 @@ Public Class CanvasViewTests
     End Sub
 
     <Fact>
-    Public Sub PageOrderKeepsTheDrawingOfAPageLockedInPlace()
+    Public Sub PageOrderKeepsEachPageWithItsDrawingAndFields()
         Using mf As MainForm = StartDesigner()
             Dim fv As FormView = NewForm(mf)
             Menu(mf, "Insert", "Rectangle")
             Drag(fv.PDCtl, 1440, 1440, 2880, 2880)
+            AddFields(fv, 1)
             Menu(mf, "Page", "Insert Page Last")
+            Dim b As MFFormControl = AddFields(fv, 1)(0)
             Menu(mf, "Page", "Insert Page Last")
+            ' The first page may not move while the form is locked.
             fv.Form.FormLock.IsLocked = True
             CType(fv.Form.Pages(0), MFFormPage).FormLock_LockPageOrder = True
             Dim listed As String() = Nothing
@@ -368,7 +371,15 @@ Public Class CanvasViewTests
             Assert.Equal({"Page 1 - locked", "Page 2", "Page 3"}, listed)
             Assert.Equal({"Page 1", "Page 3", "Page 2"}, PageNames(fv))
             Assert.Equal(0, fv.PageNum)
-            Assert.Equal(1, fv.PDCtl.ActivePage.Shapes.Count)
+            Assert.Equal(2, fv.PDCtl.ActivePage.Shapes.Count)
+
+            ' A field clicked on the moved page is its own in the field list.
+            Menu(mf, "View", "Next Page")
+            Menu(mf, "View", "Next Page")
+            Menu(mf, "Insert", "Select")
+            Click(fv.PDCtl, 10000, 10000)
+            Click(fv.PDCtl, 2000, 1800)
+            Assert.Same(b, fv.FieldList.SelectedNode?.Tag)
         End Using
     End Sub
 

@@ -23,11 +23,11 @@ Public Class CanvasViewTests
                 Dim pd As AxPOLARDraw = fv.PDCtl
                 Dim y As Integer = 1440
                 For Each strTool As String In {"Rectangle", "Rounded Rectangle", "Ellipse", "Line"}
-                    Menu(mf, "Insert", strTool)
+                    ClickMenu(mf, "Insert", strTool)
                     Drag(pd, 1440, y, 2880, y + 720)
                     y += 1440
                 Next
-                Menu(mf, "Insert", "Polygon")
+                ClickMenu(mf, "Insert", "Polygon")
                 Click(pd, 4320, 1440) : Click(pd, 5760, 1440) : Click(pd, 5040, 2880)
                 Click(pd, 5040, 2880, MouseButtons.Left, 2)
                 Assert.True(mf.MenuBar1.Enabled)
@@ -35,20 +35,20 @@ Public Class CanvasViewTests
                                               d.EditString = "Name"
                                               d.BtnOK.PerformClick()
                                           End Sub)
-                Menu(mf, "Insert", "Plain Text")
+                ClickMenu(mf, "Insert", "Plain Text")
                 Click(pd, 4320, 4320)
                 OnDialog(Of FrmRichText)(Sub(d)
                                              d.SpellCheckRichText1.Text = "Notes"
                                              d.BtnOK.PerformClick()
                                          End Sub)
-                Menu(mf, "Insert", "Rich Text")
+                ClickMenu(mf, "Insert", "Rich Text")
                 Drag(pd, 4320, 5760, 7200, 7200)
                 OnFileDialog(png)
-                Menu(mf, "Insert", "Picture")
+                ClickMenu(mf, "Insert", "Picture")
                 Click(pd, 4320, 8640)
 
                 Dim shapes As List(Of Shape) = AllShapes(pd)
-                Assert.Equal({polShapeType.polRectangle, polShapeType.polRoundRect, polShapeType.polEllipse, polShapeType.polLine, polShapeType.polCustomPoly, polShapeType.polText, polShapeType.polRectangle, polShapeType.polRectangle}, shapes.Select(Function(s) s.Type).ToArray())
+                Assert.Equal({polShapeType.polRectangle, polShapeType.polRoundRect, polShapeType.polEllipse, polShapeType.polLine, polShapeType.polCustomPoly, polShapeType.polShapeText, polShapeType.polRectangle, polShapeType.polRectangle}, shapes.Select(Function(s) s.Type).ToArray())
                 Near(New Rectangle(1440, 1440, 1440, 720), shapes(0))
                 Near(New Rectangle(4320, 1440, 1440, 1440), shapes(4))
                 Assert.Equal("Name", shapes(5).Text.Plain)
@@ -56,7 +56,7 @@ Public Class CanvasViewTests
                 Near(New Rectangle(4320, 8640, 1440, 720), shapes(7))
 
                 ' The rectangle's context menu: line, fill, shadow, coordinates and size.
-                Menu(mf, "Insert", "Select")
+                ClickMenu(mf, "Insert", "Select")
                 Click(pd, 2160, 1800)
                 Click(pd, 2160, 1800, MouseButtons.Right)
                 OnCommon(Of ColorDialog)(Sub(d) d.Color = Color.Red)
@@ -110,10 +110,10 @@ Public Class CanvasViewTests
             Dim fv As FormView = NewForm(mf)
             Dim pd As AxPOLARDraw = fv.PDCtl
             For Each r As Rectangle In {New Rectangle(1440, 1440, 1440, 720), New Rectangle(2880, 2880, 720, 360), New Rectangle(2160, 5040, 2160, 1080)}
-                Menu(mf, "Insert", "Rectangle")
+                ClickMenu(mf, "Insert", "Rectangle")
                 Drag(pd, r.Left, r.Top, r.Right, r.Bottom)
             Next
-            Menu(mf, "Insert", "Select")
+            ClickMenu(mf, "Insert", "Select")
             Dim shapes As List(Of Shape) = AllShapes(pd)
             Dim a As Shape = shapes(0), b As Shape = shapes(1), c As Shape = shapes(2)
 
@@ -130,11 +130,11 @@ Public Class CanvasViewTests
             ' A rubber band round all three, then the Edit menu and the group keys.
             Drag(pd, 720, 720, 7200, 7200)
             Assert.Equal(3, pd.ActivePage.Selection.ShapeRange.Count)
-            Menu(mf, "Edit", "Align", "Left")
+            ClickMenu(mf, "Edit", "Align", "Left")
             Assert.Equal({a.Left, a.Left}, {b.Left, c.Left})
-            Menu(mf, "Edit", "Distribute", "Vertically")
+            ClickMenu(mf, "Edit", "Distribute", "Vertically")
             Assert.InRange(b.Top + b.Height \ 2 - ((a.Top + a.Bottom) \ 2 + (c.Top + c.Bottom) \ 2) \ 2, -2, 2)
-            Menu(mf, "Edit", "Make Same Size", "Both")
+            ClickMenu(mf, "Edit", "Make Same Size", "Both")
             Assert.Equal({c.Width, c.Height, c.Width, c.Height}, {a.Width, a.Height, b.Width, b.Height})
             Key(pd, Keys.G, Keys.Control)
             Assert.Equal(1, pd.ActivePage.Shapes.Count)
@@ -157,13 +157,14 @@ Public Class CanvasViewTests
             fv.AddCheckboxGroup(7200, 1440, cbg, True)
             Dim g As Shape = pd.ActivePage.Shapes.ItemFromID(cbg.ShapeID)
             Dim gl As Integer = g.Left
+            Click(pd, 10000, 10000)
             Hold(Keys.Alt)
-            Click(pd, g.Left + 20, g.Top + 20)
+            Click(pd, g.Left + 200, g.Top + 200)
             Hold(Keys.None)
             Assert.True(fv.HasBrokenGroup)
             Assert.DoesNotContain(g.ID, AllShapes(pd).Select(Function(x) x.ID))
             Dim box As Shape = pd.ActivePage.Selection.ShapeRange.Item(1)
-            Drag(pd, box.Left + 20, box.Top + 20, box.Left - 700, box.Top + 20)
+            Drag(pd, box.Left + 200, box.Top + 200, box.Left - 500, box.Top + 200)
             Click(pd, c.Left + 100, c.Top + 100)
             Assert.False(fv.HasBrokenGroup)
             g = pd.ActivePage.Shapes.ItemFromID(cbg.ShapeID)
@@ -177,15 +178,15 @@ Public Class CanvasViewTests
     Public Sub InsertsDeletesMovesAndRenamesPages()
         Using mf As MainForm = StartDesigner()
             Dim fv As FormView = NewForm(mf)
-            Menu(mf, "Page", "Insert Page Last")
-            Menu(mf, "Page", "Insert Page First")
-            Menu(mf, "Page", "Insert Page After")
-            Menu(mf, "Page", "Insert Page Before")
+            ClickMenu(mf, "Page", "Insert Page Last")
+            ClickMenu(mf, "Page", "Insert Page First")
+            ClickMenu(mf, "Page", "Insert Page After")
+            ClickMenu(mf, "Page", "Insert Page Before")
             Assert.Equal({"Page 1b", "Page 2c", "Page 2b", "Page 1", "Page 2"}, PageNames(fv))
             Assert.Equal(1, fv.PageNum)
-            Menu(mf, "View", "Next Page")
+            ClickMenu(mf, "View", "Next Page")
             Assert.Equal(2, fv.PageNum)
-            Menu(mf, "View", "Previous Page")
+            ClickMenu(mf, "View", "Previous Page")
             Assert.Equal(1, fv.PageNum)
             Key(fv.PDCtl, Keys.PageDown)
             Key(fv.PDCtl, Keys.PageDown)
@@ -196,7 +197,7 @@ Public Class CanvasViewTests
             Assert.Equal(4, fv.PageNum)
 
             OnMessageBox(DialogResult.Yes)
-            Menu(mf, "Page", "Delete Page")
+            ClickMenu(mf, "Page", "Delete Page")
             Assert.Equal({"Page 1b", "Page 2c", "Page 2b", "Page 1"}, PageNames(fv))
             Assert.Equal(3, fv.PageNum)
 
@@ -206,7 +207,7 @@ Public Class CanvasViewTests
                                           d.btnDown.PerformClick()
                                           d.BtnOK.PerformClick()
                                       End Sub)
-            Menu(mf, "Page", "Page Order")
+            ClickMenu(mf, "Page", "Page Order")
             Assert.Equal({"Page 2c", "Page 2b", "Page 1b", "Page 1"}, PageNames(fv))
 
             ' A second click on a page's node edits its name.
@@ -226,10 +227,10 @@ Public Class CanvasViewTests
         Using mf As MainForm = StartDesigner()
             Dim fv As FormView = NewForm(mf)
             Dim pd As AxPOLARDraw = fv.PDCtl
-            Menu(mf, "View", "Zoom In")
+            ClickMenu(mf, "View", "Zoom In")
             Assert.Equal(75, pd.Zoom)
-            Menu(mf, "View", "Zoom In")
-            Menu(mf, "View", "Zoom Out")
+            ClickMenu(mf, "View", "Zoom In")
+            ClickMenu(mf, "View", "Zoom Out")
             Assert.Equal(75, pd.Zoom)
             fv.ZoomComboBox.SelectedIndex = 7
             Assert.Equal({200, 200}, {pd.Zoom, fv.Zoom})
@@ -237,18 +238,18 @@ Public Class CanvasViewTests
             Raise(fv.ZoomComboBox, "KeyPress", New KeyPressEventArgs(ChrW(13)))
             Assert.Equal({130, 130}, {pd.Zoom, fv.Zoom})
             ' Fit Width fills the width (less the margin) with the page, Fit Height the height.
-            Menu(mf, "View", "Fit Width")
+            ClickMenu(mf, "View", "Fit Width")
             Assert.InRange(Px(pd, 12240, 0).X - Px(pd, 0, 0).X, pd.ClientSize.Width - 60, pd.ClientSize.Width - 30)
-            Menu(mf, "View", "Fit Height")
+            ClickMenu(mf, "View", "Fit Height")
             Assert.InRange(Px(pd, 0, 15840).Y - Px(pd, 0, 0).Y, pd.ClientSize.Height - 60, pd.ClientSize.Height - 30)
-            Menu(mf, "View", "Zoom In")
-            Menu(mf, "View", "Center")
+            ClickMenu(mf, "View", "Zoom In")
+            ClickMenu(mf, "View", "Center")
             Assert.InRange(Px(pd, 6120, 7920).X - pd.ClientSize.Width \ 2, -2, 2)
-            Menu(mf, "View", "Fit Window")
+            ClickMenu(mf, "View", "Fit Window")
             Assert.Equal(fv.Zoom, pd.Zoom)
 
             For Each strItem As String In {"Grid", "Guidelines", "Snap to Grid", "Rulers"}
-                Menu(mf, "View", strItem)
+                ClickMenu(mf, "View", strItem)
             Next
             Assert.Equal({True, True, True, True, True}, {pd.ShowGrid, pd.ShowGuidelines, pd.SnapToGrid, pd.ShowHorizontalRuler, pd.ShowVerticalRuler})
             Assert.True(mf.MnuItmViewRulers.Checked)
@@ -261,7 +262,7 @@ Public Class CanvasViewTests
                                       d.CBSpacing.SelectedIndex = 5
                                       d.BtnOK.PerformClick()
                                   End Sub)
-            Menu(mf, "View", "Grid and Ruler Settings")
+            ClickMenu(mf, "View", "Grid and Ruler Settings")
             Assert.Equal(1, units) ' centimetres
             Assert.Equal({polMeasurementUnits.polInches, polMeasurementUnits.polInches}, {pd.RulerMeasurementUnits, fv.Form.RulerUnits})
             Assert.Equal({720 * 10000, 720 * 10000}, {pd.HorizontalGrid, pd.VerticalGrid})
@@ -275,7 +276,7 @@ Public Class CanvasViewTests
             Assert.Equal("1/2", spacing)
 
             ' Shapes drawn snap to the half-inch grid, and the settings go with the form.
-            Menu(mf, "Insert", "Rectangle")
+            ClickMenu(mf, "Insert", "Rectangle")
             Drag(pd, 1500, 1300, 2100, 2300)
             Dim s As Shape = pd.ActivePage.Selection.ShapeRange.Item(1)
             Assert.Equal({1440, 1440, 2160, 2160}, {s.Left, s.Top, s.Right, s.Bottom})
@@ -339,7 +340,7 @@ Public Class CanvasViewTests
                                       d.UcTabOrder1.BtnSortByPosition.PerformClick()
                                       d.BtnOK.PerformClick()
                                   End Sub)
-            Menu(mf, "Form", "Tab Order")
+            ClickMenu(mf, "Form", "Tab Order")
             Assert.Equal({"Field", "Field_2", "Field_3"}, listed)
             Assert.Equal({"Field_2", "Field", "Field_3"}, moved)
             ' Top to bottom: the last field placed stands highest.
@@ -351,12 +352,12 @@ Public Class CanvasViewTests
     Public Sub PageOrderKeepsEachPageWithItsDrawingAndFields()
         Using mf As MainForm = StartDesigner()
             Dim fv As FormView = NewForm(mf)
-            Menu(mf, "Insert", "Rectangle")
+            ClickMenu(mf, "Insert", "Rectangle")
             Drag(fv.PDCtl, 1440, 1440, 2880, 2880)
             AddFields(fv, 1)
-            Menu(mf, "Page", "Insert Page Last")
+            ClickMenu(mf, "Page", "Insert Page Last")
             Dim b As MFFormControl = AddFields(fv, 1)(0)
-            Menu(mf, "Page", "Insert Page Last")
+            ClickMenu(mf, "Page", "Insert Page Last")
             ' The first page may not move while the form is locked.
             fv.Form.FormLock.IsLocked = True
             CType(fv.Form.Pages(0), MFFormPage).FormLock_LockPageOrder = True
@@ -367,16 +368,16 @@ Public Class CanvasViewTests
                                           d.btnUp.PerformClick()
                                           d.BtnOK.PerformClick()
                                       End Sub)
-            Menu(mf, "Page", "Page Order")
+            ClickMenu(mf, "Page", "Page Order")
             Assert.Equal({"Page 1 - locked", "Page 2", "Page 3"}, listed)
             Assert.Equal({"Page 1", "Page 3", "Page 2"}, PageNames(fv))
             Assert.Equal(0, fv.PageNum)
             Assert.Equal(2, fv.PDCtl.ActivePage.Shapes.Count)
 
             ' A field clicked on the moved page is its own in the field list.
-            Menu(mf, "View", "Next Page")
-            Menu(mf, "View", "Next Page")
-            Menu(mf, "Insert", "Select")
+            ClickMenu(mf, "View", "Next Page")
+            ClickMenu(mf, "View", "Next Page")
+            ClickMenu(mf, "Insert", "Select")
             Click(fv.PDCtl, 10000, 10000)
             Click(fv.PDCtl, 2000, 1800)
             Assert.Same(b, fv.FieldList.SelectedNode?.Tag)
@@ -439,20 +440,6 @@ Friend Module CanvasInput
         Return ActiveView(mf)
     End Function
 
-    ' Designer.ClickMenu for menus that also hold items without text (a view's merged menu).
-    Friend Sub Menu(ByVal mf As MainForm, ByVal ParamArray path() As String)
-        Dim items As ToolStripItemCollection = CType(mf.MenuBar1, MenuStrip).Items
-        Dim it As ToolStripMenuItem = Nothing
-        For Each strText As String In path
-            it = items.OfType(Of ToolStripMenuItem)().First(Function(x) If(x.Text, "").Replace("&", "").TrimEnd("."c) = strText)
-            it.ShowDropDown()
-            items = it.DropDownItems
-        Next
-        it.HideDropDown()
-        it.PerformClick()
-        Application.DoEvents()
-    End Sub
-
     ' A command of a view's own menus (the canvas context menu).
     Friend Sub Ctx(ByVal it As TD.SandBar.ToolbarItemBase)
         CType(GetType(TD.SandBar.ToolbarItemBase).GetField("Item", NP).GetValue(it), ToolStripItem).PerformClick()
@@ -474,14 +461,6 @@ Friend Module CanvasInput
                                  If bOK Then f.DialogResult = DialogResult.OK
                              End Sub
         tmr.Start()
-    End Sub
-
-    ' Picks a file in the next file dialog: its name typed into the name box, then Open.
-    Friend Sub OnFileDialog(ByVal strFile As String)
-        OnCommon(Of FileDialog)(Sub(d)
-                                    CType(GetType(FileDialog).GetField("fileNameComboBox", NP).GetValue(d), ComboBox).Text = strFile
-                                    CType(GetType(FileDialog).GetField("openSaveButton", NP).GetValue(d), Button).PerformClick()
-                                End Sub, False)
     End Sub
 
     Friend Function Px(ByVal pd As AxPOLARDraw, ByVal x As Integer, ByVal y As Integer) As Point

@@ -263,6 +263,7 @@ Partial Public Class FormView
 
     Public Sub ExportHTMLForm(ByRef filename As String)
         Dim html As New HTMLForm
+        CommitVectorRepresentations()
         If Not html.Export(filename, m_form, m_scratchPD, m_form.DPrefs) Then
             MFDMsgBox(rm.GetString("Err_HTMLFormExportFailed"))
         End If
@@ -473,6 +474,7 @@ Partial Public Class FormView
     ''' <returns>True if successful; false otherwise</returns>
     ''' <remarks></remarks>
     Public Function ExportMFForm(ByRef filename As String, wpfExport As Boolean) As Boolean
+        CommitVectorRepresentations() ' the pages are written from their stored drawings
         Dim frmStatus As New FrmUploadStatus
         frmStatus.Owner = Me
         frmStatus.Show()

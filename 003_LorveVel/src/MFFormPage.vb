@@ -421,7 +421,7 @@ Imports TalroVel.MiForms
 				bm.Save(memStream, System.Drawing.Imaging.ImageFormat.Png)
 				bm.Dispose()
 
-				strXmlBackground = Convert.ToBase64String(memStream.GetBuffer())
+				strXmlBackground = Convert.ToBase64String(memStream.ToArray())
 
 				' This is pixels per centimetre, which matches the centimetre SIZE values. For
 				' example, 200 dpi gives 78.74.

@@ -924,7 +924,8 @@ Namespace POLARDRAW20Lib
             End Get
         End Property
 
-        ' Puts the shapes into one new group at the place of the topmost one; the group is selected.
+        ' Puts the shapes into one new group at the place of the topmost one; the group takes its
+        ' members' place in the selection, other selected shapes stay selected.
         Public Function Group() As Shape
             Dim kids = P.m_shapes.Where(Function(s) L.Contains(s)).ToList()
             If kids.Count = 0 Then Return Nothing
@@ -935,7 +936,7 @@ Namespace POLARDRAW20Lib
             For Each k In kids : P.m_shapes.Remove(k) : Next
             P.m_shapes.Insert(Math.Max(0, at), g)
             g.Link(P, Nothing)
-            P.m_sel.Clear() : P.m_sel.Add(g)
+            If P.m_sel.RemoveAll(Function(s) kids.Contains(s)) > 0 Then P.m_sel.Add(g)
             P.Redraw()
             Return g
         End Function

@@ -370,12 +370,15 @@ Namespace TalroVel.MiForms.Validation
         GetType(OpTuple), GetType(NumericOpTuple), GetType(StringOpTuple), GetType(DateOpTuple), GetType(ArrayList)}
       For Each a In AppDomain.CurrentDomain.GetAssemblies()
         If a.IsDynamic Then Continue For
+        Dim ts As Type()
         Try
-          For Each t In a.GetTypes()
-            If t.IsSubclassOf(GetType(ValidationRule)) Then l.Add(t)
-          Next
-        Catch ex As Reflection.ReflectionTypeLoadException
+          ts = a.GetTypes()
+        Catch ex As Reflection.ReflectionTypeLoadException ' e.g. the designer's WPF window under Mono: the rest still counts
+          ts = ex.Types
         End Try
+        For Each t In ts
+          If t IsNot Nothing AndAlso t.IsSubclassOf(GetType(ValidationRule)) Then l.Add(t)
+        Next
       Next
       Return l
     End Function

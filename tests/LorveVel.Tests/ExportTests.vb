@@ -1,0 +1,115 @@
+Imports System.IO
+Imports System.Xml
+Imports LorveVel
+
+<Collection("Designer")>
+Public Class ExportTests
+    Private Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Work, "Export")).FullName
+
+    ' A two-page form with a field of every type, a required rule, a datapath and a picture,
+    ' placed through the view's own add methods with their dialogs skipped.
+    Private Shared Function BuildForm(ByVal mf As MainForm) As FormView
+        OnDialog(Of MFFormProp)(Sub(dlg)
+                                    dlg.TBName.Text = "Export"
+                                    dlg.TBDescription.Text = "Export test"
+                                    dlg.BtnOK.PerformClick()
+                                End Sub)
+        ClickMenu(mf, "File", "New")
+        Dim fv As FormView = ActiveView(mf)
+        Dim ctg As New MFCTextGroup With {.Name = "LastName", .Caption = "Last name", .Template = "10X", .SizeX = 400, .SizeY = 400, .Inset = 20}
+        fv.AddCTextGroup(1000, 1000, ctg, True)
+        Dim cbg As New MFCheckboxGroup With {.Name = "Sex", .Caption = "Sex", .Mutex = True, .SizeX = 300, .SizeY = 300, .Inset = 20}
+        For Each v As String In {"M", "F"}
+            cbg.Checkboxes.Add(New MFCheckbox With {.Name = "Sex_" & v, .Caption = v, .Value = v, .ShowCaption = True})
+        Next
+        fv.AddCheckboxGroup(1000, 2500, cbg, True, 2)
+        Dim pl As New MFPicklist With {.Caption = "Colour"}
+        For Each v As String In {"Red", "Blue"}
+            Dim t As New MFPicklistValueTuple
+            t.Tuples.Add(New MFPicklistValueTupleItem With {.Value = v})
+            pl.ValueTuples.Add(t)
+        Next
+        Dim y As Integer = 4000
+        For Each c As MFFormControl In New MFFormControl() {New MFFreeform, pl, New MFInkEdit, New MFStatic, New MFHotspot}
+            fv.AddBasicShape(c, c.GetType().Name.Substring(2), 1000, y, 5000, y + 800, True, True)
+            y += 1200
+        Next
+        fv.InsertPage(FormView.PageInsertType.Last)
+        y = 1000
+        For Each c As MFFormControl In New MFFormControl() {New MFBarcode, New MFImageAnnotation, New MFAudioAnnotation, New MFGrid, New MFRegion, New MFHidden, New MFGPS}
+            fv.AddBasicShape(c, c.GetType().Name.Substring(2), 1000, y, 5000, y + 800, True, True)
+            y += 1200
+        Next
+        Dim strPic As String = Path.Combine(Dir, "export.png")
+        Using bm As New Bitmap(96, 48)
+            Using g As Graphics = Graphics.FromImage(bm)
+                g.Clear(Color.Red)
+            End Using
+            bm.Save(strPic, Imaging.ImageFormat.Png)
+        End Using
+        fv.AddPicture(6000, 1000, strPic)
+        fv.Form.ValidationRules.Add(MFValidationRule.NewRequiredRule(ctg))
+        Dim dp As New MFDatapath With {.Name = "Records", .Type = MFDatapath.DPType.DPStatic}
+        dp.Datamaps.Add(New MFDatamap With {.MiField = "LastName", .CustField = "Surname"})
+        fv.Form.Datapaths.Add(dp)
+        Return fv
+    End Function
+
+    ' Runs the action with the background resolutions of the Options dialog set to strRes.
+    Private Shared Sub WithBackgroundResolutions(ByVal strRes As String, ByVal action As Action)
+        Dim key As Microsoft.Win32.RegistryKey = RegMgr.OpenOrCreateMFDSubKey("")
+        Dim old As Object = key.GetValue("BackgroundResolutions")
+        key.SetValue("BackgroundResolutions", strRes)
+        Try
+            action()
+        Finally
+            key = RegMgr.OpenOrCreateMFDSubKey("")
+            If old Is Nothing Then key.DeleteValue("BackgroundResolutions", False) Else key.SetValue("BackgroundResolutions", old)
+        End Try
+    End Sub
+
+    Private Shared Function Names(ByVal page As XmlNode) As String
+        Return String.Join(",", page.SelectNodes("*[@NAME]").Cast(Of XmlNode).Select(Function(n) n.Name & ":" & n.Attributes("NAME").Value))
+    End Function
+
+    <Fact>
+    Public Sub ExportMFTWritesEveryPageControlAndBackground()
+        Dim strFile As String = Path.Combine(Dir, "export.mft")
+        File.Delete(strFile)
+        WithBackgroundResolutions("72,150", Sub()
+                                                Using mf As MainForm = StartDesigner()
+                                                    Assert.True(BuildForm(mf).ExportMFForm(strFile, False))
+                                                End Using
+                                            End Sub)
+        Assert.Equal(AscW("<"c), CInt(File.ReadAllBytes(strFile)(0))) ' UTF-8 with no BOM
+        Dim doc As New XmlDocument()
+        doc.Load(strFile)
+        Dim root As XmlElement = doc.DocumentElement
+        Assert.Equal("MI-FORM", root.Name)
+        Assert.Equal("Export", root.GetAttribute("NAME"))
+        Assert.Contains("LastName", root.SelectSingleNode("VR").InnerText)
+        Assert.Equal("Surname", root.SelectSingleNode("DATAPATH[@NAME='Records']/DATAMAP[@MI_FIELD='LastName']/@CUST_FIELD").Value)
+        Dim script As XmlNode = root.SelectSingleNode("SCRIPT[@COMPILED='YES']")
+        Assert.Equal("MZ", Text.Encoding.ASCII.GetString(Convert.FromBase64String(script.LastChild.Value), 0, 2))
+        Dim pages As XmlNodeList = root.SelectNodes("PAGE")
+        Assert.Equal(2, pages.Count)
+        Assert.Equal("CTEXT_GROUP:LastName,CHECKBOX_GROUP:Sex,FREEFORM:Freeform,PICKLIST:Picklist,INKEDIT:InkEdit,STATIC:Static,HOTSPOT:Hotspot", Names(pages(0)))
+        Assert.Equal("BARCODE:Barcode,IMAGE_ANNOTATION:ImageAnnotation,AUDIO_ANNOTATION:AudioAnnotation,GRID:Grid,REGION:Region,HIDDEN:Hidden,GPS:GPS", Names(pages(1)))
+        Assert.Equal(2, pages(0).SelectNodes("CHECKBOX_GROUP/CHECKBOX").Count)
+        For Each page As XmlNode In pages
+            Dim svg As String = Text.Encoding.UTF8.GetString(Convert.FromBase64String(page.SelectSingleNode("BACKGROUND_VECTOR_IMAGE[@TYPE='SVG']").InnerText))
+            Assert.StartsWith("<svg", svg)
+            Dim bgs As XmlNodeList = page.SelectNodes("BACKGROUND_IMAGE")
+            Assert.Equal({"28.35", "59.06"}, bgs.Cast(Of XmlNode).Select(Function(n) n.Attributes("RESOLUTION").Value))
+            For Each bg As XmlNode In bgs
+                Dim png() As Byte = Convert.FromBase64String(bg.InnerText)
+                Using bm As New Bitmap(New MemoryStream(png))
+                    Assert.Equal(CInt(8.5 * CDbl(bg.Attributes("RESOLUTION").Value) * 2.54), bm.Width, 1)
+                End Using
+                ' The PNG ends with its IEND chunk, with nothing after it.
+                Assert.Equal({&HAE, &H42, &H60, &H82}, png.Skip(png.Length - 4).Select(Function(b) CInt(b)))
+            Next
+        Next
+        Assert.Contains(">Last name</text>", Text.Encoding.UTF8.GetString(Convert.FromBase64String(pages(0).SelectSingleNode("BACKGROUND_VECTOR_IMAGE").InnerText)))
+    End Sub
+End Class

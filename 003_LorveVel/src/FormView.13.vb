@@ -102,6 +102,7 @@ Partial Public Class FormView
         Catch ex As Exception ' no gdi32 GetDeviceCaps off Windows: no hard margins, dpi of the DC's Graphics
             Dim gDC As Graphics = Graphics.FromHdc(hDC)
             xres = gDC.DpiX : yres = gDC.DpiY : xPixPerMM = 1 : yPixPerMM = 1
+            GC.SuppressFinalize(gDC) ' libgdiplus may hand back the printing Graphics itself, which its owner frees
         End Try
         xdpi = Math.Ceiling(xres / xPixPerMM)
         ydpi = Math.Ceiling(yres / yPixPerMM)
@@ -164,6 +165,7 @@ Partial Public Class FormView
         Dim endpage As Integer
         ' Everything from here to ReleaseHdc works on the raw device context.
         Dim hDC As System.IntPtr = g.GetHdc()
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then g.ReleaseHdc(hDC) ' libgdiplus: a printing Graphics is its own DC, unusable until released
         Dim Left As Integer
         Dim Top As Integer
         Dim Right As Integer
@@ -190,7 +192,7 @@ Partial Public Class FormView
             m_scratchPD.PrintToHDC(hDC.ToInt64, xdpi)
             m_scratchPD.EnableRendering = False
         End If
-        g.ReleaseHdc(hDC)
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then g.ReleaseHdc(hDC)
 
         ' rempages comes from GetPrintRange. When it reaches zero the job ends and the counter
         ' returns to 0 for the next job.

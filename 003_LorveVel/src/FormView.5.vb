@@ -694,6 +694,7 @@ ErrHandler:
         PBSaveIcon.Visible = True
         PBSaveIcon.Update()
 
+        CommitVectorRepresentations() ' the pages print from their stored drawings
         'Print the form to a PostScript file through the Acrobat print driver
         m_PrintDoc.PrintController = New StandardPrintController()
         m_PrintDoc.PrinterSettings.PrinterName = Globals.AcrobatPrintDriverName
@@ -763,7 +764,7 @@ ErrHandler:
             strResult = strFilename
         Catch ex As Exception
             frmStatus.Close()
-            Globals.MFDMsgBox(String.Format(Globals.rm.GetString("Err_FileToPDFFailed_IO"), strFilename), MsgBoxStyle.Critical)
+            Globals.MFDMsgBox(String.Format(Globals.rm.GetString("Err_FileToPDFFailed_IO"), strPDFFile, strFilename, ex.Message), MsgBoxStyle.Critical)
             Utils.DumpException(ex)
             PBSaveIcon.Visible = False
             Cursor.Current = Cursors.Default

@@ -41,7 +41,7 @@ Partial Public Class FormView
             Try
                 System.IO.File.Copy(strDLDfile, strFilename, True)
             Catch ioexcp As IO.IOException
-                MFDMsgBox(String.Format(rm.GetString("Err_FileToPDFFailed_IO"), strFilename), MsgBoxStyle.Critical)
+                MFDMsgBox(String.Format(rm.GetString("Err_FileToPDFFailed_IO"), strDLDfile, strFilename, ioexcp.Message), MsgBoxStyle.Critical)
                 DumpException(ioexcp)
                 Exit Sub
             Catch excp As Exception

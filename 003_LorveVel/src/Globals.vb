@@ -77,7 +77,7 @@ Module Globals
     Public WhiteColor As Color = Color.White
 
     Public PrefillDelimiter As String = "MIFORMSPREFILL_DO_NOT_ALTER_UNDER_PENALTY_OF_NOT_WORKING"
-    Public AcrobatPrintDriverName As String = "Adobe PDF"
+    Public AcrobatPrintDriverName As String = If(Environment.OSVersion.Platform = PlatformID.Win32NT, "Adobe PDF", "Adobe_PDF") ' CUPS queue names have no spaces
 
     Public Const SchemaUnboundedValue As Double = 7.922816251426434E+28
     Public Const TwipsPerPoint As Integer = 20

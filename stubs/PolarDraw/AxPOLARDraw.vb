@@ -418,9 +418,25 @@ Namespace AxPOLARDRAW20Lib
         End Function
 
         ' The page's printable shapes onto a device context at the given resolution.
+        ' libgdiplus hands back a printing Graphics as its own DC. Its PostScript text comes out
+        ' misplaced, so the page goes onto it as a picture at the given resolution; that Graphics
+        ' keeps its state and is left to its owner.
         Public Sub PrintToHDC(hdc As Long, dpi As Integer)
-            Using g = Graphics.FromHdc(New IntPtr(hdc))
+            Dim g = Graphics.FromHdc(New IntPtr(hdc)), own = g.GetHdc()
+            g.ReleaseHdc(own)
+            If own.ToInt64() <> hdc Then
                 RenderTo(g, dpi)
+                g.Dispose()
+                Return
+            End If
+            GC.SuppressFinalize(g)
+            Dim sz = m_page.PageSize
+            Using bm As New Bitmap(Math.Max(1, CInt(sz.Width * dpi / 1440.0)), Math.Max(1, CInt(sz.Height * dpi / 1440.0))), gb = Graphics.FromImage(bm)
+                RenderTo(gb, dpi)
+                Dim st = g.Save()
+                g.PageUnit = GraphicsUnit.Pixel
+                g.DrawImage(bm, 0, 0, bm.Width, bm.Height)
+                g.Restore(st)
             End Using
         End Sub
 

@@ -55,6 +55,41 @@ Public Class ExportTests
         Return fv
     End Function
 
+    ' ClickMenu for when a view is open: the maximized view's system-menu item has no text.
+    Private Shared Sub Menu(ByVal mf As MainForm, ByVal ParamArray path() As String)
+        For Each it As ToolStripItem In CType(mf.MenuBar1, MenuStrip).Items
+            If it.Text Is Nothing Then it.Text = ""
+        Next
+        ClickMenu(mf, path)
+    End Sub
+
+    ' Runs the action on the next common dialog of type T (Mono shows it in a private form whose
+    ' owner field is the dialog), from the dialog's own message loop.
+    Private Shared Sub OnCommonDialog(Of T As CommonDialog)(ByVal action As Action(Of T, Form))
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f As Form In Application.OpenForms
+                                     Dim fi As Reflection.FieldInfo = f.GetType().GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                     Dim dlg As T = If(fi Is Nothing OrElse Not f.Visible, Nothing, TryCast(fi.GetValue(f), T))
+                                     If dlg Is Nothing Then Continue For
+                                     tmr.Stop()
+                                     tmr.Dispose()
+                                     action(dlg, f)
+                                     Return
+                                 Next
+                             End Sub
+        tmr.Start()
+    End Sub
+
+    ' Types the file name into the next save dialog and clicks Save.
+    Private Shared Sub OnSaveDialog(ByVal strFile As String)
+        OnCommonDialog(Of SaveFileDialog)(Sub(dlg, f)
+                                               Dim cb As ComboBox = CType(GetType(FileDialog).GetField("fileNameComboBox", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg), ComboBox)
+                                               cb.Text = strFile
+                                               CType(f.AcceptButton, Button).PerformClick()
+                                           End Sub)
+    End Sub
+
     ' Runs the action with the background resolutions of the Options dialog set to strRes.
     Private Shared Sub WithBackgroundResolutions(ByVal strRes As String, ByVal action As Action)
         Dim key As Microsoft.Win32.RegistryKey = RegMgr.OpenOrCreateMFDSubKey("")
@@ -111,5 +146,45 @@ Public Class ExportTests
             Next
         Next
         Assert.Contains(">Last name</text>", Text.Encoding.UTF8.GetString(Convert.FromBase64String(pages(0).SelectSingleNode("BACKGROUND_VECTOR_IMAGE").InnerText)))
+    End Sub
+
+    <Fact>
+    Public Sub ExportPDFFormPrintsThePagesAndHandsTheFieldsToAcrobat()
+        Dim strFile As String = Path.Combine(Dir, "export.pdf")
+        File.Delete(strFile)
+        AFORMAUTLib.AFormApp.AllFields.Clear()
+        Using mf As MainForm = StartDesigner()
+            BuildForm(mf)
+            OnSaveDialog(strFile)
+            Menu(mf, "File", "Export", "PDF Form")
+        End Using
+        ' The pages as printed to the stand-in PDF printer and distilled.
+        Using doc As PdfSharp.Pdf.PdfDocument = PdfSharp.Pdf.IO.PdfReader.Open(strFile, PdfSharp.Pdf.IO.PdfDocumentOpenMode.Import)
+            Assert.Equal(2, doc.PageCount)
+        End Using
+        Assert.True(Acrobat.AcroApp.Visible)
+        Dim fields = AFORMAUTLib.AFormApp.AllFields
+        Assert.Equal("LastName:text,Sex:radiobutton,Sex:radiobutton,Freeform:text,Picklist:combobox,InkEdit:text,Static:text",
+                     String.Join(",", fields.Select(Function(f) f.Name & ":" & f.Type)))
+        Assert.All(fields, Sub(f) Assert.Equal(0S, f.Page))
+        ' The text boxes start 1000 twips from the left and below 1000 twips from the top of an 11
+        ' inch page, in points from the bottom left.
+        Assert.Equal(50.0F, fields(0).Left)
+        Assert.InRange(fields(0).Top, 700.0F, 742.0F)
+        Assert.Equal({"M", "F"}, CType(fields(2).ExportValues, String()))
+        Assert.Equal({"Red", "Blue"}, CType(fields(4).ListItems, Object()).Cast(Of String)())
+    End Sub
+
+    ' Err_FileToPDFFailed_IO has three places, and the copy to the chosen file filled only one.
+    <Fact>
+    Public Sub ExportPDFReportsAFileItCannotWrite()
+        Dim strFile As String = Path.Combine(Dir, "missing", "export.pdf")
+        Dim texts As New List(Of String)
+        Using mf As MainForm = StartDesigner()
+            BuildForm(mf)
+            OnMessageBox(DialogResult.OK, texts)
+            Assert.Equal("", ActiveView(mf).ExportPDF(False, False, False, strFile))
+        End Using
+        Assert.Contains("'" & strFile & "'", texts.Single())
     End Sub
 End Class

@@ -93,7 +93,7 @@ Public Class HTMLForm
         If xctl.Mutex = True Then
             For i = 0 To xctl.Checkboxes.Count - 1
                 xcb = xctl.Checkboxes(i)
-                xfw.WriteLine("<INPUT TYPE=""radio"" NAME=""" & xctl.Name & """VALUE=""" & xcb.Value & """> " & xcb.Caption)
+                xfw.WriteLine("<INPUT TYPE=""radio"" NAME=""" & xctl.Name & """ VALUE=""" & xcb.Value & """> " & xcb.Caption)
 
             Next
         Else

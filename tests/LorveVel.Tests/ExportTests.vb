@@ -187,4 +187,30 @@ Public Class ExportTests
         End Using
         Assert.Contains("'" & strFile & "'", texts.Single())
     End Sub
+    <Fact>
+    Public Sub ExportHTMLFormAndFieldReportWriteTheFields()
+        Dim strHtml As String = Path.Combine(Dir, "export.html"), strReport As String = Path.Combine(Dir, "export.txt")
+        File.Delete(strHtml)
+        File.Delete(strReport)
+        Using mf As MainForm = StartDesigner()
+            BuildForm(mf)
+            OnSaveDialog(strHtml)
+            Menu(mf, "File", "Export", "HTML Form")
+            OnSaveDialog(strReport)
+            Menu(mf, "File", "Export", "Field Report")
+        End Using
+        Dim html As String = File.ReadAllText(strHtml)
+        Assert.StartsWith("<FORM METHOD=""POST""", html)
+        For Each strField As String In {"<INPUT NAME=""LastName"" MAXLENGTH=""10"" VALUE="""">",
+                                        "<INPUT TYPE=""radio"" NAME=""Sex"" VALUE=""F""> F",
+                                        "<TEXTAREA NAME=""Freeform"" WRAP=""virtual""",
+                                        "<OPTION VALUE=""Blue""> Blue",
+                                        "<INPUT TYPE=""hidden"" NAME=""Hidden"" VALUE="""">"}
+            Assert.Contains(strField, html)
+        Next
+        Dim lines() As String = File.ReadAllLines(strReport)
+        Assert.Equal(15, lines.Length)
+        Assert.Equal("1" & vbTab & "Picklist" & vbTab & "Picklist" & vbTab & "Colour" & vbTab & "Picklist Source", lines(4))
+        Assert.Equal("2" & vbTab & "GPS" & vbTab & "GPS" & vbTab & vbTab, lines(14))
+    End Sub
 End Class

@@ -213,4 +213,49 @@ Public Class ExportTests
         Assert.Equal("1" & vbTab & "Picklist" & vbTab & "Picklist" & vbTab & "Colour" & vbTab & "Picklist Source", lines(4))
         Assert.Equal("2" & vbTab & "GPS" & vbTab & "GPS" & vbTab & vbTab, lines(14))
     End Sub
+    ' Print goes to the default printer, the stand-in PDF printer that writes each job into ~/PDF.
+    <Fact>
+    Public Sub PrintPreviewPageSetupAndPrintRunOnThePrinter()
+        Dim strOut As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+        Dim dtStart As Date = Date.Now.AddSeconds(-1)
+        Dim nPreviewPages As Integer = -1
+        Using mf As MainForm = StartDesigner()
+            Dim fv As FormView = BuildForm(mf)
+            OnDialog(Of PrintPreviewDialog)(Sub(dlg)
+                                                Application.DoEvents()
+                                                Dim infos As Array = CType(GetType(PrintPreviewControl).GetField("page_infos", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg.PrintPreviewControl), Array)
+                                                nPreviewPages = If(infos Is Nothing, 0, infos.Length)
+                                                dlg.Close()
+                                            End Sub)
+            Menu(mf, "File", "Print Preview")
+            Assert.Equal(2, nPreviewPages)
+
+            OnCommonDialog(Of PageSetupDialog)(Sub(dlg, f)
+                                                    CType(GetType(PageSetupDialog).GetField("radio_landscape", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg), RadioButton).Checked = True
+                                                    CType(f.AcceptButton, Button).PerformClick()
+                                                End Sub)
+            Menu(mf, "File", "Page Setup")
+            Assert.True(fv.PDCtl.ActivePage.Landscape)
+            Assert.NotEqual("", CType(fv.Form.Pages(fv.Form.PageNum), MFFormPage).PaperSizeName)
+
+            OnCommonDialog(Of PrintDialog)(Sub(dlg, f) CType(f.AcceptButton, Button).PerformClick())
+            Menu(mf, "File", "Print")
+        End Using
+        ' The job's PDF, once cups-pdf has finished writing it.
+        Dim nPages As Integer = 0
+        Dim pdf As FileInfo = Nothing
+        For i As Integer = 1 To 200
+            pdf = New DirectoryInfo(strOut).GetFiles("*.pdf").Where(Function(x) x.LastWriteTime >= dtStart).FirstOrDefault()
+            Try
+                Using doc As PdfSharp.Pdf.PdfDocument = PdfSharp.Pdf.IO.PdfReader.Open(pdf.FullName, PdfSharp.Pdf.IO.PdfDocumentOpenMode.Import)
+                    nPages = doc.PageCount
+                End Using
+                Exit For
+            Catch ex As Exception
+                Threading.Thread.Sleep(100)
+            End Try
+        Next
+        Assert.Equal(2, nPages)
+        pdf.Delete()
+    End Sub
 End Class

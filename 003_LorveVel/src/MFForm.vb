@@ -2047,7 +2047,7 @@ Public Class MFForm
                     xfile.WriteEndElement() 'ANOTO_PATTERN_MAP
                 Next i
 
-                If xAI.PadData <> """" Then
+                If xAI.PadData <> "" Then
                     xfile.WriteStartElement("ANOTO_PAD_FILE")
 
                     ' Equal fourth octets write a single address; otherwise a range on the fourth

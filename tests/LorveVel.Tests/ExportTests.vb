@@ -111,9 +111,15 @@ Public Class ExportTests
     Public Sub ExportMFTWritesEveryPageControlAndBackground()
         Dim strFile As String = Path.Combine(Dir, "export.mft")
         File.Delete(strFile)
+        Dim strWpf As String = Path.Combine(Dir, "export-wpf.mft")
+        File.Delete(strWpf)
         WithBackgroundResolutions("72,150", Sub()
                                                 Using mf As MainForm = StartDesigner()
-                                                    Assert.True(BuildForm(mf).ExportMFForm(strFile, False))
+                                                    BuildForm(mf)
+                                                    OnSaveDialog(strFile)
+                                                    Menu(mf, "File", "Export", "MFT Template")
+                                                    OnSaveDialog(strWpf)
+                                                    Menu(mf, "File", "Export", "WPF MFT Template")
                                                 End Using
                                             End Sub)
         Assert.Equal(AscW("<"c), CInt(File.ReadAllBytes(strFile)(0))) ' UTF-8 with no BOM
@@ -146,6 +152,25 @@ Public Class ExportTests
             Next
         Next
         Assert.Contains(">Last name</text>", Text.Encoding.UTF8.GetString(Convert.FromBase64String(pages(0).SelectSingleNode("BACKGROUND_VECTOR_IMAGE").InnerText)))
+        ' The WPF variant writes the same pages and fields.
+        Dim wpf As New XmlDocument()
+        wpf.Load(strWpf)
+        Assert.Equal(pages.Cast(Of XmlNode).Select(AddressOf Names), wpf.DocumentElement.SelectNodes("PAGE").Cast(Of XmlNode).Select(AddressOf Names))
+    End Sub
+
+    ' An Anoto range without pad data writes its pattern maps but no pad file.
+    <Fact>
+    Public Sub ExportMFTWritesNoPadFileForARangeWithoutPadData()
+        Dim strFile As String = Path.Combine(Dir, "anoto.mft")
+        Using mf As MainForm = StartDesigner()
+            Dim fv As FormView = BuildForm(mf)
+            fv.Form.AnotoInfo.Add(New MFAnotoInfo With {.BeginOct1 = 1, .BeginOct2 = 2, .BeginOct3 = 3, .BeginOct4 = 4, .EndOct4 = 5})
+            Assert.True(fv.ExportMFForm(strFile, False))
+        End Using
+        Dim doc As New XmlDocument()
+        doc.Load(strFile)
+        Assert.Equal(2, doc.SelectNodes("/MI-FORM/ANOTO_INFO/ANOTO_PATTERN_MAP").Count)
+        Assert.Empty(doc.SelectNodes("/MI-FORM/ANOTO_INFO/ANOTO_PAD_FILE"))
     End Sub
 
     <Fact>

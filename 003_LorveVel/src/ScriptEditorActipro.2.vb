@@ -95,9 +95,8 @@ Partial Public Class ScriptEditorActipro
         ' application root.
         m_pws.RegistryPath = RegMgr.m_strRootKey & "\ScriptEditor"
 
-        m_strAppPath = Application.ExecutablePath
-        ' Keeps the folder and drops the file name, e.g. "C:\Tools\App.exe" becomes "C:\Tools".
-        m_strAppPath = System.IO.Path.GetDirectoryName(m_strAppPath)
+        ' The program's folder, where the runtime assemblies the script compiles against sit (also when another process hosts the designer).
+        m_strAppPath = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(System.IO.Path.DirectorySeparatorChar)
     End Sub
 
 End Class

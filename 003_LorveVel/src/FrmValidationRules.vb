@@ -320,7 +320,7 @@ Public Class FrmValidationRules
         'First check that there are no missing references in the rules.
         Dim xMissingRef As String = ""
         Dim xRuleName As String = ""
-        If _xform.CheckValidationRuleFields(xRules, xMissingRef, xRuleName) = False Then
+        If _xform.CheckValidationRuleFields(xRules, xRuleName, xMissingRef) = False Then
             Dim xStr As String
             ' The missing reference fills {0} and the rule name fills {1} of the resource text.
             xStr = String.Format(rm.GetString("Err_ValidationRuleReference"), xMissingRef, xRuleName) 'Err_ValidationRuleReference

@@ -138,6 +138,23 @@ Namespace TalroVel.MiForms
                 m_strValue = If(v, "")
             End Set
         End Property
+
+        ' The value as a number (0 when it is none) and as a date, as the generated validation checks read it.
+        Public ReadOnly Property NumericValue() As Double
+            Get
+                Dim d As Double
+                Double.TryParse(Value, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, d)
+                Return d
+            End Get
+        End Property
+
+        Public ReadOnly Property DateTimeValue() As Date
+            Get
+                Dim d As Date
+                Date.TryParse(Value, d)
+                Return d
+            End Get
+        End Property
     End Class
 
     Public Class CTextField
@@ -204,6 +221,11 @@ Namespace TalroVel.MiForms
     Public Class ImageAnnotation
         Inherits FormControl
         Public Image As Drawing.Image
+        Public ReadOnly Property HasImage() As Boolean
+            Get
+                Return Image IsNot Nothing
+            End Get
+        End Property
         Public Sub SetImage(ByVal strFile As String)
             Image = New Drawing.Bitmap(Drawing.Image.FromFile(strFile))
         End Sub

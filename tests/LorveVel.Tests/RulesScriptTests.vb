@@ -1,0 +1,179 @@
+Imports System.IO
+Imports System.Reflection
+Imports LorveVel
+Imports TalroVel.MiForms.Validation
+
+' Jobs 16-18: validation rules, the VB script editor and the JavaScript of a form.
+<Collection("Designer")>
+Public Class RulesScriptTests
+    Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
+
+    ' ClickMenu of Designer.vb, passing over the text-less menu item a maximized view adds.
+    Private Shared Sub Menu(ByVal mf As MainForm, ByVal ParamArray path() As String)
+        Dim items As ToolStripItemCollection = CType(mf.MenuBar1, MenuStrip).Items
+        Dim it As ToolStripMenuItem = Nothing
+        For Each strText As String In path
+            it = items.OfType(Of ToolStripMenuItem)().First(Function(x) If(x.Text, "").Replace("&", "").TrimEnd("."c) = strText)
+            it.ShowDropDown()
+            items = it.DropDownItems
+        Next
+        it.HideDropDown()
+        it.PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ' Calls a control's protected event raiser (OnDoubleClick, OnMouseDown, ...).
+    Private Shared Sub Raise(ByVal c As Control, ByVal strWhat As String, ByVal e As EventArgs)
+        c.GetType().GetMethod(strWhat, Flags, Nothing, {e.GetType()}, Nothing).Invoke(c, {e})
+    End Sub
+
+    Private Shared Function Field(Of T)(ByVal o As Object, ByVal strName As String) As T
+        Return CType(o.GetType().GetField(strName, Flags).GetValue(o), T)
+    End Function
+
+    Private Shared Function NewForm(ByVal mf As MainForm, ByVal strName As String) As FormView
+        OnDialog(Of MFFormProp)(Sub(dlg)
+                                    dlg.TBName.Text = strName
+                                    dlg.TBDescription.Text = strName
+                                    dlg.BtnOK.PerformClick()
+                                End Sub)
+        Menu(mf, "File", "New")
+        Return ActiveView(mf)
+    End Function
+
+    ' Insert > Hidden Field, a drag on the page, and the field's dialog.
+    Private Shared Sub PlaceHidden(ByVal mf As MainForm, ByVal strName As String, ByVal bRequired As Boolean, ByVal y As Integer)
+        Menu(mf, "Insert", "Hidden Field")
+        OnDialog(Of MFHiddenProp)(Sub(dlg)
+                                      dlg.MEFieldName.Text = strName
+                                      dlg.TBCaption.Text = strName
+                                      dlg.cbRequired.Checked = bRequired
+                                      dlg.BtnOK.PerformClick()
+                                  End Sub)
+        Dim pd As Control = ActiveView(mf).PDCtl
+        Raise(pd, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 100, y, 0))
+        Raise(pd, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 1, 300, y + 40, 0))
+        Raise(pd, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 300, y + 40, 0))
+        Application.DoEvents()
+    End Sub
+
+    ' Fills row n of an expression builder: field, the comparison shown as strCmp, and the value.
+    Private Shared Sub SetRow(ByVal xb As ExpBuilder.ExpBuilder, ByVal n As Integer, ByVal strField As String, ByVal strCmp As String, ByVal strValue As String)
+        Dim combos = xb.Controls.OfType(Of ComboBox)().ToList()
+        Dim fld = combos(3 * n + 1), cmp = combos(3 * n + 2)
+        fld.SelectedItem = fld.Items.Cast(Of Object)().First(Function(f) f.ToString() = strField)
+        cmp.SelectedItem = cmp.Items.Cast(Of Object)().First(Function(c) c.ToString() = strCmp)
+        xb.Controls.OfType(Of TextBox)().ToList()(n).Text = strValue
+    End Sub
+
+    Private Shared Function Builder(ByVal dlg As FrmValidationRules, ByVal strPart As String) As ExpBuilder.ExpBuilder
+        Return Field(Of ExpBuilder.ExpBuilder)(dlg, "_xBuilder" & strPart)
+    End Function
+
+    Private Shared Sub AddRule(ByVal dlg As FrmValidationRules, ByVal strDesc As String)
+        dlg._btnAdd.PerformClick()
+        dlg._tbShortDesc.Text = strDesc
+        dlg._tbLongDesc.Text = strDesc & "."
+    End Sub
+
+    <Fact>
+    Public Sub ValidationRulesDialogRulesSurviveReopenAndReachBothScripts()
+        Dim strFile As String = Path.Combine(Work, "rules.mfd")
+        Using mf As MainForm = StartDesigner()
+            Dim fv = NewForm(mf, "Rules")
+            PlaceHidden(mf, "Age", True, 100)
+            PlaceHidden(mf, "Weight", False, 200)
+            Dim shown As New List(Of String)
+            OnDialog(Of FrmValidationRules)(
+                Sub(dlg)
+                    For Each r In dlg._lbRules.Items : shown.Add(r.ToString()) : Next
+                    AddRule(dlg, "Weight given")
+                    SetRow(Builder(dlg, "Simple"), 0, "Weight", "is not empty", "")
+                    AddRule(dlg, "Adult weight")
+                    dlg._rbIfThen.Checked = True
+                    SetRow(Builder(dlg, "If"), 0, "Age", ">= (number)", "18")
+                    SetRow(Builder(dlg, "Then"), 0, "Weight", "> (number)", "40")
+                    AddRule(dlg, "Child weight")
+                    dlg._rbIfThenElse.Checked = True
+                    SetRow(Builder(dlg, "If"), 0, "Age", "< (number)", "18")
+                    SetRow(Builder(dlg, "Then"), 0, "Weight", "is set to (number)", "10")
+                    SetRow(Builder(dlg, "Else"), 0, "Weight", "is set to (number)", "[Age] * 2")
+                    dlg._btnUp.PerformClick()
+                    dlg._lbRules.SelectedIndex = 1
+                    OnMessageBox(DialogResult.Yes)
+                    dlg._btnDelete.PerformClick()
+                    dlg._btnOK.PerformClick()
+                End Sub)
+            Menu(mf, "Form", "Validation Rules")
+            Assert.Equal({"Age is required"}, shown)
+            Assert.Equal({"Age is required", "Child weight", "Adult weight"}, fv.Form.ValidationRules.Cast(Of MFValidationRule).Select(Function(r) r.ShortDescription))
+            Assert.True(fv.Dirty)
+
+            fv.SaveMFForm(strFile, False)
+            mf.HandleCommand(New String() {strFile})
+            Dim xform As MFForm = ActiveView(mf).Form
+            Dim rules = xform.ValidationRules.Cast(Of MFValidationRule).ToList()
+            Assert.Equal({ValidationRule.RuleTypeEnum.Simple, ValidationRule.RuleTypeEnum.IfThenElse, ValidationRule.RuleTypeEnum.IfThen}, rules.Select(Function(r) r.RuleType).ToArray())
+            Assert.Equal("[Age] < (number) 18", rules(1).IfExp.ToString())
+            Assert.Equal("[Weight] is set to (number) [Age] * 2", rules(1).ElseExp.ToString())
+            ' Saving regenerated both scripts' validation regions; the VB one compiles.
+            Dim vb As String = xform.Script.Source.Replace(vbCr, "")
+            Assert.Contains("bRes = (_Age.Value <> """")", vb)
+            Assert.Contains("If ((_Age.NumericValue >= 18)) Then" & vbLf & "                bRes = (_Weight.NumericValue > 40)", vb)
+            Assert.Contains("_Weight.Value = CStr(10)" & vbLf & "                Else" & vbLf & "                    _Weight.Value = CStr(_Age.NumericValue * 2)", vb)
+            Assert.Contains("Me.ValidationRule(""VR3"", bRes, ""Adult weight"", ""Adult weight."", New String() {""Age"",""Weight""}", vb)
+            Dim js As String = xform.ScriptJS.Source.Replace(vbCr, "")
+            Assert.Contains("function MFAutoValidate(triggeringField) {", js)
+            Assert.Contains("_Form.setValue('Weight',10);" & vbLf & "        } else {" & vbLf & "            _Form.setValue('Weight',_Form.getNumericValue('Age') * 2);", js)
+            Assert.Contains("bRes = (_Form.getNumericValue('Weight') > 40);", js)
+            Dim strDll As String = ""
+            Assert.True(xform.Script.Compile(xform, strDll, False))
+            Assert.True(File.Exists(strDll))
+            Directory.Delete(Path.GetDirectoryName(strDll), True)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RuleCopiedInOneFormPastesIntoAnotherAndItsFieldsAreChecked()
+        Using mf As MainForm = StartDesigner()
+            Dim fvA = NewForm(mf, "A")
+            PlaceHidden(mf, "Age", False, 100)
+            OnDialog(Of FrmValidationRules)(Sub(dlg)
+                                                AddRule(dlg, "Adult")
+                                                SetRow(Builder(dlg, "Simple"), 0, "Age", ">= (number)", "18")
+                                                dlg._btnOK.PerformClick()
+                                            End Sub)
+            Menu(mf, "Form", "Validation Rules")
+            Dim fvB = NewForm(mf, "B")
+            PlaceHidden(mf, "Weight", False, 100)
+
+            fvA.Activate()
+            OnDialog(Of FrmValidationRules)(Sub(dlg)
+                                                dlg._lbRules.SelectedIndex = 0
+                                                dlg._btnCopy.PerformClick()
+                                                dlg._btnPaste.PerformClick()
+                                                dlg._btnOK.PerformClick()
+                                            End Sub)
+            Menu(mf, "Form", "Validation Rules")
+            Assert.Equal({"Adult", "Copy of Adult"}, fvA.Form.ValidationRules.Cast(Of MFValidationRule).Select(Function(r) r.ShortDescription).ToArray())
+            Assert.NotSame(fvA.Form.ValidationRules(0), fvA.Form.ValidationRules(1))
+            Assert.Equal("(_Age.NumericValue >= 18)", Clipboard.GetText().Trim().Split({vbCrLf, vbLf}, StringSplitOptions.None)(1).Trim().Substring("bRes = ".Length))
+
+            ' Form B has no field Age: OK names the missing field and the rule, and leaves the form's rules as they were.
+            fvB.Activate()
+            Dim texts As New List(Of String)
+            Dim nPasted As Integer
+            OnDialog(Of FrmValidationRules)(Sub(dlg)
+                                                dlg._btnPaste.PerformClick()
+                                                nPasted = dlg._lbRules.Items.Count
+                                                OnMessageBox(DialogResult.OK, texts)
+                                                dlg._btnOK.PerformClick()
+                                                dlg._btnCancel.PerformClick()
+                                            End Sub)
+            Menu(mf, "Form", "Validation Rules")
+            Assert.Equal(1, nPasted)
+            Assert.Equal({"The field 'Age' used by the validation rule 'Adult' does not exist."}, texts)
+            Assert.Empty(fvB.Form.ValidationRules)
+        End Using
+    End Sub
+End Class

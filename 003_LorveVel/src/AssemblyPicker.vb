@@ -74,7 +74,7 @@ Public Class AssemblyPicker
             Dim AssemblyFolders As RegistryKey = Registry.LocalMachine. _
                           OpenSubKey("SOFTWARE\Microsoft\.NETFramework\AssemblyFolders")
 
-            For Each subKeyName As String In AssemblyFolders.GetSubKeyNames()
+            For Each subKeyName As String In If(AssemblyFolders?.GetSubKeyNames(), {}) ' the key is Windows' own
                 Dim subKey As RegistryKey = Registry.LocalMachine. _
                           OpenSubKey("SOFTWARE\Microsoft\.NETFramework\AssemblyFolders\" + subKeyName)
                 ' Each subkey's default value holds a folder path. A missing value or folder is
@@ -82,7 +82,7 @@ Public Class AssemblyPicker
                 ReadAssembliesFromDir(subKey.GetValue(""))
             Next
 
-            AssemblyFolders.Close()
+            AssemblyFolders?.Close()
         Else
             ' For Windows Mobile, only this folder is scanned, and the registry folders are
             ' ignored.
@@ -219,7 +219,7 @@ Public Class AssemblyPicker
     End Sub
 
     Private Sub BtnBrowse_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnBrowse.Click
-        Dim ofd As New Microsoft.Win32.OpenFileDialog()
+        Dim ofd As New OpenFileDialog() ' the WinForms dialog: the WPF one can't run everywhere
         ofd.Filter = Globals.rm.GetString("assembly_files")
 
         ofd.RestoreDirectory = True
@@ -229,7 +229,7 @@ Public Class AssemblyPicker
         End If
         ' The WPF OpenFileDialog returns a Nullable(Of Boolean), so a closed or cancelled dialog
         ' does not compare equal to True.
-        If ofd.ShowDialog() = True Then
+        If ofd.ShowDialog() = DialogResult.OK Then
             Try
                 ' Remove any earlier entry for the same file so browsing it again replaces it
                 ' instead of listing it twice. Exit For is required because removing from the

@@ -27,8 +27,11 @@ Public Class RulesScriptTests
         c.GetType().GetMethod(strWhat, Flags, Nothing, {e.GetType()}, Nothing).Invoke(c, {e})
     End Sub
 
+    ' A member by name: a field, or the property VB makes of a WithEvents field.
     Private Shared Function Field(Of T)(ByVal o As Object, ByVal strName As String) As T
-        Return CType(o.GetType().GetField(strName, Flags).GetValue(o), T)
+        Dim f = o.GetType().GetField(strName, Flags)
+        If f IsNot Nothing Then Return CType(f.GetValue(o), T)
+        Return CType(o.GetType().GetProperty(strName, Flags).GetValue(o), T)
     End Function
 
     Private Shared Function NewForm(ByVal mf As MainForm, ByVal strName As String) As FormView
@@ -174,6 +177,71 @@ Public Class RulesScriptTests
             Assert.Equal(1, nPasted)
             Assert.Equal({"The field 'Age' used by the validation rule 'Adult' does not exist."}, texts)
             Assert.Empty(fvB.Form.ValidationRules)
+        End Using
+    End Sub
+
+    Private Shared Function Nodes(ByVal nc As TreeNodeCollection) As IEnumerable(Of TreeNode)
+        Return nc.Cast(Of TreeNode)().SelectMany(Function(n) {n}.Concat(Nodes(n.Nodes)))
+    End Function
+
+    ' The line (1-based) of the editor's selection start.
+    Private Shared Function SelectedLine(ByVal ed As ActiproSoftware.SyntaxEditor.SyntaxEditor) As Integer
+        Return ed.Document.OffsetToPosition(ed.SelectedView.Selection.StartOffset).Line + 1
+    End Function
+
+    <Fact>
+    Public Sub ScriptEditorInsertsHandlersCompilesWithErrorLinesAndKeepsEdits()
+        Using mf As MainForm = StartDesigner()
+            Dim fv = NewForm(mf, "Script")
+            PlaceHidden(mf, "Age", True, 100)
+            fv.Dirty = False
+            Dim log As New List(Of String)
+            OnDialog(Of ScriptEditorActipro)(
+                Sub(dlg)
+                    Dim ed = Field(Of ActiproSoftware.SyntaxEditor.SyntaxEditor)(dlg, "editor")
+                    Dim tree = dlg.TreeView1
+                    Dim node = Nodes(tree.Nodes).First(Function(n) n.Text = "AfterOpen")
+                    log.Add("marked " & node.NodeFont.Bold)
+                    tree.SelectedNode = node
+                    Raise(tree, "OnDoubleClick", EventArgs.Empty)
+                    Raise(tree, "OnDoubleClick", EventArgs.Empty)
+                    log.Add("marked " & node.NodeFont.Bold)
+                    Dim strSig = "Public Sub Form_AfterOpen(ByVal e As AfterOpenEventArgs)"
+                    log.Add("stubs " & (ed.Document.Text.Split({strSig}, StringSplitOptions.None).Length - 1))
+                    log.Add("at body " & (SelectedLine(ed) = ed.Document.Text.Substring(0, ed.Document.Text.IndexOf(strSig)).Split(CChar(vbLf)).Length + 1))
+
+                    ed.Document.Text = ed.Document.Text.Replace(strSig, strSig & vbCrLf & "        Dim n As Integer = Undefined")
+                    Dim nLine = ed.Document.Text.Substring(0, ed.Document.Text.IndexOf("Undefined")).Split(CChar(vbLf)).Length
+                    Dim miCompile = dlg.miCompile
+                    miCompile.PerformClick()
+                    Dim lv = Field(Of ListView)(dlg, "errorsListView")
+                    Dim err = lv.Items.Cast(Of ListViewItem)().Single()
+                    log.Add("error " & (err.Text = nLine.ToString()) & " " & err.SubItems(2).Text.Contains("Undefined"))
+                    ' The user brings the Errors tab forward (Mono shows it only once chosen).
+                    Dim tp = CType(lv.Parent, TabPage), tc = CType(tp.Parent, TabControl)
+                    tc.SelectedIndex = 1
+                    tc.SelectedTab = tp
+                    Application.DoEvents()
+                    err.Selected = True
+                    Raise(lv, "OnDoubleClick", EventArgs.Empty)
+                    log.Add("goes " & (SelectedLine(ed) = nLine))
+
+                    ed.Document.Text = ed.Document.Text.Replace("Undefined", "1")
+                    miCompile.PerformClick()
+                    log.Add("clean " & lv.Items.Count)
+                    dlg.Close()
+                End Sub)
+            Menu(mf, "Form", "Edit Script")
+            ' Reopened, the editor marks the handled event.
+            OnDialog(Of ScriptEditorActipro)(Sub(dlg)
+                                                 Dim all = Nodes(dlg.TreeView1.Nodes).ToList()
+                                                 log.Add("reopened " & all.First(Function(n) n.Text = "AfterOpen").NodeFont.Bold & " " & all.First(Function(n) n.Text = "BeforeSave").NodeFont.Bold)
+                                                 dlg.Close()
+                                             End Sub)
+            Menu(mf, "Form", "Edit Script")
+            Assert.Equal({"marked False", "marked True", "stubs 1", "at body True", "error True True", "goes True", "clean 0", "reopened True False"}, log)
+            Assert.Contains("Public Sub Form_AfterOpen(ByVal e As AfterOpenEventArgs)" & vbCrLf & "        Dim n As Integer = 1", fv.Form.Script.Source)
+            Assert.True(fv.Dirty)
         End Using
     End Sub
 End Class

@@ -219,7 +219,7 @@ Public Class AssemblyPicker
     End Sub
 
     Private Sub BtnBrowse_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnBrowse.Click
-        Dim ofd As New OpenFileDialog() ' the WinForms dialog: the WPF one can't run everywhere
+        Dim ofd As New System.Windows.Forms.OpenFileDialog() ' the WinForms dialog: the WPF one can't run everywhere
         ofd.Filter = Globals.rm.GetString("assembly_files")
 
         ofd.RestoreDirectory = True

@@ -189,6 +189,80 @@ Public Class RulesScriptTests
         Return ed.Document.OffsetToPosition(ed.SelectedView.Selection.StartOffset).Line + 1
     End Function
 
+    ' Answers the next open-file dialog (Mono's form of it) with a file.
+    Private Shared Sub OnOpenFile(ByVal strFile As String)
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 Dim dlg = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name.Contains("DialogForm"))
+                                 If dlg Is Nothing Then Return
+                                 tmr.Stop()
+                                 tmr.Dispose()
+                                 Dim all = AllControls(dlg).ToList()
+                                 all.Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = strFile
+                                 all.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                             End Sub
+        tmr.Start()
+    End Sub
+
+    Private Shared Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    <Fact>
+    Public Sub ScriptEditorAddsAndRemovesReferencesFindsGoesToLineAndPreviews()
+        ' A library of the user's, outside the program's folder, used by the script.
+        Dim strDll As String = Path.Combine(Work, "refs", "SchemaLib.dll")
+        Directory.CreateDirectory(Path.GetDirectoryName(strDll))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TalroVel.MiForms.Schema.dll"), strDll, True)
+        Using mf As MainForm = StartDesigner()
+            Dim fv = NewForm(mf, "Refs")
+            Dim log As New List(Of String)
+            OnDialog(Of ScriptEditorActipro)(
+                Sub(dlg)
+                    Dim ed = Field(Of ActiproSoftware.SyntaxEditor.SyntaxEditor)(dlg, "editor")
+                    Dim refs = dlg.lstViewReferences
+                    Dim lv = Field(Of ListView)(dlg, "errorsListView")
+                    ed.Document.Text = ed.Document.Text.Replace("    Inherits FormScript", "    Inherits FormScript" & vbCrLf & "    Private m_xType As New TalroVel.MiForms.Schema.SimpleType()")
+                    OnDialog(Of AssemblyPicker)(Sub(picker)
+                                                    OnOpenFile(strDll)
+                                                    picker.BtnBrowse.PerformClick()
+                                                    log.Add("picked " & String.Join(",", picker.ListView1.SelectedItems.Cast(Of ListViewItem).Select(Function(i) i.Text)))
+                                                    picker.BtnAdd.PerformClick()
+                                                End Sub)
+                    Field(Of ToolStripItem)(dlg.MnuBtnAddReference, "Item").PerformClick()
+                    log.Add("listed " & refs.Items.Cast(Of ListViewItem).Any(Function(i) i.Text = "TalroVel.MiForms.Schema") & " " & lv.Items.Count)
+                    Dim tp = CType(refs.Parent, TabPage)
+                    CType(tp.Parent, TabControl).SelectedTab = tp
+                    Application.DoEvents()
+                    refs.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "TalroVel.MiForms.Schema").Selected = True
+                    Field(Of ToolStripItem)(dlg.MnuBtnDelReference, "Item").PerformClick()
+                    log.Add("listed " & refs.Items.Cast(Of ListViewItem).Any(Function(i) i.Text = "TalroVel.MiForms.Schema") & " " & lv.Items.Count)
+
+                    ' Search > Find finds the text; Go To Line moves the caret.
+                    Field(Of MenuItem)(dlg, "searchFindMenuItem").PerformClick()
+                    Dim frm = Application.OpenForms.OfType(Of FindReplaceForm)().Single()
+                    AllControls(frm).OfType(Of TextBox)().First().Text = "Inherits FormScript"
+                    AllControls(frm).OfType(Of Button)().First(Function(b) b.Text = "&Find Next").PerformClick()
+                    log.Add("found " & ed.SelectedView.SelectedText)
+                    frm.Hide()
+                    OnDialog(Of GoToLineForm)(Sub(g)
+                                                  AllControls(g).OfType(Of NumericUpDown)().Single().Value = 3
+                                                  g.DialogResult = DialogResult.OK
+                                              End Sub)
+                    Field(Of MenuItem)(dlg, "searchGoToLineMenuItem").PerformClick()
+                    log.Add("line " & SelectedLine(ed))
+                    OnDialog(Of PrintPreviewDialog)(Sub(pp)
+                                                        log.Add("preview " & (pp.Document IsNot Nothing))
+                                                        pp.Close()
+                                                    End Sub)
+                    Field(Of MenuItem)(dlg, "filePrintPreviewMenuItem").PerformClick()
+                    dlg.Close()
+                End Sub)
+            Menu(mf, "Form", "Edit Script")
+            Assert.Equal({"picked TalroVel.MiForms.Schema", "listed True 0", "listed False 1", "found Inherits FormScript", "line 3", "preview True"}, log)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ScriptEditorInsertsHandlersCompilesWithErrorLinesAndKeepsEdits()
         Using mf As MainForm = StartDesigner()

@@ -264,6 +264,41 @@ Public Class RulesScriptTests
     End Sub
 
     <Fact>
+    Public Sub FieldEventsMenuOpensTheEditorOnItsNewHandler()
+        Using mf As MainForm = StartDesigner()
+            Dim fv = NewForm(mf, "Events")
+            PlaceHidden(mf, "Age", False, 100)
+            ' A right click on the field builds its Events menu.
+            Dim pd As Control = fv.PDCtl
+            Dim shp = Enumerable.Range(1, fv.PDCtl.ActivePage.Shapes.Count).Select(Function(i) fv.PDCtl.ActivePage.Shapes.Item(i)).First(Function(x) x.Managed)
+            Dim pt = CType(pd.GetType().GetMethod("ToScreen", Flags).Invoke(pd, {(shp.Left + shp.Right) \ 2, (shp.Top + shp.Bottom) \ 2}), PointF)
+            Raise(pd, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 400, 400, 0))
+            Raise(pd, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 400, 400, 0))
+            Raise(pd, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, CInt(pt.X), CInt(pt.Y), 0))
+            Raise(pd, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, CInt(pt.X), CInt(pt.Y), 0))
+            Application.DoEvents()
+            Dim item = fv.MBIEvents.Items.Cast(Of TD.SandBar.MenuButtonItem)().First(Function(m) m.Text = "AfterSetData")
+            Assert.False(item.Checked)
+            Dim strSig = "Public Sub Ctl_Age_AfterSetData(ByVal e As AfterSetDataEventArgs)"
+            Dim bInserted As Boolean
+            OnDialog(Of ScriptEditorActipro)(Sub(dlg)
+                                                 Dim ed = Field(Of ActiproSoftware.SyntaxEditor.SyntaxEditor)(dlg, "editor")
+                                                 Dim t0 = Date.Now
+                                                 While Not ed.Document.Text.Contains(strSig) AndAlso (Date.Now - t0).TotalSeconds < 5
+                                                     Application.DoEvents()
+                                                     Threading.Thread.Sleep(20)
+                                                 End While
+                                                 bInserted = ed.Document.Text.Contains(strSig)
+                                                 dlg.Close()
+                                             End Sub)
+            Field(Of ToolStripItem)(item, "Item").PerformClick()
+            Assert.True(bInserted)
+            Assert.Contains("<MiCode(ControlScriptEventType.AfterSetData, ""Age"")> _ " & vbCrLf & "    " & strSig, fv.Form.Script.Source)
+            Assert.True(fv.Dirty)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ScriptEditorInsertsHandlersCompilesWithErrorLinesAndKeepsEdits()
         Using mf As MainForm = StartDesigner()
             Dim fv = NewForm(mf, "Script")

@@ -350,7 +350,8 @@ Partial Public Class MiJSBuiltInFunctions
             ' the script is kept.
             Return OldScript.Replace(fullEvents, UpdatedWireup.Trim())
         End If
-        Return OldScript
+        ' Without the markers (a 9.x script) the block the pattern finds is replaced.
+        Return Regex.Replace(OldScript, ReplacePattern, UpdatedWireup.Trim() & Environment.NewLine, RegexOptions.Multiline)
     End Function
 
     Public Shared Function TryUpgradeLegacyEventsToNew(OldScript As String, ByRef NewScript As String) As Boolean

@@ -299,6 +299,33 @@ Public Class RulesScriptTests
     End Sub
 
     <Fact>
+    Public Sub MobileWebScriptEditsTheJavaScriptAndOlderWireupIsUpgraded()
+        Using mf As MainForm = StartDesigner()
+            Dim fv = NewForm(mf, "Web")
+            fv.Dirty = False
+            Dim strOld As String = fv.Form.ScriptJS.Source
+            Dim strShown As String = Nothing
+            OnDialog(Of FrmScriptJS)(Sub(dlg)
+                                         strShown = dlg.tbScript.Text
+                                         dlg.tbScript.AppendText(vbCrLf & "function mine() { }")
+                                         dlg.btnOK.PerformClick()
+                                     End Sub)
+            Menu(mf, "Form", "Mobile Web Script")
+            Assert.Equal(strOld.Replace(vbCr, ""), strShown.Replace(vbCr, ""))
+            Assert.EndsWith(vbLf & "function mine() { }", fv.Form.ScriptJS.Source)
+            Assert.True(fv.Dirty)
+        End Using
+
+        ' A 9.x script's "setForm: setForm, ..." block becomes the marked wire-up block the JS IDE rewrites.
+        Dim strNew As String = ""
+        Assert.True(MFForm.TryConvertJSScript9xTo10x(MFScript.GetLegacyJSSkeleton(), strNew))
+        strNew = strNew.Replace(vbCr, "")
+        Assert.DoesNotContain("setForm: setForm," & vbLf & "    autoValidate", strNew)
+        Assert.Contains("return {" & vbLf & "///!BEGIN_AUTO_EVENTS" & vbLf & "// autoValidate: MFAutoValidate,", strNew)
+        Assert.Contains("// beforeDiscard: MFBeforeDiscard" & vbLf & "///!END_AUTO_EVENTS" & vbLf & "};", strNew)
+    End Sub
+
+    <Fact>
     Public Sub ScriptEditorInsertsHandlersCompilesWithErrorLinesAndKeepsEdits()
         Using mf As MainForm = StartDesigner()
             Dim fv = NewForm(mf, "Script")

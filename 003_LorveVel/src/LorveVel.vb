@@ -103,7 +103,7 @@ Friend Module Utils
         Globals.LogLine("Exception type: " & ex.GetType().FullName)
         Globals.LogLine("Source: " & ex.Source)
         Globals.LogLine("StackTrace: " & ex.StackTrace)
-        Globals.LogLine("TargetSite: " & ex.TargetSite.ToString())
+        Globals.LogLine("TargetSite: " & ex.TargetSite?.ToString()) ' none under Mono for exceptions from the runtime itself
     End Sub
     ''' <summary>
     ''' Example: a 100x50 shape at (0,0) rotated 90 degrees has its center at (50,25) and corner

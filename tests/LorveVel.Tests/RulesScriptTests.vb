@@ -8,20 +8,6 @@ Imports TalroVel.MiForms.Validation
 Public Class RulesScriptTests
     Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 
-    ' ClickMenu of Designer.vb, passing over the text-less menu item a maximized view adds.
-    Private Shared Sub Menu(ByVal mf As MainForm, ByVal ParamArray path() As String)
-        Dim items As ToolStripItemCollection = CType(mf.MenuBar1, MenuStrip).Items
-        Dim it As ToolStripMenuItem = Nothing
-        For Each strText As String In path
-            it = items.OfType(Of ToolStripMenuItem)().First(Function(x) If(x.Text, "").Replace("&", "").TrimEnd("."c) = strText)
-            it.ShowDropDown()
-            items = it.DropDownItems
-        Next
-        it.HideDropDown()
-        it.PerformClick()
-        Application.DoEvents()
-    End Sub
-
     ' Calls a control's protected event raiser (OnDoubleClick, OnMouseDown, ...).
     Private Shared Sub Raise(ByVal c As Control, ByVal strWhat As String, ByVal e As EventArgs)
         c.GetType().GetMethod(strWhat, Flags, Nothing, {e.GetType()}, Nothing).Invoke(c, {e})
@@ -40,13 +26,13 @@ Public Class RulesScriptTests
                                     dlg.TBDescription.Text = strName
                                     dlg.BtnOK.PerformClick()
                                 End Sub)
-        Menu(mf, "File", "New")
+        ClickMenu(mf, "File", "New")
         Return ActiveView(mf)
     End Function
 
     ' Insert > Hidden Field, a drag on the page, and the field's dialog.
     Private Shared Sub PlaceHidden(ByVal mf As MainForm, ByVal strName As String, ByVal bRequired As Boolean, ByVal y As Integer)
-        Menu(mf, "Insert", "Hidden Field")
+        ClickMenu(mf, "Insert", "Hidden Field")
         OnDialog(Of MFHiddenProp)(Sub(dlg)
                                       dlg.MEFieldName.Text = strName
                                       dlg.TBCaption.Text = strName
@@ -107,7 +93,7 @@ Public Class RulesScriptTests
                     dlg._btnDelete.PerformClick()
                     dlg._btnOK.PerformClick()
                 End Sub)
-            Menu(mf, "Form", "Validation Rules")
+            ClickMenu(mf, "Form", "Validation Rules")
             Assert.Equal({"Age is required"}, shown)
             Assert.Equal({"Age is required", "Child weight", "Adult weight"}, fv.Form.ValidationRules.Cast(Of MFValidationRule).Select(Function(r) r.ShortDescription))
             Assert.True(fv.Dirty)
@@ -146,7 +132,7 @@ Public Class RulesScriptTests
                                                 SetRow(Builder(dlg, "Simple"), 0, "Age", ">= (number)", "18")
                                                 dlg._btnOK.PerformClick()
                                             End Sub)
-            Menu(mf, "Form", "Validation Rules")
+            ClickMenu(mf, "Form", "Validation Rules")
             Dim fvB = NewForm(mf, "B")
             PlaceHidden(mf, "Weight", False, 100)
 
@@ -157,7 +143,7 @@ Public Class RulesScriptTests
                                                 dlg._btnPaste.PerformClick()
                                                 dlg._btnOK.PerformClick()
                                             End Sub)
-            Menu(mf, "Form", "Validation Rules")
+            ClickMenu(mf, "Form", "Validation Rules")
             Assert.Equal({"Adult", "Copy of Adult"}, fvA.Form.ValidationRules.Cast(Of MFValidationRule).Select(Function(r) r.ShortDescription).ToArray())
             Assert.NotSame(fvA.Form.ValidationRules(0), fvA.Form.ValidationRules(1))
             Assert.Equal("(_Age.NumericValue >= 18)", Clipboard.GetText().Trim().Split({vbCrLf, vbLf}, StringSplitOptions.None)(1).Trim().Substring("bRes = ".Length))
@@ -173,7 +159,7 @@ Public Class RulesScriptTests
                                                 dlg._btnOK.PerformClick()
                                                 dlg._btnCancel.PerformClick()
                                             End Sub)
-            Menu(mf, "Form", "Validation Rules")
+            ClickMenu(mf, "Form", "Validation Rules")
             Assert.Equal(1, nPasted)
             Assert.Equal({"The field 'Age' used by the validation rule 'Adult' does not exist."}, texts)
             Assert.Empty(fvB.Form.ValidationRules)
@@ -258,7 +244,7 @@ Public Class RulesScriptTests
                     Field(Of MenuItem)(dlg, "filePrintPreviewMenuItem").PerformClick()
                     dlg.Close()
                 End Sub)
-            Menu(mf, "Form", "Edit Script")
+            ClickMenu(mf, "Form", "Edit Script")
             Assert.Equal({"picked TalroVel.MiForms.Schema", "listed True 0", "listed False 1", "found Inherits FormScript", "line 3", "preview True"}, log)
         End Using
     End Sub
@@ -310,7 +296,7 @@ Public Class RulesScriptTests
                                          dlg.tbScript.AppendText(vbCrLf & "function mine() { }")
                                          dlg.btnOK.PerformClick()
                                      End Sub)
-            Menu(mf, "Form", "Mobile Web Script")
+            ClickMenu(mf, "Form", "Mobile Web Script")
             Assert.Equal(strOld.Replace(vbCr, ""), strShown.Replace(vbCr, ""))
             Assert.EndsWith(vbLf & "function mine() { }", fv.Form.ScriptJS.Source)
             Assert.True(fv.Dirty)
@@ -367,14 +353,14 @@ Public Class RulesScriptTests
                     log.Add("clean " & lv.Items.Count)
                     dlg.Close()
                 End Sub)
-            Menu(mf, "Form", "Edit Script")
+            ClickMenu(mf, "Form", "Edit Script")
             ' Reopened, the editor marks the handled event.
             OnDialog(Of ScriptEditorActipro)(Sub(dlg)
                                                  Dim all = Nodes(dlg.TreeView1.Nodes).ToList()
                                                  log.Add("reopened " & all.First(Function(n) n.Text = "AfterOpen").NodeFont.Bold & " " & all.First(Function(n) n.Text = "BeforeSave").NodeFont.Bold)
                                                  dlg.Close()
                                              End Sub)
-            Menu(mf, "Form", "Edit Script")
+            ClickMenu(mf, "Form", "Edit Script")
             Assert.Equal({"marked False", "marked True", "stubs 1", "at body True", "error True True", "goes True", "clean 0", "reopened True False"}, log)
             Assert.Contains("Public Sub Form_AfterOpen(ByVal e As AfterOpenEventArgs)" & vbCrLf & "        Dim n As Integer = 1", fv.Form.Script.Source)
             Assert.True(fv.Dirty)

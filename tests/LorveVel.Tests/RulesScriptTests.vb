@@ -366,4 +366,22 @@ Public Class RulesScriptTests
             Assert.True(fv.Dirty)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub WindowsMobileScriptEditorOpensAndCompilesItsScript()
+        Using mf As MainForm = StartDesigner()
+            Dim fv = NewForm(mf, "Device")
+            Dim log As New List(Of String)
+            OnDialog(Of ScriptEditorActipro)(
+                Sub(dlg)
+                    dlg.miCompile.PerformClick()
+                    Dim lv = Field(Of ListView)(dlg, "errorsListView")
+                    log.Add("errors " & String.Join("|", lv.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(2).Text)))
+                    dlg.Close()
+                End Sub)
+            ClickMenu(mf, "Form", "Edit Windows Mobile Script")
+            Assert.Equal({"errors "}, log)
+            Assert.Contains("FormBehavior_", fv.Form.ScriptWM.Source)
+        End Using
+    End Sub
 End Class

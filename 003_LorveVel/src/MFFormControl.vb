@@ -445,10 +445,10 @@ Imports System.Xml
 
 #Region "Grid Layout Props"
 
-    Protected _Row As Integer
-    Protected _RowHeight As Integer
-    Protected _Column As Integer
-    Protected _ColumnWidth As Integer
+    Protected _Row As Integer = 1
+    Protected _RowHeight As Integer = 1
+    Protected _Column As Integer = 1
+    Protected _ColumnWidth As Integer = 1
 
 
     Public Property Row As Integer

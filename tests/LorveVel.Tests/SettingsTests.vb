@@ -47,6 +47,30 @@ Public Class SettingsTests
         Return fv.Form.Pages.Cast(Of MFFormPage)().SelectMany(Function(p) p.ControlList.Cast(Of MFFormControl)()).ToList()
     End Function
 
+    ' Every value under the designer's key, by subkey path, to put back after a test.
+    Private Shared Function SnapshotKey(ByVal key As Microsoft.Win32.RegistryKey, Optional ByVal strPath As String = "", Optional ByVal snap As Dictionary(Of String, Dictionary(Of String, Object)) = Nothing) As Dictionary(Of String, Dictionary(Of String, Object))
+        If snap Is Nothing Then snap = New Dictionary(Of String, Dictionary(Of String, Object))
+        snap(strPath) = key.GetValueNames().ToDictionary(Function(n) n, Function(n) key.GetValue(n))
+        For Each strSub As String In key.GetSubKeyNames()
+            SnapshotKey(key.OpenSubKey(strSub), strPath & "\" & strSub, snap)
+        Next
+        Return snap
+    End Function
+
+    Private Shared Sub RestoreKey(ByVal snap As Dictionary(Of String, Dictionary(Of String, Object)))
+        Dim root As Microsoft.Win32.RegistryKey = DesignerKey()
+        For Each strSub As String In SnapshotKey(root).Keys
+            Dim key As Microsoft.Win32.RegistryKey = If(strSub = "", root, root.CreateSubKey(strSub.Substring(1)))
+            Dim values As Dictionary(Of String, Object) = If(snap.ContainsKey(strSub), snap(strSub), New Dictionary(Of String, Object))
+            For Each strName As String In key.GetValueNames()
+                If Not values.ContainsKey(strName) Then key.DeleteValue(strName)
+            Next
+            For Each kv In values
+                key.SetValue(kv.Key, kv.Value)
+            Next
+        Next
+    End Sub
+
     Private Shared Function ShapeCount(ByVal fv As FormView) As Integer
         Return fv.PDCtl.ActivePage.Shapes.Count
     End Function
@@ -117,6 +141,96 @@ Public Class SettingsTests
         Finally
             Globals.dstyles = oldStyles
             If strOld Is Nothing Then DesignerKey().DeleteValue("DrawingStyles5", False) Else DesignerKey().SetValue("DrawingStyles5", strOld)
+        End Try
+    End Sub
+    ' Raises a protected mouse handler of a control, as a click there does.
+    Private Shared Sub Mouse(ByVal ctl As Control, ByVal strHandler As String, ByVal btn As MouseButtons, ByVal pt As Point)
+        GetType(Control).GetMethod(strHandler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {New MouseEventArgs(btn, 1, pt.X, pt.Y, 0)})
+    End Sub
+
+    <Fact>
+    Public Sub RichTextEditorColoursTextAndReplacesAMisspeltWordWithASuggestion()
+        Using mf As MainForm = StartDesigner()
+            Dim fv As FormView = NewForm(mf)
+            Dim suggestions As New List(Of String), strEdited As String = ""
+            OnDialog(Of FrmRichText)(Sub(dlg)
+                                         Dim rt = dlg.SpellCheckRichText1
+                                         rt.Text = "A speling test"
+                                         rt.SelectAll()
+                                         Dim picker As Control = CType(dlg.CPIColor, TD.SandBar.ControlContainerItem).ContainedControl
+                                         picker.GetType().GetMethod("Choose", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(picker, {Color.Red})
+                                         Dim pt As Point = rt.GetPositionFromCharIndex(4)
+                                         Mouse(rt, "OnMouseUp", MouseButtons.Right, pt + New Size(2, 2))
+                                         Dim items = dlg.CMBISpellSuggestions.Items.OfType(Of TD.SandBar.MenuButtonItem)().ToList()
+                                         suggestions.AddRange(items.Select(Function(x) x.Text))
+                                         Dim mi = CType(GetType(TD.SandBar.ToolbarItemBase).GetField("Item", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(items.First(Function(x) x.Text = "spelling")), ToolStripItem)
+                                         mi.PerformClick()
+                                         strEdited = rt.Text
+                                         dlg.BtnOK.PerformClick()
+                                     End Sub)
+            mf.SetMode(FormView.FPMode.AddRichText)
+            Drag(fv, 300, 200, 450, 260)
+            Assert.Contains("spelling", suggestions)
+            Assert.Equal("A spelling test", strEdited)
+            Dim strRtf As String = fv.PDCtl.ActivePage.Shapes.Item(ShapeCount(fv)).Text.RTFText
+            Assert.Contains("spelling", strRtf)
+            Assert.Contains("\red255\green0\blue0", strRtf)
+        End Using
+    End Sub
+    <Fact>
+    Public Sub OptionsLoadAndSaveTheirSettingsAndTheSpellingOptionsTakeEffect()
+        Dim snap = SnapshotKey(DesignerKey())
+        Try
+            DesignerKey().SetValue("BackgroundResolutions", "72,300")
+            DesignerKey().SetValue("HTMLFormAction", "http://127.0.0.1/post")
+            DesignerKey().CreateSubKey("SpellChecking").SetValue("Spell_IgnoreNumbers", True)
+            DesignerKey().CreateSubKey("ScriptEditor").SetValue("Internal", 0)
+            Using mf As MainForm = StartDesigner()
+                Dim loaded As New List(Of Boolean), refusals As New List(Of String), strPrinter As String = Nothing
+                Dim nBefore As Integer = g_spell.GetSuggestions("w0rd").Count
+                OnDialog(Of OptionsDlg)(Sub(dlg)
+                                            loaded.AddRange({dlg.CBBGRes72.Checked, dlg.CBBGRes125.Checked, dlg.CBBGRes300.Checked, dlg.TBHTMLFormAction.Text = "http://127.0.0.1/post", dlg.rbVSNet.Checked, dlg.CBLineNumbers.Enabled})
+                                            ' No resolution: refused, and the dialog stays.
+                                            dlg.CBBGRes72.Checked = False
+                                            dlg.CBBGRes300.Checked = False
+                                            OnMessageBox(DialogResult.OK, refusals)
+                                            dlg.BtnOK.PerformClick()
+                                            loaded.Add(dlg.Visible)
+                                            dlg.CBBGRes150.Checked = True
+                                            dlg.CBBGRes600.Checked = True
+                                            dlg.CBDebug.Checked = True
+                                            dlg.rbInternal.Checked = True
+                                            dlg.CBIgnoreNumbers.Checked = False
+                                            dlg.tbAutoSaveInterval.Text = "7"
+                                            OnDialog(Of EPSSelectorFrm)(Sub(eps)
+                                                                            If eps.ListBox1.Items.Count > 0 Then eps.ListBox1.SelectedIndex = 0 : strPrinter = CStr(eps.ListBox1.Items(0))
+                                                                            If strPrinter Is Nothing Then OnMessageBox(DialogResult.OK, refusals) : eps.BtnOK.PerformClick() : eps.BtnCancel.PerformClick() Else eps.BtnOK.PerformClick()
+                                                                        End Sub)
+                                            dlg.TabControl1.SelectedTab = dlg.TabPage5
+                                            dlg.btnChangePODPrinter.PerformClick()
+                                            loaded.Add(dlg.lblPODPrinter.Text = If(strPrinter, ""))
+                                            dlg.BtnOK.PerformClick()
+                                        End Sub)
+                Menu(mf, "Tools", "Options")
+                Assert.Equal({True, False, True, True, True, False, True, True}, loaded.ToArray())
+                Assert.Equal(TalroVel.MiForms.Designer.Resources.Messages.Get("Err_NoBGRes"), refusals(0))
+                Assert.Equal("150,600", DesignerKey().GetValue("BackgroundResolutions"))
+                Assert.Equal("1", DesignerKey().GetValue("Debug"))
+                Assert.Equal(1, CInt(DesignerKey().OpenSubKey("ScriptEditor").GetValue("Internal")))
+                Assert.False(CBool(DesignerKey().OpenSubKey("SpellChecking").GetValue("Spell_IgnoreNumbers")))
+                Assert.Equal("7", DesignerKey().OpenSubKey("AutoSave").GetValue("AutoSave_Interval"))
+                If strPrinter Is Nothing Then
+                    Assert.Equal(TalroVel.MiForms.Designer.Resources.Messages.Get("Err_NoPrinterSelected"), refusals(1))
+                Else
+                    Assert.Equal(strPrinter, DesignerKey().GetValue("EPSPrinter"))
+                End If
+                ' Words with digits are checked once the option is off.
+                Assert.Equal(0, nBefore)
+                Assert.Contains("word", g_spell.GetSuggestions("w0rd").Cast(Of String)())
+            End Using
+        Finally
+            RestoreKey(snap)
+            g_spell.InitializeSpellCheck()
         End Try
     End Sub
 End Class

@@ -233,4 +233,111 @@ Public Class SettingsTests
             g_spell.InitializeSpellCheck()
         End Try
     End Sub
+    ' Picks an item of a context menu the next command shows (Mono tracks it in a modal loop).
+    Private Shared Sub OnMenu(ByVal menu As ContextMenu, ByVal strText As String)
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 Dim tracker As Object = GetType(Menu).GetField("tracker", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(menu)
+                                 If tracker Is Nothing OrElse Not CBool(tracker.GetType().GetField("active", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(tracker)) Then Return
+                                 tmr.Stop()
+                                 tmr.Dispose()
+                                 tracker.GetType().GetMethod("Deactivate", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(tracker, Nothing)
+                                 menu.MenuItems.Cast(Of MenuItem)().First(Function(m) m.Text = strText).PerformClick()
+                             End Sub
+        tmr.Start()
+    End Sub
+
+    <Fact>
+    Public Sub PresetsAreCreatedFromTheDefaultsThenPickedAddedAndManaged()
+        Dim strDir As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "TalroVel", "LorveVel")
+        Dim files As String() = {"ctexttypes.txt", "ctexttemplates.txt", "checkboxtypes.txt"}
+        Dim saved As String() = files.Select(Function(f) If(File.Exists(Path.Combine(strDir, f)), File.ReadAllText(Path.Combine(strDir, f)), Nothing)).ToArray()
+        Try
+            For Each f As String In files
+                File.Delete(Path.Combine(strDir, f))
+            Next
+            Using mf As MainForm = StartDesigner()
+                Dim fv As FormView = NewForm(mf)
+                Dim strDateFormat As String = ""
+                OnDialog(Of MFCTextGroupProp)(Sub(dlg)
+                                                  OnMenu(dlg.TypeContextMenu, "Wide")
+                                                  dlg.TypeButton.PerformClick()
+                                                  OnDialog(Of CTextTypeDialog)(Sub(t)
+                                                                                   t.TBTypeName.Text = "Own"
+                                                                                   t.BtnOK.PerformClick()
+                                                                               End Sub)
+                                                  dlg.AddCustomTypeButton.PerformClick()
+                                                  OnMenu(dlg.TemplateContextMenu, "Date (MM/dd/yyyy)")
+                                                  dlg.BtnTemplate.PerformClick()
+                                                  dlg.TBCustomTemplate.Text = "NNNN-[01]N-[0-3]N"
+                                                  dlg.MEDateFormat.Text = "yyyy-MM-dd"
+                                                  OnDialog(Of CTextAddTemplateDialog)(Sub(t)
+                                                                                          t.TBName.Text = "ISO date"
+                                                                                          t.BtnOK.PerformClick()
+                                                                                      End Sub)
+                                                  dlg.BtnAddTemplate.PerformClick()
+                                                  ' Managed: the new template moves up one place, the new geometry goes.
+                                                  OnDialog(Of CTextManageTemplatesDialog)(Sub(m)
+                                                                                              m.LBTemplates.SelectedIndex = m.LBTemplates.Items.Count - 1
+                                                                                              m.BtnUp.PerformClick()
+                                                                                              m.BtnOK.PerformClick()
+                                                                                          End Sub)
+                                                  OnMenu(dlg.TemplateContextMenu, "Manage Templates...")
+                                                  dlg.BtnTemplate.PerformClick()
+                                                  OnDialog(Of CTextManageTypesDialog)(Sub(m)
+                                                                                          m.LBTypes.SelectedItem = "Own"
+                                                                                          m.DeleteButton.PerformClick()
+                                                                                          m.BtnOK.PerformClick()
+                                                                                      End Sub)
+                                                  OnMenu(dlg.TypeContextMenu, "Manage Geometries...")
+                                                  dlg.TypeButton.PerformClick()
+                                                  dlg.TBCustomTemplate.Text = ""
+                                                  OnMenu(dlg.TemplateContextMenu, "ISO date")
+                                                  dlg.BtnTemplate.PerformClick()
+                                                  strDateFormat = dlg.MEDateFormat.Text
+                                                  dlg.BtnOK.PerformClick()
+                                              End Sub)
+                mf.SetMode(FormView.FPMode.AddCTextGroup)
+                Drag(fv, 100, 300, 100, 300)
+                Dim ctg As MFCTextGroup = Fields(fv).OfType(Of MFCTextGroup)().Single()
+                Assert.Equal("NNNN-[01]N-[0-3]N", ctg.Template)
+                Assert.Equal("yyyy-MM-dd", strDateFormat)
+                Assert.Equal(576.0F, ctg.SizeX)
+                Dim lines As String() = File.ReadAllLines(Path.Combine(strDir, "ctexttemplates.txt"))
+                Assert.Equal("ISO date" & vbTab & "NNNN-[01]N-[0-3]N" & vbTab & "yyyy-MM-dd" & vbTab & "0" & vbTab & "0" & vbTab & "1", lines(lines.Length - 2))
+                Assert.DoesNotContain(File.ReadAllLines(Path.Combine(strDir, "ctexttypes.txt")), Function(l) l.StartsWith("Own"))
+
+                ' Checkbox geometries: picked, added, and one of the defaults deleted.
+                OnDialog(Of MFCheckboxGroupProp)(Sub(dlg)
+                                                     OnMenu(dlg.TypeContextMenu, "Large")
+                                                     dlg.TypeButton.PerformClick()
+                                                     OnDialog(Of CheckboxAddTypeDialog)(Sub(t)
+                                                                                            t.TBTypeName.Text = "Own box"
+                                                                                            t.BtnOK.PerformClick()
+                                                                                        End Sub)
+                                                     dlg.AddCustomTypeButton.PerformClick()
+                                                     OnDialog(Of CheckboxManageTypesDialog)(Sub(m)
+                                                                                                m.LBTypes.SelectedItem = "Small"
+                                                                                                m.DeleteButton.PerformClick()
+                                                                                                m.BtnOK.PerformClick()
+                                                                                            End Sub)
+                                                     OnMenu(dlg.TypeContextMenu, "Manage Types")
+                                                     dlg.TypeButton.PerformClick()
+                                                     Dim row As DataRow = dlg.m_dtCheckboxes.NewRow()
+                                                     row("Value") = "1"
+                                                     row("Caption") = "Yes"
+                                                     dlg.m_dtCheckboxes.Rows.Add(row)
+                                                     dlg.BtnOK.PerformClick()
+                                                 End Sub)
+                mf.SetMode(FormView.FPMode.AddCheckboxGroup)
+                Drag(fv, 300, 300, 300, 300)
+                Assert.Equal(360.0F, Fields(fv).OfType(Of MFCheckboxGroup)().Single().SizeX)
+                Assert.Equal({"Medium", "Large", "Own box"}, MFCheckboxGroupProp.GetCheckboxGroupGeometryNames().Cast(Of String)().ToArray())
+            End Using
+        Finally
+            For i As Integer = 0 To files.Length - 1
+                If saved(i) Is Nothing Then File.Delete(Path.Combine(strDir, files(i))) Else File.WriteAllText(Path.Combine(strDir, files(i)), saved(i))
+            Next
+        End Try
+    End Sub
 End Class

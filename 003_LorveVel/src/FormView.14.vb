@@ -53,7 +53,8 @@ Partial Public Class FormView
                     Dim LL As Integer = System.Math.Min(eShape.Left, eShape.Right)
                     Dim TT As Integer = System.Math.Min(eShape.Top, eShape.Bottom)
 
-                    For Each value As String In rtFOO.Lines
+                    ' Mono reads the closing paragraph mark back as an empty last line, which gets no text.
+                    For Each value As String In rtFOO.Text.TrimEnd(ControlChars.Lf).Split(ControlChars.Lf)
                         shpNew = PDCtl.ActivePage.Shapes.AddText(value, LL, TT)
                         valueLen = value.Length    ' record the length in characters
                         ' startIDX tracks where each line begins in the rich text box's text, so

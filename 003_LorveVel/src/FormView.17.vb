@@ -299,6 +299,8 @@ Partial Public Class FormView
     ''' </summary>
     Public Sub AutoSetColumnsAndRows()
         Dim iPageCount As Integer = 0
+        ' The pages' stored drawings are read below, so the open pages store theirs first.
+        CommitVectorRepresentations()
         For Each xWebPage As MFFormPage In m_form.Pages
             'Load the vector representation of the form
             xWebPage.LoadVectorRepresentation(m_scratchPD)

@@ -340,4 +340,54 @@ Public Class SettingsTests
             Next
         End Try
     End Sub
+    ' A text field placed with a click, named and captioned in its dialog.
+    Private Shared Function AddTextField(ByVal mf As MainForm, ByVal fv As FormView, ByVal x As Integer, ByVal y As Integer, ByVal strName As String, ByVal strCaption As String) As MFCTextGroup
+        OnDialog(Of MFCTextGroupProp)(Sub(dlg)
+                                          dlg.MEFieldName.Text = strName
+                                          dlg.TBCaption.Text = strCaption
+                                          dlg.TBCustomTemplate.Text = "6N"
+                                          dlg.CBCreateCapLabel.Checked = False
+                                          OnMenu(dlg.TypeContextMenu, "Small")
+                                          dlg.TypeButton.PerformClick()
+                                          dlg.BtnOK.PerformClick()
+                                      End Sub)
+        mf.SetMode(FormView.FPMode.AddCTextGroup)
+        Drag(fv, x, y, x, y)
+        Return Fields(fv).OfType(Of MFCTextGroup)().Single(Function(c) c.Name = strName)
+    End Function
+
+    <Fact>
+    Public Sub FormCommandsSetCaptionsSectionsColumnsAndRowsAndConvertRichText()
+        Using mf As MainForm = StartDesigner()
+            Dim fv As FormView = NewForm(mf)
+            Dim a As MFCTextGroup = AddTextField(mf, fv, 230, 160, "visit_dateOfBirth", "")
+            Dim b As MFCTextGroup = AddTextField(mf, fv, 520, 400, "weight", "Weight (kg)")
+            b.WebGroup = "Vitals"
+
+            Menu(mf, "Edit", "Set Captions from Names")
+            Assert.Equal("visit date Of Birth", a.Caption)
+            Assert.Equal("Weight (kg)", b.Caption)
+
+            Menu(mf, "Form", "Auto Set Sections")
+            Assert.Equal(DirectCast(fv.Form.Pages(0), MFFormPage).Name, a.WebGroup)
+            Assert.Equal("Vitals", b.WebGroup)
+
+            Menu(mf, "Form", "Auto Set Columns and Rows")
+            Assert.Equal({1, 2}, {a.Row, b.Row})
+            Assert.True(b.Column > a.Column)
+
+            ' Two lines of rich text become two plain texts in their place.
+            OnDialog(Of FrmRichText)(Sub(dlg)
+                                         dlg.SpellCheckRichText1.Text = "First line" & vbLf & "Second line"
+                                         dlg.BtnOK.PerformClick()
+                                     End Sub)
+            mf.SetMode(FormView.FPMode.AddRichText)
+            Drag(fv, 420, 600, 600, 660)
+            Dim n As Integer = ShapeCount(fv)
+            Menu(mf, "Edit", "Convert Rich Text to Plain Text")
+            Dim texts = Enumerable.Range(1, ShapeCount(fv)).Select(Function(i) fv.PDCtl.ActivePage.Shapes.Item(i)).Where(Function(shp) shp.Type = POLARDRAW20Lib.polShapeType.polText).Select(Function(shp) shp.Text.Plain).ToArray()
+            Assert.Equal({"First line", "Second line"}, texts)
+            Assert.Equal(n + 1, ShapeCount(fv))
+        End Using
+    End Sub
 End Class

@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Reflection
 Imports LorveVel
+Imports TalroVel.MiForms.Designer.Resources
 
 <Collection("Designer")>
 Public Class SettingsTests
@@ -213,14 +214,14 @@ Public Class SettingsTests
                                         End Sub)
                 Menu(mf, "Tools", "Options")
                 Assert.Equal({True, False, True, True, True, False, True, True}, loaded.ToArray())
-                Assert.Equal(TalroVel.MiForms.Designer.Resources.Messages.Get("Err_NoBGRes"), refusals(0))
+                Assert.Equal(Messages.Get("Err_NoBGRes"), refusals(0))
                 Assert.Equal("150,600", DesignerKey().GetValue("BackgroundResolutions"))
                 Assert.Equal("1", DesignerKey().GetValue("Debug"))
                 Assert.Equal(1, CInt(DesignerKey().OpenSubKey("ScriptEditor").GetValue("Internal")))
                 Assert.False(CBool(DesignerKey().OpenSubKey("SpellChecking").GetValue("Spell_IgnoreNumbers")))
                 Assert.Equal("7", DesignerKey().OpenSubKey("AutoSave").GetValue("AutoSave_Interval"))
                 If strPrinter Is Nothing Then
-                    Assert.Equal(TalroVel.MiForms.Designer.Resources.Messages.Get("Err_NoPrinterSelected"), refusals(1))
+                    Assert.Equal(Messages.Get("Err_NoPrinterSelected"), refusals(1))
                 Else
                     Assert.Equal(strPrinter, DesignerKey().GetValue("EPSPrinter"))
                 End If
@@ -388,6 +389,72 @@ Public Class SettingsTests
             Dim texts = Enumerable.Range(1, ShapeCount(fv)).Select(Function(i) fv.PDCtl.ActivePage.Shapes.Item(i)).Where(Function(shp) shp.Type = POLARDRAW20Lib.polShapeType.polText).Select(Function(shp) shp.Text.Plain).ToArray()
             Assert.Equal({"First line", "Second line"}, texts)
             Assert.Equal(n + 1, ShapeCount(fv))
+        End Using
+    End Sub
+    ' Names a file in the next file dialog that opens and presses its Open button.
+    Private Shared Sub OnFileDialog(ByVal fd As FileDialog, ByVal strFile As String)
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 Dim frm As Form = CType(GetType(FileDialog).GetField("form", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fd), Form)
+                                 If frm Is Nothing OrElse Not frm.Visible Then Return
+                                 tmr.Stop()
+                                 tmr.Dispose()
+                                 CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fd), ComboBox).Text = strFile
+                                 CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fd), Button).PerformClick()
+                             End Sub
+        tmr.Start()
+    End Sub
+
+    <Fact>
+    Public Sub AboutShowsTheDetailsOfNoLicenceAndRefusesALicenceFile()
+        Dim strFile As String = Path.Combine(Work, "licence.xml")
+        File.WriteAllText(strFile, "<License><Licensee>Someone</Licensee><Seats>5</Seats><Expiration>2099-01-01</Expiration><Signature>abcdefgh</Signature></License>")
+        ' What mMain holds after its check found no licence.
+        Globals._License = New TalroVel.MiForms.License()
+        Try
+            Using mf As MainForm = StartDesigner()
+                Dim shown As New List(Of String), refusals As New List(Of String)
+                OnDialog(Of AboutDlg)(Sub(dlg)
+                                          shown.AddRange({dlg.lbLicense.Text, dlg.lbLicensee.Text, dlg.lbNumSeats.Text, dlg.lblPOD.Text, dlg.lblExpires.Text})
+                                          OnFileDialog(dlg.OpenFileDialog1, strFile)
+                                          OnMessageBox(DialogResult.OK, refusals)
+                                          dlg.btnUpdateLicense.PerformClick()
+                                          shown.Add(dlg.lbLicensee.Text)
+                                          dlg.BtnOK.PerformClick()
+                                      End Sub)
+                Dim lic As TalroVel.MiForms.License = Globals._License
+                Menu(mf, "Help", "About")
+                Assert.Equal({"", "", "0", Messages.Get("No"), Messages.Get("Never_Expires"), ""}, shown.ToArray())
+                Assert.Equal({Messages.Get("License_Invalid_Message")}, refusals.ToArray())
+                Assert.Same(lic, Globals._License)
+                Assert.False(File.Exists(Path.Combine(TalroVel.MiForms.License.DefaultLicensePath, "licence.xml")))
+            End Using
+        Finally
+            Globals._License = Nothing
+        End Try
+    End Sub
+    <Fact>
+    Public Sub AnOldFormIsUpgradedOnOpenWithItsBusinessRulesAsScript()
+        Dim strFile As String = Path.Combine(Work, "oldform.mfd")
+        Using mf As MainForm = StartDesigner()
+            Dim fv As FormView = NewForm(mf)
+            Dim age As MFCTextGroup = AddTextField(mf, fv, 230, 160, "age", "Age")
+            AddTextField(mf, fv, 230, 300, "adult", "Adult")
+            age.BusinessRules.Add(New MFBusinessRule With {.Name = "Grown", .Type = MFBusinessRule.BusinessRuleType.Assignment, .Expression = "[age] >= 18", .ResultField = "adult"})
+            fv.Form.BusinessRules.Add(New MFBusinessRule With {.Name = "Adult", .Type = MFBusinessRule.BusinessRuleType.Validation, .Expression = "[age] >= 18 && [age] != 99", .Description = "Adults only"})
+            fv.Form.SystemVersion = MFForm.SystemVersions.Version4_x
+            fv.SaveMFForm(strFile, False)
+
+            Dim questions As New List(Of String)
+            OnMessageBox(DialogResult.Yes, questions)
+            mf.HandleCommand(New String() {strFile})
+            Dim upgraded As MFForm = ActiveView(mf).Form
+            Assert.NotSame(fv.Form, upgraded)
+            Assert.Single(questions)
+            Assert.Equal(MFForm.SystemVersions.Version10_0, upgraded.SystemVersion)
+            Dim strScript As String = Text.RegularExpressions.Regex.Replace(upgraded.Script.Source, "\s+", " ")
+            Assert.Contains("Me.Validate(""Adult"", CBool(_age.Value >= 18 AndAlso _age.Value <> 99), ""Adults only""", strScript)
+            Assert.Contains("Ctl_age_AfterSetData(ByVal e As AfterSetDataEventArgs) ' Business rule: Grown _adult.Value = CStr(_age.Value >= 18)", strScript)
         End Using
     End Sub
 End Class

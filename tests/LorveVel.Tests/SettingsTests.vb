@@ -176,6 +176,12 @@ Public Class SettingsTests
             Dim strRtf As String = fv.PDCtl.ActivePage.Shapes.Item(ShapeCount(fv)).Text.RTFText
             Assert.Contains("spelling", strRtf)
             Assert.Contains("\red255\green0\blue0", strRtf)
+
+            ' Spell Check on the form goes through every page (it checks no shape: SpellCheckPage is empty).
+            Menu(mf, "Page", "Insert Page First")
+            Assert.Equal(0, fv.Form.PageNum)
+            Menu(mf, "Form", "Spell Check")
+            Assert.Equal(1, fv.Form.PageNum)
         End Using
     End Sub
     <Fact>

@@ -15,20 +15,6 @@ Public Class SettingsTests
         Return ActiveView(mf)
     End Function
 
-    ' ClickMenu, for a menu bar that also holds the maximized view's window items (no text).
-    Private Shared Sub Menu(ByVal mf As MainForm, ByVal ParamArray path() As String)
-        Dim items As ToolStripItemCollection = CType(mf.MenuBar1, MenuStrip).Items
-        Dim it As ToolStripMenuItem = Nothing
-        For Each strText As String In path
-            it = items.OfType(Of ToolStripMenuItem)().First(Function(x) If(x.Text, "").Replace("&", "").TrimEnd("."c) = strText)
-            it.ShowDropDown()
-            items = it.DropDownItems
-        Next
-        it.HideDropDown()
-        it.PerformClick()
-        Application.DoEvents()
-    End Sub
-
     ' A mouse drag on the view's canvas, in pixels, as the user makes it.
     Private Shared Sub Drag(ByVal fv As FormView, ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer)
         Dim pd As Control = fv.PDCtl
@@ -397,20 +383,6 @@ Public Class SettingsTests
             Assert.Equal(n + 1, ShapeCount(fv))
         End Using
     End Sub
-    ' Names a file in the next file dialog that opens and presses its Open button.
-    Private Shared Sub OnFileDialog(ByVal fd As FileDialog, ByVal strFile As String)
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 Dim frm As Form = CType(GetType(FileDialog).GetField("form", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fd), Form)
-                                 If frm Is Nothing OrElse Not frm.Visible Then Return
-                                 tmr.Stop()
-                                 tmr.Dispose()
-                                 CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fd), ComboBox).Text = strFile
-                                 CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fd), Button).PerformClick()
-                             End Sub
-        tmr.Start()
-    End Sub
-
     <Fact>
     Public Sub AboutShowsTheDetailsOfNoLicenceAndRefusesALicenceFile()
         Dim strFile As String = Path.Combine(Work, "licence.xml")
@@ -422,7 +394,7 @@ Public Class SettingsTests
                 Dim shown As New List(Of String), refusals As New List(Of String)
                 OnDialog(Of AboutDlg)(Sub(dlg)
                                           shown.AddRange({dlg.lbLicense.Text, dlg.lbLicensee.Text, dlg.lbNumSeats.Text, dlg.lblPOD.Text, dlg.lblExpires.Text})
-                                          OnFileDialog(dlg.OpenFileDialog1, strFile)
+                                          OnFileDialog(strFile)
                                           OnMessageBox(DialogResult.OK, refusals)
                                           dlg.btnUpdateLicense.PerformClick()
                                           shown.Add(dlg.lbLicensee.Text)
@@ -464,3 +436,35 @@ Public Class SettingsTests
         End Using
     End Sub
 End Class
+
+Friend Module SettingsHelpers
+    ' ClickMenu, for a menu bar that also holds the maximized view's window items (no text).
+    Friend Sub Menu(ByVal mf As MainForm, ByVal ParamArray path() As String)
+        Dim items As ToolStripItemCollection = CType(mf.MenuBar1, MenuStrip).Items
+        Dim it As ToolStripMenuItem = Nothing
+        For Each strText As String In path
+            it = items.OfType(Of ToolStripMenuItem)().First(Function(x) If(x.Text, "").Replace("&", "").TrimEnd("."c) = strText)
+            it.ShowDropDown()
+            items = it.DropDownItems
+        Next
+        it.HideDropDown()
+        it.PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ' Names a file in the next file dialog that opens (Mono's own dialog form) and presses its Open or Save button.
+    Friend Sub OnFileDialog(ByVal strFile As String)
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 Dim frm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = "DialogForm")
+                                 If frm Is Nothing Then Return
+                                 Dim fd As Object = frm.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)
+                                 If Not TypeOf fd Is FileDialog Then Return
+                                 tmr.Stop()
+                                 tmr.Dispose()
+                                 CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fd), ComboBox).Text = strFile
+                                 CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fd), Button).PerformClick()
+                             End Sub
+        tmr.Start()
+    End Sub
+End Module

@@ -14,7 +14,7 @@ Public Class ServerTests
     Private ReadOnly m_port As Integer
     Private ReadOnly m_server As Process
     Private ReadOnly m_log As New List(Of String)
-    Private ReadOnly m_saved As New Dictionary(Of String, Object)
+    Private ReadOnly m_saved As Dictionary(Of String, Object)
     ' The settings the upload and publish commands read, in the designer's key and its FAS subkey.
     Private Shared ReadOnly Settings As String() = {"Server", "ServerPort", "UploadPath", "UseHTTPS", "UploadTimeout", "CID", "Username", "Password", "FAS/ServiceController", "FAS/ServiceControllerPort", "FAS/FASServer", "FAS/Username", "FAS/Password"}
 
@@ -37,24 +37,15 @@ Public Class ServerTests
         m_server.BeginOutputReadLine()
         Assert.StartsWith("FormServer listening", Log(1)(0))
 
-        For Each strName As String In Settings
-            m_saved(strName) = SettingKey(strName).GetValue(Path.GetFileName(strName))
-        Next
+        m_saved = SaveSettings(Settings)
         For Each kv In {"Server=127.0.0.1", "ServerPort=" & m_port, "UploadPath=MFS", "UseHTTPS=No", "UploadTimeout=100", "CID=", "Username=", "Password=", "FAS/ServiceController=127.0.0.1", "FAS/ServiceControllerPort=" & m_port, "FAS/FASServer=127.0.0.1", "FAS/Username=", "FAS/Password="}
             Dim strName As String = kv.Substring(0, kv.IndexOf("="))
             SettingKey(strName).SetValue(Path.GetFileName(strName), kv.Substring(strName.Length + 1))
         Next
     End Sub
 
-    ' The key of a setting named "Value" or "Subkey/Value" under the designer's key.
-    Private Shared Function SettingKey(ByVal strName As String) As Microsoft.Win32.RegistryKey
-        Return Microsoft.Win32.Registry.CurrentUser.CreateSubKey(("Software/TalroVel/Mi-Forms/Designer/" & Path.GetDirectoryName(strName)).TrimEnd("/"c).Replace("/", "\"))
-    End Function
-
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each kv In m_saved
-            If kv.Value Is Nothing Then SettingKey(kv.Key).DeleteValue(Path.GetFileName(kv.Key), False) Else SettingKey(kv.Key).SetValue(Path.GetFileName(kv.Key), kv.Value)
-        Next
+        RestoreSettings(m_saved)
         If Not m_server.HasExited Then m_server.Kill()
         m_server.WaitForExit()
         SyncLock m_log

@@ -34,37 +34,13 @@ Public Class SettingsTests
         Return fv.Form.Pages.Cast(Of MFFormPage)().SelectMany(Function(p) p.ControlList.Cast(Of MFFormControl)()).ToList()
     End Function
 
-    ' Every value under the designer's key, by subkey path, to put back after a test.
-    Private Shared Function SnapshotKey(ByVal key As Microsoft.Win32.RegistryKey, Optional ByVal strPath As String = "", Optional ByVal snap As Dictionary(Of String, Dictionary(Of String, Object)) = Nothing) As Dictionary(Of String, Dictionary(Of String, Object))
-        If snap Is Nothing Then snap = New Dictionary(Of String, Dictionary(Of String, Object))
-        snap(strPath) = key.GetValueNames().ToDictionary(Function(n) n, Function(n) key.GetValue(n))
-        For Each strSub As String In key.GetSubKeyNames()
-            SnapshotKey(key.OpenSubKey(strSub), strPath & "\" & strSub, snap)
-        Next
-        Return snap
-    End Function
-
-    Private Shared Sub RestoreKey(ByVal snap As Dictionary(Of String, Dictionary(Of String, Object)))
-        Dim root As Microsoft.Win32.RegistryKey = DesignerKey()
-        For Each strSub As String In SnapshotKey(root).Keys
-            Dim key As Microsoft.Win32.RegistryKey = If(strSub = "", root, root.CreateSubKey(strSub.Substring(1)))
-            Dim values As Dictionary(Of String, Object) = If(snap.ContainsKey(strSub), snap(strSub), New Dictionary(Of String, Object))
-            For Each strName As String In key.GetValueNames()
-                If Not values.ContainsKey(strName) Then key.DeleteValue(strName)
-            Next
-            For Each kv In values
-                key.SetValue(kv.Key, kv.Value)
-            Next
-        Next
-    End Sub
-
     Private Shared Function ShapeCount(ByVal fv As FormView) As Integer
         Return fv.PDCtl.ActivePage.Shapes.Count
     End Function
 
     <Fact>
     Public Sub DrawingPreferencesKeepNamedStylesAndNewAndReappliedShapesUseThem()
-        Dim strOld As Object = DesignerKey().GetValue("DrawingStyles5")
+        Dim saved = SaveSettings("DrawingStyles5")
         Dim oldStyles As ArrayList = Globals.dstyles
         Globals.dstyles = New ArrayList()
         Try
@@ -127,7 +103,7 @@ Public Class SettingsTests
             End Using
         Finally
             Globals.dstyles = oldStyles
-            If strOld Is Nothing Then DesignerKey().DeleteValue("DrawingStyles5", False) Else DesignerKey().SetValue("DrawingStyles5", strOld)
+            RestoreSettings(saved)
         End Try
     End Sub
     ' Raises a protected mouse handler of a control, as a click there does.
@@ -172,7 +148,10 @@ Public Class SettingsTests
     End Sub
     <Fact>
     Public Sub OptionsLoadAndSaveTheirSettingsAndTheSpellingOptionsTakeEffect()
-        Dim snap = SnapshotKey(DesignerKey())
+        ' The values OptionsDlg writes, by tab.
+        Dim saved = SaveSettings({"BackgroundResolutions", "Debug", "EmptyPDFs", "HTMLFormAction", "EPSPrinter", "AutoSave/AutoSave", "AutoSave/AutoSave_Interval"}.Concat(
+            {"Internal", "LineNumbers", "IndentationGuides", "LineEnds", "Spaces", "Tabs", "LineMod", "BracketHighlighting"}.Select(Function(n) "ScriptEditor/" & n)).Concat(
+            {"Spell_IgnoreUppercase", "Spell_IgnoreInternet", "Spell_IgnoreNumbers", "AutoCorrect", "AutoCorrect_2Caps", "AutoCorrect_CapFirstLetter", "AutoCorrect_CapsLock", "AutoCorrect_AutoExceptions"}.Select(Function(n) "SpellChecking/" & n)).ToArray())
         Try
             DesignerKey().SetValue("BackgroundResolutions", "72,300")
             DesignerKey().SetValue("HTMLFormAction", "http://127.0.0.1/post")
@@ -222,7 +201,7 @@ Public Class SettingsTests
                 Assert.Contains("word", g_spell.GetSuggestions("w0rd").Cast(Of String)())
             End Using
         Finally
-            RestoreKey(snap)
+            RestoreSettings(saved)
             g_spell.InitializeSpellCheck()
         End Try
     End Sub
@@ -466,5 +445,21 @@ Friend Module SettingsHelpers
                                  CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fd), Button).PerformClick()
                              End Sub
         tmr.Start()
+    End Sub
+
+    ' The key of a setting named "Value" or "Subkey/Value" under the designer's key.
+    Friend Function SettingKey(ByVal strName As String) As Microsoft.Win32.RegistryKey
+        Return Microsoft.Win32.Registry.CurrentUser.CreateSubKey(("Software/TalroVel/Mi-Forms/Designer/" & Path.GetDirectoryName(strName)).TrimEnd("/"c).Replace("/", "\"))
+    End Function
+
+    ' The settings' values (Nothing where absent), to put back after a test that changes them.
+    Friend Function SaveSettings(ByVal ParamArray names() As String) As Dictionary(Of String, Object)
+        Return names.ToDictionary(Function(n) n, Function(n) SettingKey(n).GetValue(Path.GetFileName(n)))
+    End Function
+
+    Friend Sub RestoreSettings(ByVal saved As Dictionary(Of String, Object))
+        For Each kv In saved
+            If kv.Value Is Nothing Then SettingKey(kv.Key).DeleteValue(Path.GetFileName(kv.Key), False) Else SettingKey(kv.Key).SetValue(Path.GetFileName(kv.Key), kv.Value)
+        Next
     End Sub
 End Module

@@ -108,7 +108,7 @@ Public Class ServerTests
                                           OnMessageBox(DialogResult.OK, texts)
                                           dlg.UploadButton.PerformClick()
                                       End Sub)
-            Menu(mf, "File", "Upload to Server")
+            ClickMenu(mf, "File", "Upload to Server")
             Assert.Equal("1", fv.Form.Version)
             Assert.Equal({String.Format(Messages.Get("Form_version_updated"), "1")}, texts.ToArray())
             Dim strHeld As String = File.ReadAllText(Path.Combine(m_dir, "mfs", fv.Form.FormID & "_1.mft"))
@@ -120,7 +120,7 @@ Public Class ServerTests
                                           OnMessageBox(DialogResult.OK, texts)
                                           dlg.UploadButton.PerformClick()
                                       End Sub)
-            Menu(mf, "File", "Upload to Server")
+            ClickMenu(mf, "File", "Upload to Server")
             Assert.Equal(Messages.Get("Err_InvalidUNorPW"), texts(1))
             Assert.Equal("1", fv.Form.Version)
             Dim lines As String() = Log(3)
@@ -173,7 +173,7 @@ Public Class ServerTests
                                            dlg.TBPassword.Text = "admin"
                                            dlg.BtnUpload.PerformClick()
                                        End Sub)
-                Menu(mf, "File", "Publish to FAS + MOD5")
+                ClickMenu(mf, "File", "Publish to FAS + MOD5")
             Finally
                 answers.Stop()
                 m_out.WriteLine(String.Join(vbLf, texts))
@@ -202,7 +202,7 @@ Public Class ServerTests
             Try
                 UploadFirst()
                 OnDialog(Of NOSUpload)(Sub(dlg) dlg.BtnUpload.PerformClick())
-                Menu(mf, "File", "Publish to NOS5")
+                ClickMenu(mf, "File", "Publish to NOS5")
             Finally
                 answers.Stop()
                 m_out.WriteLine(String.Join(vbLf, texts))

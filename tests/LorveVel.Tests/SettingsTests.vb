@@ -65,7 +65,7 @@ Public Class SettingsTests
                                                  strAfterDelete = CStr(DesignerKey().GetValue("DrawingStyles5"))
                                                  dlg.BtnOK.PerformClick()
                                              End Sub)
-                Menu(mf, "Tools", "Drawing Preferences")
+                ClickMenu(mf, "Tools", "Drawing Preferences")
                 Assert.Contains("<StyleName>Wide lines</StyleName>", strSaved)
                 Assert.Equal("2.50", strLoaded)
                 Assert.Equal(2.5F, fv.Form.DPrefs.LineWidth)
@@ -93,12 +93,12 @@ Public Class SettingsTests
                 ' Reapplied with other preferences to the page, then to the form.
                 fv.Form.DPrefs.CTGeometry = "Small"
                 fv.Form.DPrefs.LineWidth = 1
-                Menu(mf, "Form", "Reapply Drawing Preferences to Page")
+                ClickMenu(mf, "Form", "Reapply Drawing Preferences to Page")
                 Assert.Equal(288.0F, ctg.SizeX)
                 Assert.Equal(20, CInt(rect.Line.Width))
                 fv.Form.DPrefs.CTGeometry = "Medium"
-                Menu(mf, "Page", "Insert Page After")
-                Menu(mf, "Form", "Reapply Drawing Preferences to Form")
+                ClickMenu(mf, "Page", "Insert Page After")
+                ClickMenu(mf, "Form", "Reapply Drawing Preferences to Form")
                 Assert.Equal(360.0F, ctg.SizeX)
             End Using
         Finally
@@ -140,9 +140,9 @@ Public Class SettingsTests
             Assert.Contains("\red255\green0\blue0", strRtf)
 
             ' Spell Check on the form goes through every page (it checks no shape: SpellCheckPage is empty).
-            Menu(mf, "Page", "Insert Page First")
+            ClickMenu(mf, "Page", "Insert Page First")
             Assert.Equal(0, fv.Form.PageNum)
-            Menu(mf, "Form", "Spell Check")
+            ClickMenu(mf, "Form", "Spell Check")
             Assert.Equal(1, fv.Form.PageNum)
         End Using
     End Sub
@@ -183,7 +183,7 @@ Public Class SettingsTests
                                             loaded.Add(dlg.lblPODPrinter.Text = If(strPrinter, ""))
                                             dlg.BtnOK.PerformClick()
                                         End Sub)
-                Menu(mf, "Tools", "Options")
+                ClickMenu(mf, "Tools", "Options")
                 Assert.Equal({True, False, True, True, True, False, True, True}, loaded.ToArray())
                 Assert.Equal(Messages.Get("Err_NoBGRes"), refusals(0))
                 Assert.Equal("150,600", DesignerKey().GetValue("BackgroundResolutions"))
@@ -336,15 +336,15 @@ Public Class SettingsTests
             Dim b As MFCTextGroup = AddTextField(mf, fv, 520, 400, "weight", "Weight (kg)")
             b.WebGroup = "Vitals"
 
-            Menu(mf, "Edit", "Set Captions from Names")
+            ClickMenu(mf, "Edit", "Set Captions from Names")
             Assert.Equal("visit date Of Birth", a.Caption)
             Assert.Equal("Weight (kg)", b.Caption)
 
-            Menu(mf, "Form", "Auto Set Sections")
+            ClickMenu(mf, "Form", "Auto Set Sections")
             Assert.Equal(DirectCast(fv.Form.Pages(0), MFFormPage).Name, a.WebGroup)
             Assert.Equal("Vitals", b.WebGroup)
 
-            Menu(mf, "Form", "Auto Set Columns and Rows")
+            ClickMenu(mf, "Form", "Auto Set Columns and Rows")
             Assert.Equal({1, 2}, {a.Row, b.Row})
             Assert.True(b.Column > a.Column)
 
@@ -356,8 +356,8 @@ Public Class SettingsTests
             mf.SetMode(FormView.FPMode.AddRichText)
             Drag(fv, 420, 600, 600, 660)
             Dim n As Integer = ShapeCount(fv)
-            Menu(mf, "Edit", "Convert Rich Text to Plain Text")
-            Dim texts = Enumerable.Range(1, ShapeCount(fv)).Select(Function(i) fv.PDCtl.ActivePage.Shapes.Item(i)).Where(Function(shp) shp.Type = POLARDRAW20Lib.polShapeType.polText).Select(Function(shp) shp.Text.Plain).ToArray()
+            ClickMenu(mf, "Edit", "Convert Rich Text to Plain Text")
+            Dim texts = Enumerable.Range(1, ShapeCount(fv)).Select(Function(i) fv.PDCtl.ActivePage.Shapes.Item(i)).Where(Function(shp) shp.Type = POLARDRAW20Lib.polShapeType.polShapeText).Select(Function(shp) shp.Text.Plain).ToArray()
             Assert.Equal({"First line", "Second line"}, texts)
             Assert.Equal(n + 1, ShapeCount(fv))
         End Using
@@ -380,7 +380,7 @@ Public Class SettingsTests
                                           dlg.BtnOK.PerformClick()
                                       End Sub)
                 Dim lic As TalroVel.MiForms.License = Globals._License
-                Menu(mf, "Help", "About")
+                ClickMenu(mf, "Help", "About")
                 Assert.Equal({"", "", "0", Messages.Get("No"), Messages.Get("Never_Expires"), ""}, shown.ToArray())
                 Assert.Equal({Messages.Get("License_Invalid_Message")}, refusals.ToArray())
                 Assert.Same(lic, Globals._License)
@@ -417,36 +417,6 @@ Public Class SettingsTests
 End Class
 
 Friend Module SettingsHelpers
-    ' ClickMenu, for a menu bar that also holds the maximized view's window items (no text).
-    Friend Sub Menu(ByVal mf As MainForm, ByVal ParamArray path() As String)
-        Dim items As ToolStripItemCollection = CType(mf.MenuBar1, MenuStrip).Items
-        Dim it As ToolStripMenuItem = Nothing
-        For Each strText As String In path
-            it = items.OfType(Of ToolStripMenuItem)().First(Function(x) If(x.Text, "").Replace("&", "").TrimEnd("."c) = strText)
-            it.ShowDropDown()
-            items = it.DropDownItems
-        Next
-        it.HideDropDown()
-        it.PerformClick()
-        Application.DoEvents()
-    End Sub
-
-    ' Names a file in the next file dialog that opens (Mono's own dialog form) and presses its Open or Save button.
-    Friend Sub OnFileDialog(ByVal strFile As String)
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 Dim frm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = "DialogForm")
-                                 If frm Is Nothing Then Return
-                                 Dim fd As Object = frm.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)
-                                 If Not TypeOf fd Is FileDialog Then Return
-                                 tmr.Stop()
-                                 tmr.Dispose()
-                                 CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fd), ComboBox).Text = strFile
-                                 CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fd), Button).PerformClick()
-                             End Sub
-        tmr.Start()
-    End Sub
-
     ' The key of a setting named "Value" or "Subkey/Value" under the designer's key.
     Friend Function SettingKey(ByVal strName As String) As Microsoft.Win32.RegistryKey
         Return Microsoft.Win32.Registry.CurrentUser.CreateSubKey(("Software/TalroVel/Mi-Forms/Designer/" & Path.GetDirectoryName(strName)).TrimEnd("/"c).Replace("/", "\"))

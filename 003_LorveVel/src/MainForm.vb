@@ -90,6 +90,8 @@ Public Class MainForm
             End If
         End If
         If g_spell Is Nothing Then g_spell = New SpellChecker()
+        ' Seeds the background resolutions the exports read until Options is first opened.
+        OptionsDlg.InitializePreferences()
         ApplyLicense()
     End Sub
 

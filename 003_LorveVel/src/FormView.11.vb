@@ -367,7 +367,10 @@ Partial Public Class FormView
 
             Case UndoCmd.UndoCmdType.CtlProp
                 Dim ctlprop As UndoCtlProp = CType(cmd, UndoCtlProp)
-                ctlprop.Undo(m_shapeToControl.Item(m_form.PageNum), m_formPage.ControlList, m_form)
+                Dim strName As String = CType(m_shapeToControl.Item(m_form.PageNum)(ctlprop.AfterID), MFFormControl).Name
+                If ctlprop.Undo(m_shapeToControl.Item(m_form.PageNum), m_formPage.ControlList, m_form) Then
+                    RenameFollows(strName, m_shapeToControl.Item(m_form.PageNum)(ctlprop.BeforeID))
+                End If
 
             Case UndoCmd.UndoCmdType.BreakGroup
                 Dim bg As UndoBreakGroup = CType(cmd, UndoBreakGroup)
@@ -396,7 +399,10 @@ Partial Public Class FormView
 
             Case UndoCmd.UndoCmdType.CtlProp
                 Dim ctlprop As UndoCtlProp = CType(cmd, UndoCtlProp)
-                ctlprop.Redo(m_shapeToControl.Item(m_form.PageNum), m_formPage.ControlList, m_form)
+                Dim strName As String = CType(m_shapeToControl.Item(m_form.PageNum)(ctlprop.BeforeID), MFFormControl).Name
+                If ctlprop.Redo(m_shapeToControl.Item(m_form.PageNum), m_formPage.ControlList, m_form) Then
+                    RenameFollows(strName, m_shapeToControl.Item(m_form.PageNum)(ctlprop.AfterID))
+                End If
 
             Case UndoCmd.UndoCmdType.BreakGroup
                 Dim bg As UndoBreakGroup = CType(cmd, UndoBreakGroup)
@@ -412,6 +418,14 @@ Partial Public Class FormView
         m_bFieldListDirty = True
 
 
+    End Sub
+
+    ''' <summary>
+    ''' An undone or redone rename reaches the validation rules and datapaths, as the edit did.
+    ''' </summary>
+    Private Sub RenameFollows(ByVal strOldName As String, ByVal xctl As MFFormControl)
+        UpdateValidationRules(strOldName, xctl)
+        UpdateDatapaths(strOldName, xctl)
     End Sub
 
 #End Region

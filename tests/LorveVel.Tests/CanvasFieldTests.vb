@@ -183,15 +183,21 @@ Public Class CanvasFieldTests
             ClickMenu(mf, "Edit", "Redo")
             Assert.Equal(strPlaced, Names(fv))
 
-            ' A rename through the property dialog.
+            ' A rename through the property dialog; undone and redone, it follows through a datapath.
+            Dim dm As New MFDatamap With {.MiField = ff.Name, .CustField = "C1"}
+            fv.Form.Datapaths.Add(New MFDatapath With {.Name = "Export"})
+            CType(fv.Form.Datapaths(0), MFDatapath).Datamaps.Add(dm)
+            Dim strOld As String = ff.Name
             Rename("Comments")
             DoubleClickFreeform(fv)
             Dim strRenamed As String = Names(fv)
             Assert.Contains("Comments", strRenamed)
             ClickMenu(mf, "Edit", "Undo")
             Assert.Equal(strPlaced, Names(fv))
+            Assert.Equal(strOld, dm.MiField)
             ClickMenu(mf, "Edit", "Redo")
             Assert.Equal(strRenamed, Names(fv))
+            Assert.Equal("Comments", dm.MiField)
 
             ' Move the field with the mouse.
             Dim shp As POLARDRAW20Lib.Shape = fv.PDCtl.ActivePage.Shapes.ItemFromID(ff.ShapeID)

@@ -18,15 +18,6 @@ Public Class CanvasFieldTests
         Mouse(pd, "OnMouseUp", x2, y2)
     End Sub
 
-    Private Shared Function NewForm(ByVal mf As MainForm) As FormView
-        OnDialog(Of MFFormProp)(Sub(dlg)
-                                    dlg.TBName.Text = "Intake"
-                                    dlg.BtnOK.PerformClick()
-                                End Sub)
-        ClickMenu(mf, "File", "New")
-        Return ActiveView(mf)
-    End Function
-
     ' Visits every tab of a field's property dialog, sets its mobile-layout row and presses OK.
     Private Shared Sub Accept(ByVal tc As TabControl, ByVal row As NumericUpDown, ByVal ok As Button)
         For Each tp As TabPage In tc.TabPages

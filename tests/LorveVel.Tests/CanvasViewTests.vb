@@ -430,16 +430,6 @@ End Class
 Friend Module CanvasInput
     Private ReadOnly NP As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
 
-    Friend Function NewForm(ByVal mf As MainForm) As FormView
-        OnDialog(Of MFFormProp)(Sub(dlg)
-                                    dlg.TBName.Text = "Canvas"
-                                    dlg.TBDescription.Text = "Canvas"
-                                    dlg.BtnOK.PerformClick()
-                                End Sub)
-        ClickMenu(mf, "File", "New")
-        Return ActiveView(mf)
-    End Function
-
     ' A command of a view's own menus (the canvas context menu).
     Friend Sub Ctx(ByVal it As TD.SandBar.ToolbarItemBase)
         CType(GetType(TD.SandBar.ToolbarItemBase).GetField("Item", NP).GetValue(it), ToolStripItem).PerformClick()

@@ -25,7 +25,11 @@ Friend Module Designer
 
     ''' <summary>Clicks a menu item by its path of texts (without the &amp; marks).</summary>
     Friend Sub ClickMenu(ByVal mf As MainForm, ByVal ParamArray path() As String)
-        Dim items As ToolStripItemCollection = CType(mf.MenuBar1, MenuStrip).Items
+        ClickMenu(CType(mf.MenuBar1, MenuStrip), path)
+    End Sub
+
+    Friend Sub ClickMenu(ByVal strip As MenuStrip, ByVal ParamArray path() As String)
+        Dim items As ToolStripItemCollection = strip.Items
         Dim it As ToolStripMenuItem = Nothing
         For Each strText As String In path
             it = items.OfType(Of ToolStripMenuItem)().First(Function(x) If(x.Text, "").Replace("&", "").TrimEnd("."c) = strText)
@@ -85,6 +89,17 @@ Friend Module Designer
                              End Sub
         tmr.Start()
     End Sub
+
+    ''' <summary>File > New, the form named in its Form Properties dialog.</summary>
+    Friend Function NewForm(ByVal mf As MainForm, Optional ByVal strName As String = "Intake") As FormView
+        OnDialog(Of MFFormProp)(Sub(dlg)
+                                    dlg.TBName.Text = strName
+                                    dlg.TBDescription.Text = strName
+                                    dlg.BtnOK.PerformClick()
+                                End Sub)
+        ClickMenu(mf, "File", "New")
+        Return ActiveView(mf)
+    End Function
 
     Friend Function ActiveView(ByVal mf As MainForm) As FormView
         Return DirectCast(mf.ActiveMdiChild, FormView)

@@ -20,16 +20,6 @@ Public Class RulesScriptTests
         Return CType(o.GetType().GetProperty(strName, Flags).GetValue(o), T)
     End Function
 
-    Private Shared Function NewForm(ByVal mf As MainForm, ByVal strName As String) As FormView
-        OnDialog(Of MFFormProp)(Sub(dlg)
-                                    dlg.TBName.Text = strName
-                                    dlg.TBDescription.Text = strName
-                                    dlg.BtnOK.PerformClick()
-                                End Sub)
-        ClickMenu(mf, "File", "New")
-        Return ActiveView(mf)
-    End Function
-
     ' Insert > Hidden Field, a drag on the page, and the field's dialog.
     Private Shared Sub PlaceHidden(ByVal mf As MainForm, ByVal strName As String, ByVal bRequired As Boolean, ByVal y As Integer)
         ClickMenu(mf, "Insert", "Hidden Field")

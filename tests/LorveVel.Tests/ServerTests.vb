@@ -87,16 +87,6 @@ Public Class ServerTests
         End SyncLock
     End Function
 
-    Private Shared Function NewForm(ByVal mf As MainForm) As FormView
-        OnDialog(Of MFFormProp)(Sub(dlg)
-                                    dlg.TBName.Text = "Intake"
-                                    dlg.TBDescription.Text = "Patient intake"
-                                    dlg.BtnOK.PerformClick()
-                                End Sub)
-        ClickMenu(mf, "File", "New")
-        Return ActiveView(mf)
-    End Function
-
     <Fact>
     Public Sub UploadStoresTheTemplateAndTakesTheServersVersionAndAWrongPasswordIsRefused()
         Using mf As MainForm = StartDesigner()

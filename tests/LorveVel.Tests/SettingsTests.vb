@@ -5,16 +5,6 @@ Imports TalroVel.MiForms.Designer.Resources
 
 <Collection("Designer")>
 Public Class SettingsTests
-    ' A new form through File > New and its Form Properties dialog.
-    Private Shared Function NewForm(ByVal mf As MainForm) As FormView
-        OnDialog(Of MFFormProp)(Sub(dlg)
-                                    dlg.TBName.Text = "Settings"
-                                    dlg.BtnOK.PerformClick()
-                                End Sub)
-        ClickMenu(mf, "File", "New")
-        Return ActiveView(mf)
-    End Function
-
     ' A mouse drag on the view's canvas, in pixels, as the user makes it.
     Private Shared Sub Drag(ByVal fv As FormView, ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer)
         Dim pd As Control = fv.PDCtl

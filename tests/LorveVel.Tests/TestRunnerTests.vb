@@ -58,33 +58,20 @@ Public Class TestRunnerTests
             Assert.Equal(2, lf.CurrentPage)
             Assert.Equal({True, False}, tb.Items.Cast(Of ToolStripItem)().Select(Function(b) b.Enabled))
 
-            ClickIn(dlg.MenuBar1, "File", "View Script Log")
+            ClickMenu(dlg.MenuBar1, "File", "View Script Log")
             Dim log As ScriptLogViewer = Application.OpenForms.OfType(Of ScriptLogViewer)().Single()
             Assert.Contains("Page 2 (Page 2)", log.TextBox1.Text)
             log.Close()
 
             File.WriteAllLines(Path.Combine(strDir, "colours.csv"), {"Colour,Code", "Teal,4"})
-            ClickIn(dlg.MenuBar1, "File", "Repopulate Picklists")
+            ClickMenu(dlg.MenuBar1, "File", "Repopulate Picklists")
             Assert.Equal({"Teal"}, items())
 
             Dim texts As New List(Of String)
             OnMessageBox(DialogResult.OK, texts)
-            ClickIn(dlg.MenuBar1, "File", "Run Datapaths", "Visits")
+            ClickMenu(dlg.MenuBar1, "File", "Run Datapaths", "Visits")
             Assert.Equal({"The datapaths ran successfully."}, texts)
             Assert.Equal({"Patient,Colour", "Ann,"}, File.ReadAllLines(Path.Combine(strDir, "visits.csv")))
         End Using
-    End Sub
-
-    Private Shared Sub ClickIn(ByVal strip As MenuStrip, ByVal ParamArray path() As String)
-        Dim items As ToolStripItemCollection = strip.Items
-        Dim it As ToolStripMenuItem = Nothing
-        For Each strText As String In path
-            it = items.OfType(Of ToolStripMenuItem)().First(Function(x) x.Text.Replace("&", "") = strText)
-            it.ShowDropDown()
-            items = it.DropDownItems
-        Next
-        it.HideDropDown()
-        it.PerformClick()
-        Application.DoEvents()
     End Sub
 End Class

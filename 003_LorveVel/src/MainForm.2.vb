@@ -139,10 +139,10 @@ Partial Class MainForm
         ActiveView.PasteFromClipboard()
     End Sub
 
-    ' The canvas deletes the selection unless the page's lock took AllowDelete away.
+    ' Deletes as the canvas's own Delete key does, so the view takes each field out of the form
+    ' and queues its undo.
     Private Sub MnuItmEditDelete_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles MnuItmEditDelete.Activate
-        Dim fv As FormView = ActiveView
-        If fv.PDCtl.AllowDelete Then fv.PDCtl.ActivePage.Selection.ShapeRange.Delete()
+        ActiveView.PDCtl.PressKey(Keys.Delete)
         UpdateActionMenuItems()
     End Sub
 
@@ -260,11 +260,6 @@ Partial Class MainForm
 
     Private Sub MnuItmViewPrevPage_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles MnuItmViewPrevPage.Activate
         ActiveView.PrevPage()
-    End Sub
-
-    Private Sub MnuItmViewPalette_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles MnuItmViewPalette.Activate
-        If ActiveView.SplitContainer2.Panel2Collapsed Then ActiveView.ShowPalette() Else ActiveView.HidePalette()
-        UpdateActionMenuItems()
     End Sub
 #End Region
 

@@ -80,7 +80,6 @@ Partial Class MainForm
     Friend WithEvents MnuItmViewGridSettings As TD.SandBar.MenuButtonItem
     Friend WithEvents MnuItmViewNextPage As TD.SandBar.MenuButtonItem
     Friend WithEvents MnuItmViewPrevPage As TD.SandBar.MenuButtonItem
-    Friend WithEvents MnuItmViewPalette As TD.SandBar.MenuButtonItem
     Friend WithEvents MnuInsert As TD.SandBar.MenuBarItem
     Friend WithEvents MnuItmInsSel As TD.SandBar.MenuButtonItem
     Friend WithEvents MnuItmInsRotate As TD.SandBar.MenuButtonItem
@@ -219,7 +218,6 @@ Partial Class MainForm
         Me.MnuItmViewGridSettings = New TD.SandBar.MenuButtonItem("Grid and Ruler Se&ttings...")
         Me.MnuItmViewNextPage = New TD.SandBar.MenuButtonItem("&Next Page")
         Me.MnuItmViewPrevPage = New TD.SandBar.MenuButtonItem("&Previous Page")
-        Me.MnuItmViewPalette = New TD.SandBar.MenuButtonItem("Data P&alette Pane")
         Me.MnuInsert = New TD.SandBar.MenuBarItem()
         Me.MnuItmInsSel = New TD.SandBar.MenuButtonItem("&Select")
         Me.MnuItmInsRotate = New TD.SandBar.MenuButtonItem("&Rotate")
@@ -339,8 +337,7 @@ Partial Class MainForm
         Me.MnuView.Text = "&View"
         Me.MnuItmViewGrid.BeginGroup = True
         Me.MnuItmViewNextPage.BeginGroup = True
-        Me.MnuItmViewPalette.BeginGroup = True
-        Me.MnuView.Items.AddRange(New TD.SandBar.ToolbarItemBase() {Me.MnuItmViewZoomIn, Me.MnuItmViewZoomOut, Me.MnuItmViewFitWidth, Me.MnuItmViewFitHeight, Me.MnuItmViewFitWindow, Me.MnuItmViewCenter, Me.MnuItmViewGrid, Me.MnuItmViewGuidelines, Me.MnuItmViewSnap, Me.MnuItmViewRulers, Me.MnuItmViewGridSettings, Me.MnuItmViewNextPage, Me.MnuItmViewPrevPage, Me.MnuItmViewPalette})
+        Me.MnuView.Items.AddRange(New TD.SandBar.ToolbarItemBase() {Me.MnuItmViewZoomIn, Me.MnuItmViewZoomOut, Me.MnuItmViewFitWidth, Me.MnuItmViewFitHeight, Me.MnuItmViewFitWindow, Me.MnuItmViewCenter, Me.MnuItmViewGrid, Me.MnuItmViewGuidelines, Me.MnuItmViewSnap, Me.MnuItmViewRulers, Me.MnuItmViewGridSettings, Me.MnuItmViewNextPage, Me.MnuItmViewPrevPage})
         '
         'MnuInsert
         '

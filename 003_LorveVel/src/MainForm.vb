@@ -254,7 +254,6 @@ Public Class MainForm
         MnuItmViewGuidelines.Checked = bView AndAlso fv.ShowingGuidelines
         MnuItmViewSnap.Checked = bView AndAlso fv.SnappingGrid
         MnuItmViewRulers.Checked = bView AndAlso fv.ShowingRuler
-        MnuItmViewPalette.Checked = bView AndAlso Not fv.SplitContainer2.Panel2Collapsed
         SyncButtons()
     End Sub
 

@@ -710,6 +710,12 @@ Namespace AxPOLARDRAW20Lib
             RaiseEvent KeyUpEvent(Me, New _DPOLARDrawEvents_KeyUpEvent(CShort(e.KeyCode), CShort(Mask())))
         End Sub
 
+        ' A key pressed and released on the canvas, for the host's menu commands.
+        Public Sub PressKey(k As Keys)
+            OnKeyDown(New KeyEventArgs(k))
+            OnKeyUp(New KeyEventArgs(k))
+        End Sub
+
         ' Deletes the selected shapes (not those locked against deletion); with events, each
         ' managed one is reported after it has gone.
         Private Sub DeleteSelection(events As Boolean)

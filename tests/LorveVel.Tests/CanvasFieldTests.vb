@@ -1,3 +1,4 @@
+Imports System.IO
 Imports System.Data
 Imports System.Reflection
 Imports LorveVel
@@ -203,6 +204,23 @@ Public Class CanvasFieldTests
             Assert.Equal(x0, fv.PDCtl.ActivePage.Shapes.ItemFromID(ff.ShapeID).Left)
             ClickMenu(mf, "Edit", "Redo")
             Assert.True(fv.PDCtl.ActivePage.Shapes.ItemFromID(ff.ShapeID).Left > x0)
+
+            ' Edit > Delete takes the field out of the form; undo brings it back once, and the form saves.
+            Mouse(fv.PDCtl, "OnMouseDown", 220, 60)
+            Mouse(fv.PDCtl, "OnMouseUp", 220, 60)
+            ClickMenu(mf, "Edit", "Delete")
+            Dim strDeleted As String = Names(fv)
+            Assert.StartsWith("||", strDeleted)
+            ClickMenu(mf, "Edit", "Undo")
+            Assert.Equal(strRenamed, Names(fv))
+            ClickMenu(mf, "Edit", "Redo")
+            Assert.Equal(strDeleted, Names(fv))
+            ClickMenu(mf, "Edit", "Undo")
+            fv.Form.Descriptor = "[Comments]"
+            Dim strFile As String = Path.Combine(Work, "Deleted.mfd")
+            OnFileDialog(strFile)
+            ClickMenu(mf, "File", "Save As")
+            Assert.True(File.Exists(strFile))
         End Using
     End Sub
     <Fact>

@@ -1,6 +1,9 @@
 Public Class SpellChecker
 
     Private _pspell As PolarSpellChecker.SpellChecker
+    ' The dialog and the text box that SpellCheckForm checks each shape's text in.
+    Private _dlgSpell As Polar.MiForms.Tools.SpellChecker.SpellCheckForm
+    Private _rtbSpell As RichTextBox
 
     Public Property LinkedTextControl() As PolarSpellChecker.SpellCheckRichText
         Get
@@ -84,7 +87,11 @@ Public Class SpellChecker
         Dim nPage As Integer = 0
         Dim xpage As MFFormPage
 
+        ' One dialog for the whole form, so Ignore All holds on every page; Cancel drops it.
+        _rtbSpell = New RichTextBox
+        _dlgSpell = New Polar.MiForms.Tools.SpellChecker.SpellCheckForm(_rtbSpell)
         For Each xpage In xfv.Form.Pages
+            If _dlgSpell Is Nothing Then Exit For
             xfv.GotoPage(nPage, False)
             SpellCheckPage(xfv, xpage)
             nPage = nPage + 1
@@ -98,6 +105,17 @@ Public Class SpellChecker
             Dim n As Integer
             For n = 1 To .ActivePage.Shapes.Count
                 xshape = .ActivePage.Shapes.Item(n)
+                If xshape.Text.Plain <> "" And Not _dlgSpell Is Nothing Then
+                    ' Rich text is checked in a rich-text box, so a change keeps its formatting.
+                    If xshape.Text.RTFText <> "" Then _rtbSpell.Rtf = xshape.Text.RTFText Else _rtbSpell.Text = xshape.Text.Plain
+                    Dim strBefore As String = _rtbSpell.Text
+                    Dim bGoOn As Boolean = _dlgSpell.CheckSpelling()
+                    If _rtbSpell.Text <> strBefore Then
+                        If xshape.Text.RTFText <> "" Then xshape.Text.RTFText = _rtbSpell.Rtf Else xshape.Text.Plain = _rtbSpell.Text
+                        xfv.Dirty = True
+                    End If
+                    If Not bGoOn Then _dlgSpell = Nothing
+                End If
             Next
         End With
 

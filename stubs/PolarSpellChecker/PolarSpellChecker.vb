@@ -243,11 +243,13 @@ End Namespace
 Namespace Polar.MiForms.Tools.SpellChecker
 
     ' Spell-checks the comments and string literals of a script editor's text (any control with a
-    ' Text property), asking about each misspelt word with the checker's suggestions.
+    ' Text property), or every word of a text box's text, asking about each misspelt word with the
+    ' checker's suggestions. Words ignored with Ignore All stay ignored for the dialog's life.
     Public Class SpellCheckForm
         Inherits Form
 
         Private ReadOnly _editor As Object
+        Private ReadOnly _ignored As New HashSet(Of String)
         Private ReadOnly _lblWord As New Label With {.Location = New Point(10, 10), .AutoSize = True}
         Private ReadOnly _txtChange As New TextBox With {.Location = New Point(10, 32), .Width = 220}
         Private ReadOnly _lstSuggest As New ListBox With {.Location = New Point(10, 60), .Size = New Size(220, 120)}
@@ -274,22 +276,23 @@ Namespace Polar.MiForms.Tools.SpellChecker
             AddHandler _lstSuggest.SelectedIndexChanged, Sub() If _lstSuggest.SelectedItem IsNot Nothing Then _txtChange.Text = CStr(_lstSuggest.SelectedItem)
         End Sub
 
-        Public Sub CheckSpelling()
+        ' False when the user cancelled.
+        Public Function CheckSpelling() As Boolean
             Dim checker As PolarSpellChecker.SpellChecker = PolarSpellChecker.SpellChecker.Current
             If checker Is Nothing Then
                 MessageBox.Show("No dictionary is open.", "Spelling")
-                Return
+                Return False
             End If
-            Dim ignored As New HashSet(Of String)
+            Dim plain As Boolean = TypeOf _editor Is TextBoxBase
             Dim pos As Integer = 0
             Do
                 Dim text As String = CStr(_editor.Text)
-                Dim m As Match = Regex.Match(text.Substring(Math.Min(pos, text.Length)), "'[^\r\n]*|""(?:[^""]|"""")*""")
+                Dim m As Match = Regex.Match(text.Substring(Math.Min(pos, text.Length)), If(plain, "[\s\S]+", "'[^\r\n]*|""(?:[^""]|"""")*"""))
                 If Not m.Success Then Exit Do
                 Dim spanStart As Integer = pos + m.Index, delta As Integer = 0
                 For Each w As Match In Regex.Matches(m.Value, "[^\W\d_][\w']*")
                     Dim word As String = w.Value.Trim("'"c)
-                    If word = "" OrElse ignored.Contains(word) OrElse Not checker.IsMisspelled(word) Then Continue For
+                    If word = "" OrElse _ignored.Contains(word) OrElse Not checker.IsMisspelled(word) Then Continue For
                     _lblWord.Text = "Not in dictionary: " & word
                     _txtChange.Text = word
                     _lstSuggest.Items.Clear()
@@ -300,22 +303,23 @@ Namespace Polar.MiForms.Tools.SpellChecker
                     ShowDialog()
                     Select Case _answer
                         Case "Cancel"
-                            Return
+                            Return False
                         Case "Ignore All"
-                            ignored.Add(word)
+                            _ignored.Add(word)
                         Case "Change"
                             If _txtChange.Text <> word Then
                                 Dim at As Integer = spanStart + delta + w.Index + w.Value.IndexOf(word, StringComparison.Ordinal)
                                 text = text.Substring(0, at) & _txtChange.Text & text.Substring(at + word.Length)
-                                _editor.Text = text
+                                If plain Then _editor.Select(at, word.Length) : _editor.SelectedText = _txtChange.Text Else _editor.Text = text
                                 delta += _txtChange.Text.Length - word.Length
                             End If
                     End Select
                 Next
                 pos = spanStart + m.Length + delta
             Loop
-            MessageBox.Show("The spelling check is complete.", "Spelling")
-        End Sub
+            If Not plain Then MessageBox.Show("The spelling check is complete.", "Spelling")
+            Return True
+        End Function
     End Class
 
 End Namespace

@@ -129,11 +129,31 @@ Public Class SettingsTests
             Assert.Contains("spelling", strRtf)
             Assert.Contains("\red255\green0\blue0", strRtf)
 
-            ' Spell Check on the form goes through every page (it checks no shape: SpellCheckPage is empty).
+            ' Form > Spell Check goes through every page and asks about each misspelt word of its
+            ' texts: here one is changed to typed text and one ignored.
+            OnDialog(Of FrmPlainText)(Sub(d)
+                                          d.EditString = "Known allergys, tempreture"
+                                          d.BtnOK.PerformClick()
+                                      End Sub)
+            ClickMenu(mf, "Insert", "Plain Text")
+            Click(fv.PDCtl, 1440, 1440)
+            Dim shp As POLARDRAW20Lib.Shape = fv.PDCtl.ActivePage.Shapes.Item(ShapeCount(fv))
             ClickMenu(mf, "Page", "Insert Page First")
-            Assert.Equal(0, fv.Form.PageNum)
+            Dim asked As New List(Of String)
+            Dim answer As Action(Of Polar.MiForms.Tools.SpellChecker.SpellCheckForm) = Nothing
+            answer = Sub(dlg)
+                         asked.Add(dlg.Controls.OfType(Of Label)().First().Text)
+                         Dim bChange As Boolean = asked.Last().EndsWith("allergys")
+                         If bChange Then dlg.Controls.OfType(Of TextBox)().First().Text = "allergies" : OnDialog(answer)
+                         dlg.Controls.OfType(Of Button)().First(Function(b) b.Text = If(bChange, "Change", "Ignore")).PerformClick()
+                     End Sub
+            OnDialog(answer)
+            fv.Dirty = False
             ClickMenu(mf, "Form", "Spell Check")
             Assert.Equal(1, fv.Form.PageNum)
+            Assert.Equal({"Not in dictionary: allergys", "Not in dictionary: tempreture"}, asked.ToArray())
+            Assert.Equal("Known allergies, tempreture", shp.Text.Plain)
+            Assert.True(fv.Dirty)
         End Using
     End Sub
     <Fact>

@@ -671,6 +671,15 @@ Partial Public Class ScriptEditorActipro
         Me.Icon = Globals.rm.GetBrandedIcon("appicon.ico")
         Me.rightTabControl.TabPages.Remove(Me.propertiesTabPage)
         Me.bottomTabControl.TabPages.Remove(Me.eventsTabPage)
+        ' The display options of Tools > Options; a value never saved keeps the editor's own setting.
+        Dim key As RegistryKey = RegMgr.OpenOrCreateMFDSubKey("ScriptEditor")
+        editor.LineNumberMarginVisible = CBool(key.GetValue("LineNumbers", editor.LineNumberMarginVisible))
+        editor.IndentationGuidesVisible = CBool(key.GetValue("IndentationGuides", editor.IndentationGuidesVisible))
+        editor.WhitespaceLineEndsVisible = CBool(key.GetValue("LineEnds", editor.WhitespaceLineEndsVisible))
+        editor.WhitespaceSpacesVisible = CBool(key.GetValue("Spaces", editor.WhitespaceSpacesVisible))
+        editor.WhitespaceTabsVisible = CBool(key.GetValue("Tabs", editor.WhitespaceTabsVisible))
+        editor.Document.LineModificationMarkingEnabled = CBool(key.GetValue("LineMod", editor.Document.LineModificationMarkingEnabled))
+        editor.BracketHighlightingVisible = CBool(key.GetValue("BracketHighlighting", editor.BracketHighlightingVisible))
         ' The initial event is added only after automatic outlining completes, through
         ' AutoOutlineHandler.
         If (_InitialSig IsNot Nothing) Then

@@ -1438,6 +1438,10 @@ Namespace ActiproSoftware.SyntaxEditor
         Public ReadOnly Property ColumnGuides As New List(Of ColumnGuide)
         Public Property BracketHighlightingVisible As Boolean
         Public Property LineNumberMarginVisible As Boolean
+        Public Property IndentationGuidesVisible As Boolean
+        Public Property WhitespaceLineEndsVisible As Boolean
+        Public Property WhitespaceSpacesVisible As Boolean
+        Public Property WhitespaceTabsVisible As Boolean
         Public Property CurrentLineHighlightingVisible As Boolean
         Public Property SplitType As SyntaxEditorSplitType
         ' Views are never split; the positions are only kept.

@@ -137,7 +137,7 @@ Public Class SettingsTests
         End Using
     End Sub
     <Fact>
-    Public Sub OptionsLoadAndSaveTheirSettingsAndTheSpellingOptionsTakeEffect()
+    Public Sub OptionsLoadAndSaveTheirSettingsAndTheSpellingAndScriptEditorOptionsTakeEffect()
         ' The values OptionsDlg writes, by tab.
         Dim saved = SaveSettings({"BackgroundResolutions", "Debug", "EmptyPDFs", "HTMLFormAction", "EPSPrinter", "AutoSave/AutoSave", "AutoSave/AutoSave_Interval"}.Concat(
             {"Internal", "LineNumbers", "IndentationGuides", "LineEnds", "Spaces", "Tabs", "LineMod", "BracketHighlighting"}.Select(Function(n) "ScriptEditor/" & n)).Concat(
@@ -162,6 +162,13 @@ Public Class SettingsTests
                                             dlg.CBBGRes600.Checked = True
                                             dlg.CBDebug.Checked = True
                                             dlg.rbInternal.Checked = True
+                                            dlg.CBLineNumbers.Checked = False
+                                            dlg.CBIndentationGuides.Checked = True
+                                            dlg.CBWSLineEnds.Checked = True
+                                            dlg.CBWSSpaces.Checked = True
+                                            dlg.CBWSTabs.Checked = True
+                                            dlg.CBLineMod.Checked = False
+                                            dlg.CBBracketHighlighting.Checked = False
                                             dlg.CBIgnoreNumbers.Checked = False
                                             dlg.tbAutoSaveInterval.Text = "7"
                                             OnDialog(Of EPSSelectorFrm)(Sub(eps)
@@ -189,6 +196,17 @@ Public Class SettingsTests
                 ' Words with digits are checked once the option is off.
                 Assert.Equal(0, nBefore)
                 Assert.Contains("word", g_spell.GetSuggestions("w0rd").Cast(Of String)())
+
+                ' The internal script editor opens with the display options just saved.
+                NewForm(mf)
+                Dim shown As Boolean() = Nothing
+                OnDialog(Of ScriptEditorActipro)(Sub(dlg)
+                                                     Dim ed = CType(dlg.GetType().GetProperty("editor", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg), ActiproSoftware.SyntaxEditor.SyntaxEditor)
+                                                     shown = {ed.LineNumberMarginVisible, ed.IndentationGuidesVisible, ed.WhitespaceLineEndsVisible, ed.WhitespaceSpacesVisible, ed.WhitespaceTabsVisible, ed.Document.LineModificationMarkingEnabled, ed.BracketHighlightingVisible}
+                                                     dlg.Close()
+                                                 End Sub)
+                ClickMenu(mf, "Form", "Edit Script")
+                Assert.Equal({False, True, True, True, True, False, False}, shown)
             End Using
         Finally
             RestoreSettings(saved)

@@ -297,8 +297,8 @@ Namespace POLARDRAW20Lib
             m_page.Redraw()
         End Sub
 
-        Public Sub Ungroup(Optional bSelect As Boolean = True)
-            If m_page IsNot Nothing Then m_page.UngroupList(New List(Of Shape) From {CType(Me, Shape)})
+        Public Sub Ungroup(Optional bAll As Boolean = False)
+            If m_page IsNot Nothing Then m_page.UngroupList(New List(Of Shape) From {CType(Me, Shape)}, bAll)
         End Sub
 
         Public Sub ZOrder(cmd As polZOrderCmd)
@@ -941,8 +941,8 @@ Namespace POLARDRAW20Lib
             Return g
         End Function
 
-        Public Sub Ungroup(Optional bSelect As Boolean = True)
-            P.UngroupList(L)
+        Public Sub Ungroup(Optional bAll As Boolean = False)
+            P.UngroupList(L, bAll)
         End Sub
 
         Public Sub Move(dx As Integer, dy As Integer)
@@ -1146,8 +1146,9 @@ Namespace POLARDRAW20Lib
             End Get
         End Property
 
-        ' Replaces each group (unless Ungroupable) by its members; the result is selected.
-        Friend Sub UngroupList(l As List(Of Shape))
+        ' Replaces each group (unless Ungroupable) by its members, with bAll again until no such group
+        ' is left; the result is selected.
+        Friend Sub UngroupList(l As List(Of Shape), bAll As Boolean)
             Dim sel As New List(Of Shape)
             For Each s In l.ToList()
                 Dim i = m_shapes.IndexOf(s)
@@ -1162,6 +1163,7 @@ Namespace POLARDRAW20Lib
                 End If
             Next
             m_sel.Clear() : m_sel.AddRange(sel)
+            If bAll AndAlso sel.Any(Function(s) s.m_kind = IPDShape.KGroup AndAlso Not s.m_ungroupable) Then UngroupList(sel, True) : Return
             Redraw()
         End Sub
 

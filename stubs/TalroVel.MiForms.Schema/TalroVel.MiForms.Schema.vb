@@ -247,6 +247,8 @@ Namespace TalroVel.MiForms.Schema
           b = b.BaseXmlSchemaType
         End While
         st.RootType = b.QualifiedName.Name
+        ' xs:integer and the types derived from it fix fractionDigits at 0.
+        If code >= XmlTypeCode.Integer AndAlso code <= XmlTypeCode.PositiveInteger AndAlso Not st.FractionDigitsSpecified Then st.FractionDigits = 0 : st.FractionDigitsSpecified = True
         st.Discrete = (code >= XmlTypeCode.Integer AndAlso code <= XmlTypeCode.PositiveInteger) OrElse
           (st.RootType = "decimal" AndAlso st.FractionDigitsSpecified AndAlso st.FractionDigits = 0)
       End If

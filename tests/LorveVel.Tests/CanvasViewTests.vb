@@ -140,6 +140,11 @@ Public Class CanvasViewTests
             Assert.Equal(1, pd.ActivePage.Shapes.Count)
             Key(pd, Keys.U, Keys.Control)
             Assert.Equal({a.ID, b.ID, c.ID}, AllShapes(pd).Select(Function(s) s.ID).ToArray())
+            ' a and b grouped, that group grouped with c: Ungroup All gives the three back.
+            Hold(Keys.Shift) : Click(pd, c.Left + 100, c.Top + 100) : Key(pd, Keys.G, Keys.Control)
+            Hold(Keys.Shift) : Click(pd, c.Left + 100, c.Top + 100) : Key(pd, Keys.G, Keys.Control)
+            ClickMenu(mf, "Edit", "Ungroup All")
+            Assert.Equal({a.ID, b.ID, c.ID}, AllShapes(pd).Select(Function(s) s.ID).ToArray())
             Click(pd, 10000, 10000)
             Click(pd, a.Left + 100, a.Top + 100)
             Key(pd, Keys.OemCloseBrackets, Keys.Control Or Keys.Shift)

@@ -157,6 +157,7 @@ Public Class PaletteTests
             Assert.StartsWith("Picklist", Entries(it.CMBIElementAction)(1))
             Choose(it.CMBIElementAction, "Text Field")
             Assert.Equal("MFCTextGroup", DirectCast(age.Tag, XMLInstanceElement).SelectedControlType.ControlType)
+            Assert.Equal("NNN", DirectCast(age.Tag, XMLInstanceElement).TextFieldTemplate)
 
             it.BtnBuildForm.PerformClick()
             Pump()

@@ -987,9 +987,15 @@ Namespace AxPOLARDRAW20Lib
             Dim l = Selected()
             If l.Count = 0 Then Return
             BeginUndoStep()
-            For Each s In l : a(s) : Next
+            For Each s In l : StyleAll(s, a) : Next
             FinishUndoStep()
             Redraw()
+        End Sub
+
+        ' A dialog's style goes to the shape and to every shape inside it, whatever a group holds.
+        Private Shared Sub StyleAll(s As Shape, a As Action(Of Shape))
+            a(s)
+            If s.m_kids IsNot Nothing Then s.m_kids.ForEach(Sub(k) StyleAll(k, a))
         End Sub
 
         Public Sub LineDlg()

@@ -36,14 +36,21 @@ Namespace POLARDRAW20Lib
             If m_page IsNot Nothing AndAlso m_page.m_ctl IsNot Nothing Then m_page.m_ctl.Touch()
         End Sub
 
-        ' Applies a style change to this shape and to every shape inside a group.
+        ' Applies a style change to this shape and to every shape inside a group; a group that
+        ' already holds the style leaves its members as they are.
         Friend Sub Style(a As Action(Of IPDShape))
             Touch()
+            Dim was = If(m_kids Is Nothing, Nothing, Looks())
             a(Me)
-            If m_kids IsNot Nothing Then
+            If m_kids IsNot Nothing AndAlso Not Looks().SequenceEqual(was) Then
                 For Each k In m_kids : k.Style(a) : Next
             End If
         End Sub
+
+        ' The shape's own style, to tell whether a change alters it.
+        Private Function Looks() As Byte()
+            Return Serialize(New Object() {m_line, m_fill, m_shadow, m_text.m_font, m_printable, m_filled, m_hasLine, m_hasShadow, m_textColor})
+        End Function
 
         Friend ReadOnly Property IsText As Boolean
             Get

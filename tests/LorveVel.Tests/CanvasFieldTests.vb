@@ -93,12 +93,13 @@ Public Class CanvasFieldTests
         Return CType(fv.Form.Pages(0).ControlList, ArrayList).Cast(Of MFFormControl)().Last()
     End Function
 
-    ' A click on blank paper drops the selection, a click selects the freeform, a double-click edits it.
-    Private Shared Sub DoubleClickFreeform(ByVal fv As FormView)
+    ' A click on blank paper drops the selection, a click selects the freeform (or the field at
+    ' x, y), a double-click edits it.
+    Private Shared Sub DoubleClickFreeform(ByVal fv As FormView, Optional ByVal x As Integer = 120, Optional ByVal y As Integer = 60)
         Mouse(fv.PDCtl, "OnMouseDown", 600, 550)
         Mouse(fv.PDCtl, "OnMouseUp", 600, 550)
-        Mouse(fv.PDCtl, "OnMouseDown", 120, 60)
-        Mouse(fv.PDCtl, "OnMouseUp", 120, 60)
+        Mouse(fv.PDCtl, "OnMouseDown", x, y)
+        Mouse(fv.PDCtl, "OnMouseUp", x, y)
         fv.PDCtl.GetType().GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fv.PDCtl, New Object() {EventArgs.Empty})
         Application.DoEvents()
     End Sub
@@ -203,8 +204,35 @@ Public Class CanvasFieldTests
             Assert.Equal(x0, fv.PDCtl.ActivePage.Shapes.ItemFromID(ff.ShapeID).Left)
             ClickMenu(mf, "Edit", "Redo")
             Assert.True(fv.PDCtl.ActivePage.Shapes.ItemFromID(ff.ShapeID).Left > x0)
+
+            ' A checkbox group given a box in its dialog keeps each box's line, also through undo and redo.
+            OnDialog(Of MFCheckboxGroupProp)(AddressOf AcceptCheckboxGroup)
+            ClickMenu(mf, "Insert", "Checkbox Group")
+            Drag(fv.PDCtl, 300, 300, 300, 300)
+            Dim boxes As Func(Of String()) = Function() Targets(Enumerable.Range(1, fv.PDCtl.ActivePage.Shapes.Count).Select(Function(i) fv.PDCtl.ActivePage.Shapes.Item(i)))
+            Dim strBox As String = boxes()(0), n As Integer = boxes().Length
+            Assert.StartsWith("True 10 ", strBox)
+            OnDialog(Of MFCheckboxGroupProp)(Sub(d)
+                                                 CType(d.DGCheckboxes.DataSource, DataTable).Rows.Add("N", "No")
+                                                 d.BtnOK.PerformClick()
+                                             End Sub)
+            shp = fv.PDCtl.ActivePage.Shapes.ItemFromID(CType(fv.Form.Pages(0).ControlList, ArrayList).Cast(Of MFFormControl)().Last().ShapeID)
+            Dim pt As Point = Px(fv.PDCtl, shp.Left + 100, shp.Top + 100)
+            DoubleClickFreeform(fv, pt.X, pt.Y)
+            Assert.Equal(Enumerable.Repeat(strBox, n + 1), boxes())
+            ClickMenu(mf, "Edit", "Undo")
+            Assert.Equal(Enumerable.Repeat(strBox, n), boxes())
+            ClickMenu(mf, "Edit", "Redo")
+            Assert.Equal(Enumerable.Repeat(strBox, n + 1), boxes())
         End Using
     End Sub
+
+    ' "HasLine width colour" of each PrintedTarget box among the shapes, groups searched through.
+    Private Shared Function Targets(ByVal shapes As IEnumerable) As String()
+        Dim kids As FieldInfo = GetType(POLARDRAW20Lib.IPDShape).GetField("m_kids", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Return shapes.Cast(Of POLARDRAW20Lib.Shape)().SelectMany(Function(s) If(s.Name.StartsWith("PrintedTarget"), {s.HasLine & " " & s.Line.Width & " " & s.Line.Color}, Targets(If(CType(kids.GetValue(s), IEnumerable), New Object() {})))).ToArray()
+    End Function
+
     <Fact>
     Public Sub FieldsCopyCutAndPasteWithinAFormAndIntoASecondOneUnderUniqueNames()
         Using mf As MainForm = StartDesigner()

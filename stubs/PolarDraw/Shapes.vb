@@ -36,14 +36,21 @@ Namespace POLARDRAW20Lib
             If m_page IsNot Nothing AndAlso m_page.m_ctl IsNot Nothing Then m_page.m_ctl.Touch()
         End Sub
 
-        ' Applies a style change to this shape and to every shape inside a group.
+        ' Applies a style change to this shape and to every shape inside a group; a group that
+        ' already holds the style leaves its members as they are.
         Friend Sub Style(a As Action(Of IPDShape))
             Touch()
+            Dim was = If(m_kids Is Nothing, Nothing, Looks())
             a(Me)
-            If m_kids IsNot Nothing Then
+            If m_kids IsNot Nothing AndAlso Not Looks().SequenceEqual(was) Then
                 For Each k In m_kids : k.Style(a) : Next
             End If
         End Sub
+
+        ' The shape's own style, to tell whether a change alters it.
+        Private Function Looks() As Byte()
+            Return Serialize(New Object() {m_line, m_fill, m_shadow, m_text.m_font, m_printable, m_filled, m_hasLine, m_hasShadow, m_textColor})
+        End Function
 
         Friend ReadOnly Property IsText As Boolean
             Get
@@ -297,8 +304,8 @@ Namespace POLARDRAW20Lib
             m_page.Redraw()
         End Sub
 
-        Public Sub Ungroup(Optional bSelect As Boolean = True)
-            If m_page IsNot Nothing Then m_page.UngroupList(New List(Of Shape) From {CType(Me, Shape)})
+        Public Sub Ungroup(Optional bAll As Boolean = False)
+            If m_page IsNot Nothing Then m_page.UngroupList(New List(Of Shape) From {CType(Me, Shape)}, bAll)
         End Sub
 
         Public Sub ZOrder(cmd As polZOrderCmd)
@@ -941,8 +948,8 @@ Namespace POLARDRAW20Lib
             Return g
         End Function
 
-        Public Sub Ungroup(Optional bSelect As Boolean = True)
-            P.UngroupList(L)
+        Public Sub Ungroup(Optional bAll As Boolean = False)
+            P.UngroupList(L, bAll)
         End Sub
 
         Public Sub Move(dx As Integer, dy As Integer)
@@ -1146,8 +1153,9 @@ Namespace POLARDRAW20Lib
             End Get
         End Property
 
-        ' Replaces each group (unless Ungroupable) by its members; the result is selected.
-        Friend Sub UngroupList(l As List(Of Shape))
+        ' Replaces each group (unless Ungroupable) by its members, with bAll again until no such group
+        ' is left; the result is selected.
+        Friend Sub UngroupList(l As List(Of Shape), bAll As Boolean)
             Dim sel As New List(Of Shape)
             For Each s In l.ToList()
                 Dim i = m_shapes.IndexOf(s)
@@ -1162,6 +1170,7 @@ Namespace POLARDRAW20Lib
                 End If
             Next
             m_sel.Clear() : m_sel.AddRange(sel)
+            If bAll AndAlso sel.Any(Function(s) s.m_kind = IPDShape.KGroup AndAlso Not s.m_ungroupable) Then UngroupList(sel, True) : Return
             Redraw()
         End Sub
 

@@ -73,12 +73,12 @@ Option Explicit On
 
     m_xModifiedDate = System.IO.File.GetLastWriteTime(filename)
     m_strLocation = filename
-    ' Keeps the trailing backslash, so "C:\a\b.txt" gives "C:\a\". With no backslash, LastIndexOf
-    ' is -1 and the folder is empty.
-    m_strLocation = m_strLocation.Substring(0, m_strLocation.LastIndexOf("\") + 1)
-    ' The greedy match strips everything through the last backslash, so "C:\a\b.txt" gives
-    ' "b.txt". A name with no backslash stays whole.
-    m_strName = System.Text.RegularExpressions.Regex.Replace(filename, ".+\\", "")
+    ' Keeps the trailing backslash or slash, so "C:\a\b.txt" gives "C:\a\". With neither,
+    ' LastIndexOfAny is -1 and the folder is empty.
+    m_strLocation = m_strLocation.Substring(0, m_strLocation.LastIndexOfAny("\/".ToCharArray()) + 1)
+    ' The greedy match strips everything through the last backslash or slash, so "C:\a\b.txt"
+    ' gives "b.txt". A name with neither stays whole.
+    m_strName = System.Text.RegularExpressions.Regex.Replace(filename, ".+[\\/]", "")
 
     Return True
   End Function

@@ -374,8 +374,8 @@ Partial Public Class UCDatapath
 
     ''' <summary>
     ''' Replaces the Unicode hyphen, non-breaking hyphen, en dash, em dash, horizontal bar and minus
-    ''' sign with the ASCII hyphen-minus. Assigning Text re-raises this handler, which then has
-    ''' nothing left to replace.
+    ''' sign with the ASCII hyphen-minus. Text is assigned only when something was replaced; that
+    ''' assignment re-raises this handler, which then has nothing left to replace.
     ''' </summary>
     Private Sub TBDPDatabase_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TBDPDatabase.TextChanged
         Dim s As String = TBDPDatabase.Text
@@ -385,7 +385,7 @@ Partial Public Class UCDatapath
         s = Replace(s, "—", "-")
         s = Replace(s, "―", "-")
         s = Replace(s, "−", "-")
-        TBDPDatabase.Text = s
+        If s <> TBDPDatabase.Text Then TBDPDatabase.Text = s
     End Sub
 
     ''' <summary>

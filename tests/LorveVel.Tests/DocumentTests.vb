@@ -208,9 +208,12 @@ Public Class DocumentTests
         File.WriteAllText(strPad, "<pad><page address=""7.8.9.40""><a/></page><page address=""7.8.9.41""><a/></page></pad>")
         Dim strOal As String = NewFile("ranges.oal")
         File.WriteAllText(strOal, "7.8.10.100-103" & vbCrLf)
+        Dim strTool As String = NewFile("tool.exe")
+        File.WriteAllText(strTool, "MZ")
         Using mf As MainForm = StartDesigner()
             Dim fv As FormView = NewTestForm(mf)
             Dim xform As MFForm = fv.Form
+            xform.SystemVersion = MFForm.SystemVersions.Version4_x ' offers extension datapaths
             xform.CustomLexica.Add(New MFCustomLexicon With {.Name = "Towns", .Wordlist = "Leeds"})
             xform.SubformTemplates.Add(New MFSubformTemplate With {.FormName = "Visit", .FormID = "17"})
             xform.ExtensionData.Add(New MFExtensionData With {.Name = "ext.dll"})
@@ -240,6 +243,18 @@ Public Class DocumentTests
                         dlg.BtnAddLexicon.PerformClick()
                         dlg.TBLexiconName.Text = "Rivers"
                         dlg.TBLexicon.Text = "Aire"
+
+                        ' A datapath's file typed and cleared, then a second datapath that runs a picked extension.
+                        dlg.TabControl1.SelectedTab = dlg.TPDatapath
+                        dlg.ucd.BtnDPAddNew.PerformClick()
+                        dlg.ucd.TBDPDatabase.Text = strPad
+                        dlg.ucd.TBDPDatabase.Text = ""
+                        dlg.ucd.cbAllFields.Checked = True
+                        dlg.ucd.BtnDPAddNew.PerformClick()
+                        dlg.ucd.CBDPType.SelectedIndex = 8
+                        OnFileDialog(strTool)
+                        dlg.ucd.BNAddExtension.PerformClick()
+                        seen("extension") = dlg.ucd.CBDPExtension.Text
 
                         ' A pad file of one form's addresses; its range then moves to 7.8.9.253 and asks for five instances.
                         dlg.TabControl1.SelectedTab = dlg.TPAnoto
@@ -272,6 +287,7 @@ Public Class DocumentTests
             Assert.Equal("True|2|75", seen("sessions"))
             Assert.Equal("7.8.9.253-254", seen("range"))
             Assert.Equal("False", seen("locked"))
+            Assert.Equal("tool.exe", seen("extension"))
 
             Assert.Equal("Survey 2", xform.Name)
             Assert.True(xform.CustomPageSize)
@@ -295,12 +311,15 @@ Public Class DocumentTests
                                         dlg.TabControl1.SelectedTab = dlg.TPLexica
                                         dlg.LBLexica.SelectedIndex = 1
                                         dlg.BtnDelLexicon.PerformClick()
+                                        dlg.ucext.lstExtensions.SelectedItem = "tool.exe"
+                                        seen("location") = dlg.ucext.lblLocation.Text
                                         dlg.BtnCancel.PerformClick()
                                     End Sub)
             ClickMenu(mf, "Form", "Form Properties")
             Assert.Equal("Survey 2", xform.Name)
             Assert.True(xform.CustomPageSize)
             Assert.Equal(2, xform.CustomLexica.Count)
+            Assert.Equal(DocDir & "/", seen("location"))
         End Using
     End Sub
 

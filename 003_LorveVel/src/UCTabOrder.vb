@@ -116,7 +116,9 @@ Public Class UCTabOrder
 
         Do While (xlist.Count <> 0)
             ' UpdateButtons keeps the first selection below row 0, so xlist(0) - 1 is never
-            ' negative here.
+            ' negative here. The row is deselected first: Mono keeps selected indices where they
+            ' are as rows are inserted and removed, so its selection would pass to another row.
+            LBControls.SetSelected(xlist(0), False)
             LBControls.Items.Insert(xlist(0) - 1, LBControls.Items.Item(xlist(0)))
             LBControls.SetSelected(xlist(0) - 1, True)
             ' The insert above pushed the original row down by one.
@@ -206,10 +208,12 @@ Public Class UCTabOrder
 
         Do While (xlist.Count <> 0)
             ' Inserting at +2 puts the copy after the next row, and removing the original leaves
-            ' it at +1.
+            ' it at +1. It is selected there only after the removal, since Mono doesn't shift
+            ' selected indices when rows are inserted or removed.
+            LBControls.SetSelected(xlist(0), False)
             LBControls.Items.Insert(xlist(0) + 2, LBControls.Items.Item(xlist(0)))
-            LBControls.SetSelected(xlist(0) + 2, True)
             LBControls.Items.RemoveAt(xlist(0))
+            LBControls.SetSelected(xlist(0) + 1, True)
 
             tempidx = m_aryControlIdx(xlist(0))
             m_aryControlIdx(xlist(0)) = m_aryControlIdx(xlist(0) + 1)

@@ -330,19 +330,25 @@ Public Class CanvasViewTests
         Using mf As MainForm = StartDesigner()
             Dim fv As FormView = NewForm(mf)
             Dim ctls As MFFormControl() = AddFields(fv, 3)
-            Dim listed As String() = Nothing, moved As String() = Nothing
+            Dim listed As String() = Nothing, moved As String() = Nothing, back As String() = Nothing
             OnDialog(Of TabOrder)(Sub(d)
                                       Dim lb As ListBox = d.UcTabOrder1.LBControls
                                       listed = lb.Items.Cast(Of String).ToArray()
-                                      lb.SelectedIndex = 0
-                                      d.UcTabOrder1.BtnDown.PerformClick()
+                                      ' Up twice, then Down twice, moves only the selected row.
+                                      lb.SelectedIndex = 2
+                                      d.UcTabOrder1.BtnUp.PerformClick()
+                                      d.UcTabOrder1.BtnUp.PerformClick()
                                       moved = lb.Items.Cast(Of String).ToArray()
+                                      d.UcTabOrder1.BtnDown.PerformClick()
+                                      d.UcTabOrder1.BtnDown.PerformClick()
+                                      back = lb.Items.Cast(Of String).ToArray()
                                       d.UcTabOrder1.BtnSortByPosition.PerformClick()
                                       d.BtnOK.PerformClick()
                                   End Sub)
             ClickMenu(mf, "Form", "Tab Order")
             Assert.Equal({"Field", "Field_2", "Field_3"}, listed)
-            Assert.Equal({"Field_2", "Field", "Field_3"}, moved)
+            Assert.Equal({"Field_3", "Field", "Field_2"}, moved)
+            Assert.Equal(listed, back)
             ' Top to bottom: the last field placed stands highest.
             Assert.Equal({ctls(2), ctls(1), ctls(0)}, Fields(fv, 0))
         End Using

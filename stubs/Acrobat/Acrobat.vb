@@ -1,6 +1,7 @@
 ' Stand-in for the outside library Acrobat (Adobe Acrobat IAC, AFormAut and Distiller COM automation), which can't be had here.
 ' Under Mono, CreateObject finds these classes by their ProgId. The PD document work goes to
-' PDFsharp, the distiller to Ghostscript; the form fields added are only recorded.
+' PDFsharp, the distiller to Ghostscript; the form fields added become AcroForm fields of the front document
+' (name, type, page, rectangle, export values and list items); their look (font, border, colours) is kept on the Field only.
 Imports System.Diagnostics
 Imports System.IO
 Imports System.Runtime.InteropServices
@@ -35,6 +36,7 @@ Namespace Acrobat
         Public Shared Property Visible As Boolean
 
         Public Function CloseAllDocs() As Boolean Implements CAcroApp.CloseAllDocs
+            AcroAVDoc.OpenDocs.Clear()
             Return True
         End Function
         Public Function [Exit]() As Boolean Implements CAcroApp.Exit
@@ -49,19 +51,25 @@ Namespace Acrobat
 
     <ProgId("AcroExch.AVDoc")> Public Class AcroAVDoc
         Implements CAcroAVDoc
+        ' The open documents, the front one last: the one the forms plug-in (AFormAut) works on.
+        Friend Shared ReadOnly OpenDocs As New List(Of AcroAVDoc)
         Private _doc As AcroPDDoc
 
         Public Function Open(szFullPath As String, szTempTitle As String) As Boolean Implements CAcroAVDoc.Open
             _doc = New AcroPDDoc()
-            Return _doc.Open(szFullPath)
+            _doc.Open(szFullPath)
+            Return BringToFront()
         End Function
         Public Function GetPDDoc() As Object Implements CAcroAVDoc.GetPDDoc
             Return _doc
         End Function
         Public Function BringToFront() As Boolean Implements CAcroAVDoc.BringToFront
+            OpenDocs.Remove(Me)
+            If _doc IsNot Nothing Then OpenDocs.Add(Me)
             Return _doc IsNot Nothing
         End Function
         Public Function Close(bNoSave As Integer) As Boolean Implements CAcroAVDoc.Close
+            OpenDocs.Remove(Me)
             _doc = Nothing
             Return True
         End Function
@@ -218,20 +226,61 @@ End Namespace
 Namespace AFORMAUTLib
 
     <ProgId("AFormAut.App")> Public Class AFormApp
-        ' Every field added through any app, in order, so the designer's fields can be read back.
-        Public Shared ReadOnly Property AllFields As New List(Of Field)
-        Public ReadOnly Property Fields As New Fields
+        ' The fields of the front document.
+        Public ReadOnly Property Fields As Fields
+            Get
+                Return New Fields(CType(Acrobat.AcroAVDoc.OpenDocs.Last().GetPDDoc(), Acrobat.AcroPDDoc))
+            End Get
+        End Property
     End Class
 
     Public Class Fields
-        Public ReadOnly Property Items As New List(Of Field)
+        Private ReadOnly _doc As Acrobat.AcroPDDoc
         Public ReadOnly Property Scripts As New List(Of String)
 
+        Friend Sub New(doc As Acrobat.AcroPDDoc)
+            _doc = doc
+        End Sub
+
+        ' Each call adds a widget on the page; a name already in the form gives that field one more
+        ' widget, as the buttons of a radio group share one field.
         Public Function Add(bstrFieldName As String, bstrFieldType As String, pageNum As Short, left As Single, top As Single, right As Single, bottom As Single) As Field
-            Dim f As New Field With {.Name = bstrFieldName, .Type = bstrFieldType, .Page = pageNum, .Left = left, .Top = top, .Right = right, .Bottom = bottom}
-            Items.Add(f)
-            AFormApp.AllFields.Add(f)
-            Return f
+            Dim doc As PdfDocument = _doc.Doc
+            Dim form As PdfDictionary = doc.Internals.Catalog.Elements.GetDictionary("/AcroForm")
+            If form Is Nothing Then
+                form = New PdfDictionary(doc)
+                form.Elements("/Fields") = New PdfArray(doc)
+                doc.Internals.AddObject(form)
+                doc.Internals.Catalog.Elements("/AcroForm") = form.Reference
+            End If
+            Dim list As PdfArray = form.Elements.GetArray("/Fields")
+            Dim fld As PdfDictionary = Nothing
+            For i As Integer = 0 To list.Elements.Count - 1
+                If list.Elements.GetDictionary(i).Elements.GetString("/T") = bstrFieldName Then fld = list.Elements.GetDictionary(i)
+            Next
+            If fld Is Nothing Then
+                fld = New PdfDictionary(doc)
+                fld.Elements.SetString("/T", bstrFieldName)
+                Select Case bstrFieldType
+                    Case "text" : fld.Elements.SetName("/FT", "/Tx")
+                    Case "checkbox" : fld.Elements.SetName("/FT", "/Btn")
+                    Case "radiobutton" : fld.Elements.SetName("/FT", "/Btn") : fld.Elements.SetInteger("/Ff", 49152) ' radio, no toggle to off
+                    Case "combobox" : fld.Elements.SetName("/FT", "/Ch") : fld.Elements.SetInteger("/Ff", 131072) ' combo
+                End Select
+                fld.Elements("/Kids") = New PdfArray(doc)
+                doc.Internals.AddObject(fld)
+                list.Elements.Add(fld.Reference)
+            End If
+            Dim page As New Acrobat.AcroPDPage(doc.Pages(pageNum))
+            Dim w As New PdfDictionary(doc)
+            w.Elements.SetName("/Type", "/Annot")
+            w.Elements.SetName("/Subtype", "/Widget")
+            w.Elements("/Rect") = New PdfArray(doc, New PdfReal(left), New PdfReal(bottom), New PdfReal(right), New PdfReal(top))
+            w.Elements("/P") = doc.Pages(pageNum).Reference
+            w.Elements("/Parent") = fld.Reference
+            page.AddAnnot(page.GetNumAnnots() - 1, New Acrobat.AcroPDAnnot(w))
+            fld.Elements.GetArray("/Kids").Elements.Add(w.Reference)
+            Return New Field(fld)
         End Function
 
         Public Sub ExecuteThisJavascript(bstrScript As String)
@@ -241,13 +290,7 @@ Namespace AFORMAUTLib
 
     ' Colours are kept as {colour space, c1, c2, c3, c4}.
     Public Class Field
-        Public Property Name As String
-        Public Property Type As String
-        Public Property Page As Short
-        Public Property Left As Single
-        Public Property Top As Single
-        Public Property Right As Single
-        Public Property Bottom As Single
+        Private ReadOnly _dict As PdfDictionary
         Public Property Style As String
         Public Property CharLimit As Short
         Public Property TextFont As String
@@ -255,19 +298,22 @@ Namespace AFORMAUTLib
         Public Property IsMultiline As Boolean
         Public Property BorderStyle As String
         Public Property BorderWidth As Short
-        Public Property ExportValues As Object
-        Public Property ListItems As Object
-        Public Property ListExportValues As Object
         Public Property BorderColor As Object()
         Public Property BackgroundColor As Object()
         Public Property ForegroundColor As Object()
 
-        Public Sub SetExportValues(arrExportVal As Object)
-            ExportValues = CType(arrExportVal, Array).Clone()
+        Friend Sub New(dict As PdfDictionary)
+            _dict = dict
         End Sub
+
+        ' The export values of a check box or of each button of a radio group.
+        Public Sub SetExportValues(arrExportVal As Object)
+            _dict.Elements("/Opt") = New PdfArray(_dict.Owner, CType(arrExportVal, Array).Cast(Of Object)().Select(Function(v) New PdfString(CStr(v))).ToArray())
+        End Sub
+        ' Each item as [export value, text shown].
         Public Sub PopulateListOrComboBox(arrItems As Object, arrExportVal As Object)
-            ListItems = CType(arrItems, Array).Clone()
-            ListExportValues = CType(arrExportVal, Array).Clone()
+            Dim items As Array = arrItems, values As Array = arrExportVal
+            _dict.Elements("/Opt") = New PdfArray(_dict.Owner, Enumerable.Range(0, items.Length).Select(Function(i) New PdfArray(_dict.Owner, New PdfString(CStr(values.GetValue(i))), New PdfString(CStr(items.GetValue(i))))).ToArray())
         End Sub
         Public Sub SetBorderColor(bstrColorSpace As String, GorRorC As Single, GorM As Single, BorY As Single, K As Single)
             BorderColor = New Object() {bstrColorSpace, GorRorC, GorM, BorY, K}

@@ -1,6 +1,8 @@
 Imports System.IO
 Imports System.Xml
 Imports LorveVel
+Imports PdfSharp.Pdf
+Imports PdfSharp.Pdf.IO
 
 <Collection("Designer")>
 Public Class ExportTests
@@ -169,27 +171,28 @@ Public Class ExportTests
     Public Sub ExportPDFFormPrintsThePagesAndHandsTheFieldsToAcrobat()
         Dim strFile As String = Path.Combine(Dir, "export.pdf")
         File.Delete(strFile)
-        AFORMAUTLib.AFormApp.AllFields.Clear()
         Using mf As MainForm = StartDesigner()
             BuildForm(mf)
             OnSaveDialog(strFile)
             ClickMenu(mf, "File", "Export", "PDF Form")
         End Using
-        ' The pages as printed to the stand-in PDF printer and distilled.
-        Using doc As PdfSharp.Pdf.PdfDocument = PdfSharp.Pdf.IO.PdfReader.Open(strFile, PdfSharp.Pdf.IO.PdfDocumentOpenMode.Import)
+        ' The pages as printed to the stand-in PDF printer and distilled, with one form field per
+        ' field of the form, its widgets on the first page.
+        Using doc As PdfDocument = PdfReader.Open(strFile, PdfDocumentOpenMode.ReadOnly)
             Assert.Equal(2, doc.PageCount)
+            Dim list As PdfArray = doc.Internals.Catalog.Elements.GetDictionary("/AcroForm").Elements.GetArray("/Fields")
+            Dim fields = Enumerable.Range(0, list.Elements.Count).Select(Function(i) list.Elements.GetDictionary(i)).ToDictionary(Function(f) f.Elements.GetString("/T"))
+            Assert.Equal("LastName/Tx,Sex/Btn,Freeform/Tx,Picklist/Ch,InkEdit/Tx,Static/Tx", String.Join(",", fields.Select(Function(f) f.Key & f.Value.Elements.GetName("/FT"))))
+            Assert.Equal(7, doc.Pages(0).Annotations.Count)
+            ' The text boxes start 1000 twips from the left and below 1000 twips from the top of an
+            ' 11 inch page, in points from the bottom left.
+            Dim r As PdfRectangle = doc.Pages(0).Annotations(0).Rectangle
+            Assert.Equal(50.0, r.X1)
+            Assert.InRange(r.Y2, 700.0, 742.0)
+            Assert.Equal({"M", "F"}, fields("Sex").Elements.GetArray("/Opt").Elements.Select(Function(v) CType(v, PdfString).Value))
+            Assert.Equal({"Red", "Blue"}, fields("Picklist").Elements.GetArray("/Opt").Elements.Select(Function(v) CType(v, PdfArray).Elements.GetString(1)))
         End Using
         Assert.True(Acrobat.AcroApp.Visible)
-        Dim fields = AFORMAUTLib.AFormApp.AllFields
-        Assert.Equal("LastName:text,Sex:radiobutton,Sex:radiobutton,Freeform:text,Picklist:combobox,InkEdit:text,Static:text",
-                     String.Join(",", fields.Select(Function(f) f.Name & ":" & f.Type)))
-        Assert.All(fields, Sub(f) Assert.Equal(0S, f.Page))
-        ' The text boxes start 1000 twips from the left and below 1000 twips from the top of an 11
-        ' inch page, in points from the bottom left.
-        Assert.Equal(50.0F, fields(0).Left)
-        Assert.InRange(fields(0).Top, 700.0F, 742.0F)
-        Assert.Equal({"M", "F"}, CType(fields(2).ExportValues, String()))
-        Assert.Equal({"Red", "Blue"}, CType(fields(4).ListItems, Object()).Cast(Of String)())
     End Sub
 
     ' Err_FileToPDFFailed_IO has three places, and the copy to the chosen file filled only one.

@@ -2,6 +2,8 @@ Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
 Imports LorveVel
+Imports PdfSharp.Pdf
+Imports PdfSharp.Pdf.IO
 Imports TalroVel.MiForms.Designer.Resources
 Imports Xunit.Abstractions
 
@@ -142,7 +144,7 @@ Public Class ServerTests
                                   End Sub)
     End Sub
 
-    ' FAS + MOD5 needs the PDF export (Acrobat stand-in and the Adobe_PDF print queue).
+    ' FAS + MOD5 needs the PDF export (Acrobat stand-in and the Adobe_PDF print queue) and the blank DLD file.
     <Fact>
     Public Sub PublishToFASAndMOD5SendsTheLicencePDFAndTheTemplate()
         If Not m_port80 Then
@@ -151,6 +153,8 @@ Public Class ServerTests
         End If
         Using mf As MainForm = StartDesigner()
             Dim fv As FormView = NewForm(mf)
+            fv.AddBasicShape(New MFFreeform, "Freeform", 1000, 1000, 5000, 1800, True, True)
+            fv.Form.Descriptor = "[Freeform]"
             fv.SaveMFForm(Path.Combine(Work, "publish.mfd"), False)
             File.Delete(Path.Combine(Work, "publish.pdf"))
             Dim texts As New List(Of String)
@@ -169,11 +173,16 @@ Public Class ServerTests
                 m_out.WriteLine(String.Join(vbLf, texts))
             End Try
             Assert.Equal(String.Format(Messages.Get("FAS_UploadSuccess"), Branding.Get("ProductFamily")), texts.Last())
+            Assert.DoesNotContain(texts, Function(t) t.Contains("fdk_blank"))
             Assert.Equal("1", fv.Form.VerLastPubFAS)
             Dim strFAS As String = fv.Form.FormID & "_1"
+            Using doc As PdfDocument = PdfReader.Open(Path.Combine(m_dir, "mod5", strFAS & ".pdf"), PdfDocumentOpenMode.ReadOnly)
+                Assert.Equal(fv.Form.PageCount, doc.PageCount)
+                Dim fld As PdfDictionary = doc.Internals.Catalog.Elements.GetDictionary("/AcroForm").Elements.GetArray("/Fields").Elements.GetDictionary(0)
+                Assert.Equal("Freeform/Tx", fld.Elements.GetString("/T") & fld.Elements.GetName("/FT"))
+            End Using
             Assert.True(File.Exists(Path.Combine(m_dir, "mfs", strFAS & ".mft")))
             Assert.Equal(File.ReadAllBytes(Path.Combine(m_dir, "sc", strFAS & ".pdf")), File.ReadAllBytes(Path.Combine(m_dir, "mod5", strFAS & ".pdf")))
-            Assert.StartsWith("%PDF", File.ReadAllText(Path.Combine(m_dir, "mod5", strFAS & ".pdf")))
             Assert.Contains("FORM_ID=""" & fv.Form.FormID & """", File.ReadAllText(Path.Combine(m_dir, "mod5", strFAS & ".mft")))
         End Using
     End Sub

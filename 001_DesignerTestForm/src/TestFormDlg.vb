@@ -303,6 +303,7 @@ Public Class TestFormDlg
 
     Protected Overrides Sub OnClosed(ByVal e As System.EventArgs)
         Me.MiFormsComponent1.Cleanup()
+        MyBase.OnClosed(e)
     End Sub
 
     Private Sub MBIViewValErr_Activate(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MBIViewValErr.Activate

@@ -28,7 +28,7 @@ Public Class CDISCPaletteCreator
                     page.Name = IG.Name_Attr.Name
                     CDISC_dp.Pages.Add(page)
                 Catch
-                    MessageBox.Show(Globals.rm.GetString("Null_ItemGroupsEle_Attributes"), Globals.rm.GetString(""), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    MessageBox.Show(Globals.rm.GetString("Null_ItemGroupsEle_Attributes"), Globals.rm.GetString("Null_IG_Win_title"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Return Nothing
                 End Try
             Next

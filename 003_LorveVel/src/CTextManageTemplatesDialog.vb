@@ -38,13 +38,14 @@ Partial Public Class CTextManageTemplatesDialog
             'Get the Template to add to the list by taking the string up to the first tab character
             iPos = xTemplate.IndexOf(ControlChars.Tab)
 
-            ' A line with no tab (-1) or a leading tab (0) is kept here but not listed. The
-            ' handlers use one index for both lists, so the lists match only if every line has a
-            ' name before its first tab.
-            If (iPos > 0) Then
+            ' A line with no tab (-1) is listed whole and a leading tab (0) gives an empty name.
+            ' The handlers use one index for both lists, so every line is listed.
+            If (iPos >= 0) Then
                 xLine = xTemplate.Substring(0, iPos)
-                Me.LBTemplates.Items.Add(xLine)
+            Else
+                xLine = xTemplate
             End If
+            Me.LBTemplates.Items.Add(xLine)
 
             'This list holds the complete template data which will be
             'written out on OK (in case the names order is changed)

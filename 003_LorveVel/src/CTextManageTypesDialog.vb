@@ -41,11 +41,13 @@ Partial Public Class CTextManageTypesDialog
             'Get the type to add to the list by taking the string up to the first tab character
             iPos = xType.IndexOf(ControlChars.Tab)
 
-            ' Lines without a name before the first tab are stored but not shown. LBTypes
-            ' positions then differ from m_xTypeList for later lines.
+            ' Lines without a name before the first tab are listed as they stand, so LBTypes
+            ' positions match m_xTypeList for every line.
             If (iPos > 0) Then
                 xLine = xType.Substring(0, iPos)
                 Me.LBTypes.Items.Add(xLine)
+            Else
+                Me.LBTypes.Items.Add(xType)
             End If
 
             'This list holds the complete geometry data which will be

@@ -542,7 +542,7 @@ Public Class MFHotspot
 			' Only the red, green and blue parts are written, as decimal numbers, so the alpha
 			' part of the stored ARGB value is lost. For example, black is written as "0,0,0".
 			xfile.WriteAttributeString("PEN_COLOR", m_cPenColor.R & "," & m_cPenColor.G & "," & m_cPenColor.B)
-			xfile.WriteAttributeString("PEN_WIDTH", CStr(m_fPenWidth))
+			xfile.WriteAttributeString("PEN_WIDTH", m_fPenWidth.ToString(System.Globalization.CultureInfo.InvariantCulture))
 			xfile.WriteAttributeString("PEN_TRANSPARENCY", CStr(m_nPenTransparency))
 		End If
 		
@@ -747,11 +747,12 @@ Public Class MFImageAnnotation
             ' for as long as the image is used. Content that is not valid base64, or not a
             ' readable image, throws here before ATTACHMENT_CONTENT is written.
             Using imageStream As New System.IO.MemoryStream(Convert.FromBase64String(m_staticImageContent))
-                Dim staticImage As New Bitmap(imageStream)
+                Using staticImage As New Bitmap(imageStream)
                 ' WIDTH and HEIGHT are the image's own size in pixels, not the field's size in
                 ' inches.
                 xfile.WriteAttributeString("WIDTH", staticImage.Width.ToString())
                 xfile.WriteAttributeString("HEIGHT", staticImage.Height.ToString())                
+                End Using
             End Using            
             ' The base64 text is written unchanged, so the size attributes and the content always
             ' come from the same string.

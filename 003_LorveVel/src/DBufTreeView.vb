@@ -23,4 +23,12 @@ Public Class DBufTreeView
             MyBase.OnNotifyMessage(m)
         End If
     End Sub
+
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        If m.Msg = &H14 Then
+            m.Result = New IntPtr(1)
+            Return
+        End If
+        MyBase.WndProc(m)
+    End Sub
 End Class

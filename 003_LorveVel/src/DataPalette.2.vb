@@ -318,7 +318,7 @@ Public Class ODBCConnector
                     ElseIf String.Compare(row(5).ToString, "image", True) = 0 Then
                         dpi.TypeSuggestion = New ControlTypePriority("MFImageAnnotation", 100)
                         dpi.TypeChosen = New ControlTypePriority("MFImageAnnotation", 100)
-                        dpi.Format = "$6N"
+                        dpi.Format = ""
                     Else
                         dpi.TypeSuggestion = New ControlTypePriority("MFCTextGroup", 100)
                         dpi.TypeChosen = New ControlTypePriority("MFCTextGroup", 100)

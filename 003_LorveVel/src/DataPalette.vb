@@ -154,5 +154,6 @@ Public Class CDISCDataPalette
 
     Public Sub CDISCDataPalette(ByVal OpDataModel As OperationalDataModel)
         _CRF = New CaseReportForm
+        _ODM = OpDataModel
     End Sub
 End Class

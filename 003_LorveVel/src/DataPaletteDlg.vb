@@ -451,12 +451,12 @@ Public Class DataPaletteDlg
 
             If tbFilename.Text <> "" Then
                 ' For example, with the folder D:\exp, the entry "data.xml" becomes
-                ' D:\exp\data.xml, and "C:\out\data.xml" becomes D:\exp\data.xml by replacing the
-                ' directory text. An empty box gets the folder alone.
+                ' D:\exp\data.xml, and "C:\out\data.xml" becomes D:\exp\data.xml by keeping the
+                ' file name under the new folder. An empty box gets the folder alone.
                 If Path.GetDirectoryName(tbFilename.Text) = "" Then
                     tbFilename.Text = Path.Combine(FolderBrowserDialog1.SelectedPath, tbFilename.Text)
                 Else
-                    tbFilename.Text = tbFilename.Text.Replace(Path.GetDirectoryName(tbFilename.Text), FolderBrowserDialog1.SelectedPath)
+                    tbFilename.Text = Path.Combine(FolderBrowserDialog1.SelectedPath, Path.GetFileName(tbFilename.Text))
                 End If
             Else
                 tbFilename.Text = FolderBrowserDialog1.SelectedPath

@@ -356,9 +356,11 @@ Public Class DrawingPrefsFrm
         frm.ValidationErrorMsg = rm.GetString("Err_SaveStyle")
 
         If frm.ShowDialog() <> Windows.Forms.DialogResult.OK Then
+            frm.Dispose()
             Return
         End If
         strSaveStyleName = frm.TBPrompt.Text
+        frm.Dispose()
 
         dtmp = Nothing
         bstylepresent = False

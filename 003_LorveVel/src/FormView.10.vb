@@ -44,9 +44,8 @@ Partial Public Class FormView
                     m_bIgnoreSelChange = True
                     shp.AddToSelection()
                     iCantBreak += 1
+                    LogLine("[UnbreakGroup] unbreaking shape " & CStr(iGroupMember) & ": " & shp.Name)
                 End If
-
-                LogLine("[UnbreakGroup] unbreaking shape " & CStr(iGroupMember) & ": " & shp.Name)
             Next i
 
             ' iCantBreak counts members still on the page. With none left there is nothing to

@@ -658,16 +658,20 @@ Partial Public Class FormView
                             Exit Sub
                     End Select
 
-                    p.BtnOK.Enabled = Not bLockedPage
+                    Try
+                        p.BtnOK.Enabled = Not bLockedPage
 
-                    p.LoadFormValues(xctl, m_form, Me)
+                        p.LoadFormValues(xctl, m_form, Me)
 
-                    Dim dr As DialogResult
-                    dr = p.ShowDialog()
-                    If dr = DialogResult.Cancel Then
-                        Exit Sub
-                    End If
-                    p.SaveFormValues(xctl)
+                        Dim dr As DialogResult
+                        dr = p.ShowDialog()
+                        If dr = DialogResult.Cancel Then
+                            Exit Sub
+                        End If
+                        p.SaveFormValues(xctl)
+                    Finally
+                        p.Dispose()
+                    End Try
                 End If
                 Dirty = True
 

@@ -116,7 +116,7 @@ Partial Public Class FormView
             End If
         Next
         Left = physOffsetX / (xres / xPixPerMM) * 1440
-        Top = physOffsetY / (xres / xPixPerMM) * 1440
+        Top = physOffsetY / (yres / yPixPerMM) * 1440
         Bottom = Top + (yPixPerMM * 1440)
         Right = Left + (xPixPerMM * 1440)
     End Sub
@@ -520,6 +520,7 @@ Partial Public Class FormView
         ' This is called when befginrenaming is initiated
         If m_form.FormLock.IsLocked Then
             If m_formPage.FormLock_LockEdit Then
+                mainfrm.MnuItmEditDelete.Shortcut = Shortcut.Del
                 e.CancelEdit = True
                 Exit Sub
             End If

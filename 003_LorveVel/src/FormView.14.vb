@@ -64,6 +64,9 @@ Partial Public Class FormView
                         startIDX += (valueLen + 1)    ' +1 for the carriage return
                         colorCurr = rtFOO.SelectionColor
                         fntCurr = rtFOO.SelectionFont
+                        If fntCurr Is Nothing Then
+                            fntCurr = rtFOO.Font
+                        End If
                         ' The line's text colour goes into Fill.Color. ToOle gives the 0x00BBGGRR
                         ' form, so pure red becomes 255.
                         shpNew.Fill.Color = System.Convert.ToUInt32(ColorTranslator.ToOle(colorCurr))
@@ -353,6 +356,7 @@ Partial Public Class FormView
         ' 1 export the MFD file to disk
         Dim MODfile As String = IO.Path.GetTempFileName()
         If Not ExportMFForm(MODfile, False) Then
+            IO.File.Delete(MODfile)
             Exit Sub
         End If
 
@@ -360,6 +364,7 @@ Partial Public Class FormView
         Dim PDFfile As String = ExportPDF(True, True, False, "", Nothing)
         ' An empty path means no PDF was produced, so nothing is uploaded.
         If PDFfile = "" Then
+            IO.File.Delete(MODfile)
             Exit Sub
         End If
 
@@ -396,6 +401,7 @@ Partial Public Class FormView
                 Save()
             End If
         End If
+        IO.File.Delete(MODfile)
     End Sub
 
 
@@ -421,6 +427,7 @@ Partial Public Class FormView
         'Not sure the Temp file will be the right choice here
         Dim MODfile As String = IO.Path.GetTempFileName()
         If Not ExportMFForm(MODfile, False) Then
+            IO.File.Delete(MODfile)
             Exit Sub
         End If
 
@@ -430,18 +437,17 @@ Partial Public Class FormView
             Cursor.Current = Cursors.WaitCursor
             Dim x As New HPFAS
 
-            ' Here the version is recorded and saved before the upload, so it stays recorded
-            ' whatever UploadToNOS5 returns.
-            m_form.VerLastPubFAS = m_form.Version
-            Save()
-
+            ' Here the version is recorded and saved only when UploadToNOS5 succeeds.
             If x.UploadToNOS5(dlgUpld.TBFASServer.Text, "80", MODfile, m_form.FormID, m_form.Version) Then
+                m_form.VerLastPubFAS = m_form.Version
+                Save()
                 Cursor.Current = Cursors.Default
                 Globals.MFDMsgBox(String.Format(rm.GetString("NOS_UploadSuccess"), rm.GetBrandedString("ProductFamily")), MsgBoxStyle.Information)
             Else
                 Cursor.Current = Cursors.Default
             End If
         End If
+        IO.File.Delete(MODfile)
     End Sub
 
     ' THIS FUNCTION AUTOMATICALLY HIDES THE PALETTE WINDOWS
@@ -499,9 +505,7 @@ Partial Public Class FormView
             odmPalette.AutoExport = curDataPalette.AutoExport
             odmPalette.ExportFilename = curDataPalette.ExportFilename
             odmPalette.Scope = curDataPalette.Scope
-            ' The old palette is removed here, before a file is chosen, and the later exits do not
-            ' add it back.
-            RemoveDataPalette(curDataPalette, False)
+            ' The old palette is removed later, only once the new one has been built.
         End If
 
         Dim ofd As New OpenFileDialog
@@ -529,7 +533,7 @@ Partial Public Class FormView
 
                 ' deal with the fact that the filter for this dlog is all files.
                 ' But, if the file isn't xml, return without doing anything
-                If tmp.EndsWith(".xml") = False Then
+                If tmp.EndsWith(".xml", StringComparison.OrdinalIgnoreCase) = False Then
                     Globals.MFDMsgBox(rm.GetString("Non_CDISCodmFile"), MsgBoxStyle.Exclamation)
                     Exit Sub
                 End If
@@ -561,6 +565,7 @@ Partial Public Class FormView
                     odmPalette.AutoExport = curDataPalette.AutoExport
                     odmPalette.ExportFilename = curDataPalette.ExportFilename
                     odmPalette.Scope = curDataPalette.Scope
+                    RemoveDataPalette(curDataPalette, False)
                 End If
                 odmPalette.ODM = odmData    'Need to let the data palette know what the ODM is that encompases the patttern
 
@@ -594,7 +599,7 @@ Partial Public Class FormView
                 Exit Sub
             End If
         Catch ex As Exception
-
+            Globals.MFDMsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
 
     End Sub

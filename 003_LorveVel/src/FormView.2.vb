@@ -293,6 +293,7 @@ Partial Public Class FormView
         CheckForBrokenGroup()
 
         Dim oldFormPage As MFFormPage = CType(m_formPage, MFFormPage)
+        Dim oldPageNum As Integer = m_form.PageNum
 
         m_form.GotoPage(pagenum)
         m_formPage = CType(m_form.Pages(pagenum), MFFormPage)
@@ -359,6 +360,14 @@ Partial Public Class FormView
             If nPgLen > 1 Then
                 If Not LoadPDRepresentation() Then
                     ' returns False if it is cancelled, or aborts due to an error.
+                    m_PDCtls.Remove(pagenum)
+                    m_shapeToControl.Remove(pagenum)
+                    SplitContainer3.Panel1.Controls.Remove(ctl)
+                    ctl.Dispose()
+                    Me.PDCtl = oldPD
+                    m_form.GotoPage(oldPageNum)
+                    m_formPage = oldFormPage
+                    SplitContainer3.Panel1.Visible = True
                     Return False
                 End If
             Else
@@ -432,7 +441,7 @@ Partial Public Class FormView
         Me.PDCtl.Size = oldPD.Size
         Me.PDCtl.Location = oldPD.Location
         Me.PDCtl.Dock = DockStyle.Fill
-        oldPD.Dock = DockStyle.None
+        If oldPD IsNot Me.PDCtl Then oldPD.Dock = DockStyle.None
 
         ' These form-level settings are the defaults. After the first visit they are replaced by
         ' the previous control's values.

@@ -262,9 +262,10 @@ Partial Public Class FormView
 
         ' snap the Y value
         xpt.Y = xpt.Y * 10000
-        ' Y is snapped with the same HorizontalGrid spacing as X.
-        Dim vy1 As Integer = CInt(xpt.Y / hz) * hz
-        Dim vy2 As Integer = vy1 + hz
+        ' Y is snapped with the VerticalGrid spacing.
+        Dim vt As Integer = PDCtl.VerticalGrid
+        Dim vy1 As Integer = CInt(xpt.Y / vt) * vt
+        Dim vy2 As Integer = vy1 + vt
 
         If (xpt.Y - vy1) > (vy2 - xpt.Y) Then
             pt.Y = vy2 / 10000
@@ -410,12 +411,14 @@ Partial Public Class FormView
         Dim frmpt As New FrmPlainText
         ' Nothing is added unless the dialog returns OK.
         If (frmpt.ShowDialog() <> System.Windows.Forms.DialogResult.OK) Then
+            frmpt.Dispose()
             Exit Sub
         End If
         ' Rendering stays off while the text is added and styled, so the shape is not drawn in
         ' its unstyled state.
         PDCtl.EnableRendering = False
         Dim axShape As Shape = DirectCast(PDCtl.ActivePage, IPDPage).Shapes.AddText(frmpt.EditString, x, y)
+        frmpt.Dispose()
         InitPlainText(axShape)
         PDCtl.EnableRendering = True
         'render
@@ -441,6 +444,7 @@ Partial Public Class FormView
         ' On cancel nothing is drawn or registered and False is returned, although xctl
         ' already carries its new unique name.
         If xctlprop.ShowDialog() = Windows.Forms.DialogResult.Cancel Then
+            xctlprop.Dispose()
             Return False
         End If
         xctlprop.SaveFormValues(xctl)
@@ -481,6 +485,7 @@ Partial Public Class FormView
         Dim newshape As IPDShape = PDCtl.ActivePage.Selection.ShapeRange(1)
         Dim newid As Integer = newshape.ID
         AddManagedShape(xctl, newid)
+        xctlprop.Dispose()
 
         Return True
     End Function
@@ -621,10 +626,12 @@ Partial Public Class FormView
             ' Cancelling the dialog returns None; a group with no checkboxes returns Cancel;
             ' only a placed group returns OK.
             If xcbgp.ShowDialog() = Windows.Forms.DialogResult.Cancel Then
+                xcbgp.Dispose()
                 Return (Windows.Forms.DialogResult.None)
             End If
             xcbgp.SaveFormValues(xcbgx)
             If xcbgx.Checkboxes.Count = 0 Then
+                xcbgp.Dispose()
                 Return (Windows.Forms.DialogResult.Cancel)
             End If
             bCreateCaption = xcbgp.CBCreateCapLabel.Checked
@@ -638,6 +645,7 @@ Partial Public Class FormView
                 nCols = 0
             End If
             bDownThenAcross = xcbgp.CBDownThenAcross.Checked
+            xcbgp.Dispose()
         Else
             ' A group supplied without the dialog is made unique, because its stored name may
             ' already be in use on the form.

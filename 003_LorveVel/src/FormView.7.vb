@@ -292,7 +292,7 @@ Partial Public Class FormView
     End Function
     ''' <summary>
     ''' Moves the open Visual Studio temp project to the folder and solution names for the new form
-    ''' ID. Errors are swallowed, and the launched flag stays set if any step fails.
+    ''' ID. Errors are logged, and the launched flag stays set.
     ''' </summary>
     Private Sub FixFormIDIssues(strOldFormID As String)
         'If the Form ID was changed, make sure that everything is OK.
@@ -311,10 +311,11 @@ Partial Public Class FormView
                 Directory.Move(strTemp, strDeleteDir)
                 File.Move(Path.Combine(strDeleteDir, "MFDProject_" & strOldFormID & ".sln"), Path.Combine(strDeleteDir, "MFDProject_" & m_form.FormID & ".sln"))
                 File.Move(Path.Combine(strDeleteDir, "MFDProject_" & strOldFormID & ".suo"), Path.Combine(strDeleteDir, "MFDProject_" & m_form.FormID & ".suo"))
-                ' With the flag cleared, RepackageVSNetProject skips this folder, and the next
-                ' launch unpacks the stored project again.
-                _VSNetLaunched = False
+                ' With the flag kept set, RepackageVSNetProject packs this folder under the new
+                ' ID, and the next launch reuses it.
+                _VSNetLaunched = True
             Catch ex As Exception
+                DumpException(ex)
             End Try
         End If
 
@@ -328,10 +329,11 @@ Partial Public Class FormView
                 If Directory.Exists(strDeleteDirWM) Then Directory.Delete(strDeleteDirWM, True)
 
                 Directory.Move(strTempWM, strDeleteDirWM)
-                File.Move(Path.Combine(strDeleteDirWM, "MFDProjectWM_" & strOldFormID & ".sln"), Path.Combine(strDeleteDirWM, "MFDProject_" & m_form.FormID & ".sln"))
-                File.Move(Path.Combine(strDeleteDirWM, "MFDProjectWM_" & strOldFormID & ".suo"), Path.Combine(strDeleteDirWM, "MFDProject_" & m_form.FormID & ".suo"))
-                _VSNetLaunchedWM = False
+                File.Move(Path.Combine(strDeleteDirWM, "MFDProjectWM_" & strOldFormID & ".sln"), Path.Combine(strDeleteDirWM, "MFDProjectWM_" & m_form.FormID & ".sln"))
+                File.Move(Path.Combine(strDeleteDirWM, "MFDProjectWM_" & strOldFormID & ".suo"), Path.Combine(strDeleteDirWM, "MFDProjectWM_" & m_form.FormID & ".suo"))
+                _VSNetLaunchedWM = True
             Catch ex As Exception
+                DumpException(ex)
             End Try
         End If
     End Sub
@@ -448,11 +450,11 @@ Partial Public Class FormView
             For Each p In Process.GetProcesses
                 If String.Compare(p.ProcessName, "devenv", True) = 0 Then
                     If Not bWindowsMobile Then
-                        If (p.MainWindowTitle.ToLower.IndexOf("mfdproject_" & m_form.FormID) > -1) Then
+                        If (p.MainWindowTitle.ToLower.IndexOf("mfdproject_" & m_form.FormID.ToLower) > -1) Then
                             devEnvProc = p
                         End If
                     Else
-                        If (p.MainWindowTitle.ToLower.IndexOf("mfdprojectwm_" & m_form.FormID) > -1) Then
+                        If (p.MainWindowTitle.ToLower.IndexOf("mfdprojectwm_" & m_form.FormID.ToLower) > -1) Then
                             devEnvProc = p
                         End If
                     End If
@@ -666,6 +668,7 @@ Partial Public Class FormView
                 If _VSNetFSWWM Is Nothing Then
                     _VSNetFSWWM = New FileSystemWatcher(vsPath)
                     AddHandler _VSNetFSWWM.Changed, AddressOf VSNetFileChanged
+                    AddHandler _VSNetFSWWM.Renamed, AddressOf VSNetFileChanged
                 Else
                     _VSNetFSWWM.Path = vsPath
                 End If
@@ -765,6 +768,7 @@ Partial Public Class FormView
                 bContainsFiles = True
             End If
         Catch ex As Exception
+            If fs IsNot Nothing Then fs.Close()
             ' On failure bContainsFiles keeps the caller's value. Callers set it to False first,
             ' so they fall back to a fresh project.
             Return False
@@ -829,6 +833,7 @@ Partial Public Class FormView
                     f.CreateZip(tempFile, strTempDir, True, "")
 
                     m_form.ScriptProject.LoadData(tempFile)
+                    File.Delete(tempFile)
                 End If
             End If
 
@@ -852,6 +857,7 @@ Partial Public Class FormView
                     f.CreateZip(tempFile, strTempDirWM, True, "")
 
                     m_form.ScriptProjectWM.LoadData(tempFile)
+                    File.Delete(tempFile)
                 End If
             End If
         Catch ex As Exception

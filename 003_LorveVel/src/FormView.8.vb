@@ -98,7 +98,7 @@ Partial Public Class FormView
                                     destpath = IO.Path.Combine(strTempPath, ref.DLLName)
                                     Globals.LogLine("Writing " & ref.AssemblyName & " to " & destpath)
 
-                                    Using wr As New System.IO.FileStream(destpath, IO.FileMode.OpenOrCreate, FileAccess.Write)
+                                    Using wr As New System.IO.FileStream(destpath, IO.FileMode.Create, FileAccess.Write)
                                         wr.Write(ref.DLL, 0, ref.DLL.Length)
                                         wr.Close()
                                     End Using
@@ -216,10 +216,11 @@ Partial Public Class FormView
                     ' FileShare.ReadWrite lets the file be read while Visual Studio still holds it
                     ' open. Any exception counts as one attempt, followed by a 100 ms pause. That
                     ' gives up to 100 attempts, about 10 seconds.
-                    Dim fs As FileStream = File.Open(scriptPath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
-                    Dim b(fs.Length - 1) As Byte
-                    fs.Read(b, 0, fs.Length)
-                    fs.Close()
+                    Dim b() As Byte
+                    Using fs As FileStream = File.Open(scriptPath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+                        ReDim b(fs.Length - 1)
+                        fs.Read(b, 0, fs.Length)
+                    End Using
                     Dim strCode As String = System.Text.Encoding.UTF8.GetString(b)
                     ' A path containing "vsnetwm" in any case goes to the Windows Mobile script.
                     ' Every other path goes to the desktop script.
@@ -256,18 +257,24 @@ Partial Public Class FormView
             Dim nAttempts As Integer = 0
             While nAttempts < VERTRES And Not bUpdated
                 Try
-                    Dim fs As FileStream = File.Open(strProjectFilename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
-                    Dim b(fs.Length - 1) As Byte
-                    fs.Read(b, 0, fs.Length)
-                    fs.Close()
+                    Dim b() As Byte
+                    Using fs As FileStream = File.Open(strProjectFilename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+                        ReDim b(fs.Length - 1)
+                        fs.Read(b, 0, fs.Length)
+                    End Using
                     Dim strXML As String = System.Text.Encoding.UTF8.GetString(b)
                     ' UTF8.GetString keeps a byte-order mark as a leading character, which LoadXml
-                    ' rejects. The file is expected to start with one, so the first character is
-                    ' dropped before parsing.
-                    strXML = strXML.Substring(1, strXML.Length - 1)
+                    ' rejects. A leading mark, when present, is dropped before parsing.
+                    If strXML.Length > 0 AndAlso strXML(0) = ChrW(&HFEFF) Then
+                        strXML = strXML.Substring(1, strXML.Length - 1)
+                    End If
 
                     Dim prjDocument As System.Xml.XmlDocument = New XmlDocument()
                     Dim references As ArrayList = New ArrayList()
+                    Dim targetScript As MFScript = m_form.Script
+                    If strProjFilePath = "MFDProjectWM.vbproj" Then
+                        targetScript = m_form.ScriptWM
+                    End If
                     ' Any exception while reading or parsing costs one of the VERTRES (10)
                     ' attempts, with no pause between them. The reference list is cleared and
                     ' refilled only after the whole file has parsed.
@@ -314,15 +321,15 @@ Partial Public Class FormView
                                                 reference.AssemblyName = att.InnerText.Split(","c)(0)
                                             End If
                                         Next
-                                        ' The MiFormsComponent reference ends the scan of this
-                                        ' ItemGroup. InsertMFDReferences adds it back on every
-                                        ' export, so it is never stored among the script
+                                        ' The MiFormsComponent and MiFormsComponentWM references
+                                        ' are skipped. InsertMFDReferences adds them back on every
+                                        ' export, so they are never stored among the script
                                         ' references.
-                                        If String.Compare(reference.AssemblyName, "TalroVel.MiForms.MiFormsComponent", True) = 0 Then   'MiFormsComponent is not added to the references collection
-                                            Exit For
+                                        If String.Compare(reference.AssemblyName, "TalroVel.MiForms.MiFormsComponent", True) = 0 OrElse String.Compare(reference.AssemblyName, "TalroVel.MiForms.MiFormsComponentWM", True) = 0 Then   'MiFormsComponent is not added to the references collection
+                                            Continue For
                                         End If
                                         'assign AutoUpdate flag by comparing against existing reference
-                                        For Each existingRef As MFScriptReference In m_form.Script.References
+                                        For Each existingRef As MFScriptReference In targetScript.References
                                             If existingRef.AssemblyName = reference.AssemblyName Then
                                                 reference.AutoUpdate = existingRef.AutoUpdate
                                                 Exit For
@@ -358,12 +365,13 @@ Partial Public Class FormView
                     Next
 
                     'load references
-                    m_form.Script.References.Clear()
+                    targetScript.References.Clear()
                     For Each newRef As MFScriptReference In references
-                        m_form.Script.AddReference(newRef)
+                        targetScript.AddReference(newRef)
                     Next
                     bUpdated = True
                 Catch ex As Exception
+                    Globals.LogLine("[VSNetFileChanged] Reading project file failed. Details: " & ex.Message)
                     nAttempts += 1
                 End Try
             End While
@@ -408,8 +416,9 @@ Partial Public Class FormView
         System.Windows.Forms.Cursor.Current = Cursors.Default
 
         Dim dlgScriptEditor As ScriptEditorActipro = Nothing
+        Dim orgObjKey As RegistryKey = Nothing
         Try
-            Dim orgObjKey As RegistryKey = RegMgr.OpenOrCreateMFDSubKey("ScriptEditor")
+            orgObjKey = RegMgr.OpenOrCreateMFDSubKey("ScriptEditor")
             If (xsig Is Nothing = False) Then
 
                 dlgScriptEditor = New ScriptEditorActipro() 'use Actipro editor
@@ -493,6 +502,9 @@ Partial Public Class FormView
             ' above.
             If (dlgScriptEditor Is Nothing = False) Then
                 dlgScriptEditor.Dispose()
+            End If
+            If (orgObjKey Is Nothing = False) Then
+                orgObjKey.Close()
             End If
         End Try
 

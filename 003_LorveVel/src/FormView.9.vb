@@ -416,9 +416,10 @@ Partial Public Class FormView
                 Me.Cursor = Cursors.Default
             End If
         Catch ex As System.Exception
+            Utils.DumpException(ex)
         Finally
             ' The cursor is reset here on every path, and any exception while opening the editor
-            ' is swallowed.
+            ' is logged.
             Me.Cursor = Cursors.Default
         End Try
     End Sub
@@ -445,15 +446,15 @@ Partial Public Class FormView
 
 #Region "View forms event handlers"
     Private Sub FormView_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        ' The position is computed from the window's size before the resize below.
-        Me.Left = ((Me.ParentForm.Width - Me.Width) / 2)
-        Me.Top = ((Me.ParentForm.Height - Me.Height) / 2)
-
         ' Set up the current size as 80% of the mdi parent 
         Height = MdiParent.ClientSize.Height * 0.8
         ' For example, an MDI client width of 1000 gives a width of 800; the height follows the
         ' same 80% rule.
         Width = MdiParent.ClientSize.Width * 0.8
+
+        ' The position is computed from the window's size after the resize above.
+        Me.Left = ((Me.ParentForm.Width - Me.Width) / 2)
+        Me.Top = ((Me.ParentForm.Height - Me.Height) / 2)
     End Sub
 
     Private Sub StatusBar1_PanelClick(ByVal sender As Object, ByVal e As System.Windows.Forms.StatusBarPanelClickEventArgs) Handles StatusBar1.PanelClick

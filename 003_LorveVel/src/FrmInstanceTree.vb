@@ -125,7 +125,7 @@ Public Class FrmInstanceTree
                 If Path.GetDirectoryName(Me.tbFilename.Text) = "" Then
                     Me.tbFilename.Text = Path.Combine(Me.FolderBrowserDialog1.SelectedPath, Me.tbFilename.Text)
                 Else
-                    Me.tbFilename.Text = Me.tbFilename.Text.Replace(Path.GetDirectoryName(Me.tbFilename.Text), Me.FolderBrowserDialog1.SelectedPath)
+                    Me.tbFilename.Text = Path.Combine(Me.FolderBrowserDialog1.SelectedPath, Path.GetFileName(Me.tbFilename.Text))
                 End If
             Else
                 Me.tbFilename.Text = Me.FolderBrowserDialog1.SelectedPath
@@ -637,7 +637,7 @@ Public Class FrmInstanceTree
         Else
             ' The last active instance is deactivated but kept, so Add can bring it back. Extra
             ' instances are removed from both the model and the view.
-            If xieParent.CountActiveChildrenByName(xieSelected.Name) = 1 Then
+            If xieParent.CountActiveChildrenByName(xieSelected.ID) = 1 Then
                 _xInstanceTree.RSetActive(xieSelected, False)
                 Me.TVInstance.BeginUpdate()
                 RUpdateNode(tnSelected, xieSelected)

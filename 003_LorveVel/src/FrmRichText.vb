@@ -199,7 +199,7 @@ Public Class FrmRichText
     ''' is returned unchanged.
     ''' </summary>
     Private Function GetBestStyleMatch(ByVal strFontName As String, ByVal xstyle As System.Drawing.FontStyle) As System.Drawing.FontStyle
-        Dim xfontfamily As New FontFamily(strFontName)
+        Using xfontfamily As New FontFamily(strFontName)
         If xfontfamily.IsStyleAvailable(xstyle) Then Return xstyle
 
         Dim xstyleTest As System.Drawing.FontStyle
@@ -227,6 +227,7 @@ Public Class FrmRichText
         End If
 
         If xfontfamily.IsStyleAvailable(xstyleTest) Then Return xstyleTest
+        End Using
         Return xstyle
     End Function
 

@@ -40,6 +40,10 @@ Public Class FrmScriptJSEditor
     Dim _jsCodeVersion As Integer = JS_LEGACY_VERSION
     Dim _hasPendingParseData As Boolean
     Private _findOffset As Integer?
+    ''' <summary>
+    ''' Number of open editor windows sharing the process-wide parse request dispatcher.
+    ''' </summary>
+    Private Shared _dispatcherUsers As Integer
 
     ''' <summary>
     ''' Generated code starts hidden; GeneratedCodeHidden ignores this while the code is legacy.
@@ -330,9 +334,12 @@ Public Class FrmScriptJSEditor
         Dim classificationTypeProvider As New DisplayItemClassificationTypeProvider()
         classificationTypeProvider.RegisterAll()
 
-        ' The dispatcher is process-wide, and DisposeEditor clears and disposes it when the window
-        ' closes. Results reach this window through DocumentParseDataChanged.
-        AmbientParseRequestDispatcherProvider.Dispatcher = New ActiproSoftware.Text.Parsing.Implementation.ThreadedParseRequestDispatcher()
+        ' The dispatcher is process-wide and shared by open editor windows; DisposeEditor clears
+        ' and disposes it when the last window closes. Results reach this window through DocumentParseDataChanged.
+        If AmbientParseRequestDispatcherProvider.Dispatcher Is Nothing Then
+            AmbientParseRequestDispatcherProvider.Dispatcher = New ActiproSoftware.Text.Parsing.Implementation.ThreadedParseRequestDispatcher()
+        End If
+        _dispatcherUsers += 1
         Dim language As New JavaScriptSyntaxLanguage()
         language.RegisterService(New TextViewTaggerProvider(Of WordHighlightTagger)(GetType(WordHighlightTagger)))
 
@@ -485,7 +492,7 @@ Public Class FrmScriptJSEditor
         ' Only ReinsertAutoEventWireup sets _findOffset. The caret goes back to the offset it had
         ' before the rewrite, then the value is cleared so later reparses leave the caret alone.
         If _findOffset.HasValue Then
-            Editor.ActiveView.Selection.StartOffset = _findOffset.Value
+            Editor.ActiveView.Selection.StartOffset = Math.Min(_findOffset.Value, Editor.Text.Length)
             ' Collapses the selection so the restored position is a caret, not a range.
             Editor.ActiveView.Selection.EndOffset = Editor.ActiveView.Selection.StartOffset
             Editor.Focus()
@@ -896,6 +903,9 @@ Public Class FrmScriptJSEditor
 
     ' Destroy the parse request dispatcher (for releasing unmanaged resources)
     Private Shared Sub DisposeEditor()
+        _dispatcherUsers -= 1
+        If _dispatcherUsers > 0 Then Return
+        _dispatcherUsers = 0
         Dim dispatcher As IParseRequestDispatcher = AmbientParseRequestDispatcherProvider.Dispatcher
         If dispatcher IsNot Nothing Then
             ' Cleared before disposing so the ambient provider never hands out a disposed

@@ -242,8 +242,8 @@ Public Class FrmValidationRules
             End If
 
             If _rbIfThenElse.Checked Then
-                _tcComplex.SelectedTab = _tpElse
                 If Not _xBuilderElse.IsValid Then
+                    _tcComplex.SelectedTab = _tpElse
                     xStr = Globals.rm.GetString("Err_InvalidExpression")
                     Globals.MFDMsgBox(xStr, MsgBoxStyle.Exclamation)
                     Return False

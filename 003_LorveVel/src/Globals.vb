@@ -116,7 +116,7 @@ Module Globals
         End If
 
         xmlserializer.Serialize(ms, [Object])
-        Dim sString As String = System.Text.Encoding.ASCII.GetString(ms.ToArray())
+        Dim sString As String = System.Text.Encoding.UTF8.GetString(ms.ToArray())
         Return sString
     End Function
 

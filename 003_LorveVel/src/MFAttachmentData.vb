@@ -107,7 +107,7 @@ Imports System.Text.RegularExpressions
     Public Function LoadData(ByVal filename As String) As Boolean
         m_strID = System.Guid.NewGuid.ToString()
 
-        Dim fstream As System.IO.FileStream
+        Dim fstream As System.IO.FileStream = Nothing
 
         Try
             fstream = New System.IO.FileStream(filename, IO.FileMode.Open, IO.FileAccess.Read)
@@ -118,6 +118,7 @@ Imports System.Text.RegularExpressions
             fstream.Read(m_bData, 0, len)
             fstream.Close()
         Catch
+            If Not (fstream Is Nothing) Then fstream.Close()
             Return False
         End Try
 
@@ -134,14 +135,15 @@ Imports System.Text.RegularExpressions
         'get mimetype
         Dim xKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot
         ' The extension keeps its dot (".pdf"), which is the key name looked up under
-        ' HKEY_CLASSES_ROOT. A filename with no dot throws here, outside the Try, because
-        ' LastIndexOf returns -1.
-        Dim strFilext As String = filename.Substring(filename.LastIndexOf("."))
+        ' HKEY_CLASSES_ROOT. A filename with no extension gives an empty string and no
+        ' lookup is made.
+        Dim strFilext As String = IO.Path.GetExtension(filename)
 
-        xKey = xKey.OpenSubKey(strFilext)
+        If strFilext <> "" Then xKey = xKey.OpenSubKey(strFilext) Else xKey = Nothing
         ' If no key exists for the extension, MIMEType keeps its previous value.
         If Not (xKey Is Nothing) Then
             m_strMIMEType = xKey.GetValue("Content Type")
+            xKey.Close()
         End If
 
 

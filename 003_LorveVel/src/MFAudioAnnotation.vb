@@ -226,7 +226,7 @@ Imports TalroVel.MiForms
     ''' </summary>
     Public Overrides Function BuildAutoScript() As String
         Dim strScript As New Text.StringBuilder
-        If Required Then strScript.Append("       Me.FormControlRequired(_" & m_strName & ".HasRecordings" & vbCrLf)
+        If Required Then strScript.Append("       Me.FormControlRequired(_" & m_strName & ", (_" & m_strName & ".HasRecordings))" & vbCrLf)
         Return strScript.ToString
     End Function
 #End Region

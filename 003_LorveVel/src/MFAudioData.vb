@@ -45,7 +45,7 @@ Imports System.Text.RegularExpressions
     ''' Format is not taken from the extension.
     ''' </summary>
     Public Function LoadData(ByVal filename As String) As Boolean
-        Dim fstream As System.IO.FileStream
+        Dim fstream As System.IO.FileStream = Nothing
 
         Try
             fstream = New System.IO.FileStream(filename, IO.FileMode.Open, IO.FileAccess.Read)
@@ -55,6 +55,7 @@ Imports System.Text.RegularExpressions
             fstream.Read(m_bData, 0, len)
             fstream.Close()
         Catch
+            If fstream IsNot Nothing Then fstream.Close()
             Return False
         End Try
 

@@ -671,6 +671,8 @@ Imports TalroVel.MiForms
         ' The Graphics passed in by the caller is disposed here, so callers must not use it after
         ' this call.
         xg.Dispose()
+        xgfont.Dispose()
+        xsf.Dispose()
         ' Uses the same Ceiling(count / Rows) per row as the layout loop. The height was set
         ' before the loop as SizeY * Rows + RowGap * (Rows - 1); for 2 rows of 400 with gap 100
         ' that is 900.
@@ -769,11 +771,11 @@ Imports TalroVel.MiForms
         Dim cnt As Integer = 0
         For Each xchar As CharSpec In xary
             ' True only when every spec is numeric or a negative sign, plus at most one literal
-            ' equal to the current culture's decimal separator. nDecPlaces counts the numeric
+            ' equal to the "." decimal symbol. nDecPlaces counts the numeric
             ' specs after it, so NNN.NN gives 2. An empty template returns True with 0.
             If xchar.IsNumericOrNegativeSign Then
                 If wasDP Then nDecPlaces = nDecPlaces + 1
-            ElseIf xchar.CharFmt = CharSpec.CharFormat.Literal And xchar.Literal = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator Then
+            ElseIf xchar.CharFmt = CharSpec.CharFormat.Literal And xchar.Literal = "." Then
                 If wasDP Then
                     Return False
                 Else

@@ -257,6 +257,7 @@ Public Class MFCheckboxGroup
             m_hashTargetShadows.Clear()
             m_hashLabels.Clear()
             m_hashLabelFonts.Clear()
+            m_nMaxY = 0
 
             ' After the outer group is broken, each per-checkbox GT group is flagged and ungrouped
             ' too, so that the next loop sees individual VirtualTarget, PrintedTarget and Caption
@@ -699,6 +700,8 @@ Public Class MFCheckboxGroup
         Next
         ' The Graphics passed in is disposed here, so a caller cannot use it after this call.
         xg.Dispose()                                ' have to tell NET I'm done with my handle
+        _fontH.Dispose()
+        _ABC.Dispose()
 
         '
         '   finally, group all the selected elements into group 0

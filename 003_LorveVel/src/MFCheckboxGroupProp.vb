@@ -98,7 +98,7 @@ Public Class MFCheckboxGroupProp
     Private Function ValidateForm() As Boolean
         Dim nRow As Integer
         Dim sInset As String
-        ' This message stays in place for every size or style failure before the checkbox checks.
+        ' This message stays in place for every size, gap or style failure before the checkbox checks.
         m_validationError = rm.GetString("ValErr_SizeStyleRequired")
         ' An empty inset or a lone "." counts as 0.
         If TBInset.Text = "" Or TBInset.Text = "." Then
@@ -115,6 +115,9 @@ Public Class MFCheckboxGroupProp
         ElseIf CType(TBSizeY.Text, Single) <= 0 Then
             Return (False)
         ElseIf CBStyle.SelectedIndex = -1 Then
+            Return (False)
+        ElseIf tbRowsGap.Text = "" Or tbRowsGap.Text = "." Or _
+                tbColumnsGap.Text = "" Or tbColumnsGap.Text = "." Then
             Return (False)
         Else
             Dim cbHash As New Hashtable
@@ -243,7 +246,7 @@ Public Class MFCheckboxGroupProp
         xctl.AutoGap = cbAutoGap.Checked
         xctl.RowGap = m_formview.ConvertToTwips(CType(tbRowsGap.Text, Double))
         xctl.ColumnGap = m_formview.ConvertToTwips(CType(tbColumnsGap.Text, Double))
-        If TBInset.Text = "" Then
+        If TBInset.Text = "" Or TBInset.Text = "." Then
             xctl.Inset = 0
         Else
             xctl.Inset = m_formview.ConvertToTwips(CType(TBInset.Text, Double))
@@ -743,11 +746,13 @@ Public Class MFCheckboxGroupProp
 
         'Open the file and read the selected line of values
         Do Until bFoundType
-            ' n is a 0-based line number. Past the end, strTemp is Nothing and the size fields are
-            ' left as they are.
+            ' n is a 0-based index among lines with a name before the first tab. Past the end,
+            ' strTemp is Nothing and the size fields are left as they are.
             strTemp = sr.ReadLine
             If strTemp Is Nothing Then
                 bFoundType = True
+            ElseIf strTemp.IndexOf(Chr(9)) <= 0 Then
+                ' Unnamed lines are not listed, so they are not counted.
             ElseIf nCount = n Then
                 bFoundType = True
             Else
@@ -792,13 +797,13 @@ Public Class MFCheckboxGroupProp
         If dlg.ShowDialog = DialogResult.OK Then
             Dim strTemp As String
             Dim strFilename As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\" & rm.GetBrandedString("File_Path") & rm.GetString("CheckboxType_FileName")
-            Dim sw As System.IO.StreamWriter = System.IO.File.AppendText(strFilename)
             Dim strType As String = ""
             dlg.SaveFormValues(strType)
             ' Sizes are stored in twips so that a preset reads back the same under any ruler unit.
             strTemp = strType & Chr(9) & m_formview.ConvertToTwips(CType(TBSizeX.Text, Double)) & Chr(9) & _
                       m_formview.ConvertToTwips(CType(TBSizeY.Text, Double)) & Chr(9) & _
                       m_formview.ConvertToTwips(CType(TBInset.Text, Double))
+            Dim sw As System.IO.StreamWriter = System.IO.File.AppendText(strFilename)
             sw.WriteLine(strTemp)
             sw.Close()
         End If

@@ -515,16 +515,18 @@ Public Class MFDatapath
                     Next
                     bFormatPassed = True
                 Else
+                    strError = rm.GetString("ValErr_PageRangeAsterisk")
                     Return False
                 End If
 
             End If
             m = System.Text.RegularExpressions.Regex.Match(str, "^(\d+)-(\d+)$")
             If m.Success Then
-                Dim j As Integer = Integer.Parse(m.Groups(1).Value)
-                Dim k As Integer = Integer.Parse(m.Groups(2).Value)
+                Dim j As Integer
+                Dim k As Integer
 
-                If (j > nCount OrElse k > nCount) OrElse j < 1 OrElse k < 1 Then
+                If Not Integer.TryParse(m.Groups(1).Value, j) OrElse Not Integer.TryParse(m.Groups(2).Value, k) OrElse _
+                    (j > nCount OrElse k > nCount) OrElse j < 1 OrElse k < 1 Then
                     'exists but is outside
                     strError = String.Format(rm.GetString("ValErr_PageRangeBadValue"), CType(nCount, String))
                     Return False
@@ -541,8 +543,8 @@ Public Class MFDatapath
             End If
             m = System.Text.RegularExpressions.Regex.Match(str, "^(\d+)$")
             If m.Success Then
-                Dim j As Integer = Integer.Parse(m.Groups(1).Value)
-                If j > nCount OrElse j < 1 Then
+                Dim j As Integer
+                If Not Integer.TryParse(m.Groups(1).Value, j) OrElse j > nCount OrElse j < 1 Then
                     strError = String.Format(rm.GetString("ValErr_PageRangeBadValue"), CType(nCount, String))
                     Return False
                 End If

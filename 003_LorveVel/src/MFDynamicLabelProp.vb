@@ -100,10 +100,11 @@ Public Class MFDynamicLabelProp
     Protected Overrides Function ValidateForm() As Boolean
         ' The pattern admits only ASCII-style digit strings with no sign, spaces or decimal point,
         ' so empty text is rejected too.
+        Dim xsize As Integer
         If System.Text.RegularExpressions.Regex.Match(CBTypeSize.Text, "^\d+$").Success = False Then
             MFDMsgBox(rm.GetString("ValErr_FontNotNumeric"), MsgBoxStyle.OkOnly)
             Return False
-        ElseIf Integer.Parse(CBTypeSize.Text) < 1 Then
+        ElseIf Not Integer.TryParse(CBTypeSize.Text, xsize) OrElse xsize < 1 Then
             MFDMsgBox(rm.GetString("ValErr_FontNotNumeric"), MsgBoxStyle.OkOnly)
             Return False
         Else

@@ -98,7 +98,7 @@ Public Class MFImageAnnotationProp
         If (Not String.IsNullOrEmpty(imgContent)) Then
 
             Using ms = New MemoryStream(System.Convert.FromBase64String(imgContent))
-                Dim img = New Bitmap(ms)
+                Using img = New Bitmap(ms)
                 Dim btnHeight, btnWidth As Integer
                 ' Fit the image inside the 140x140 preview while keeping its aspect ratio, so
                 ' smaller images are scaled up. For example, 280x70 becomes 140x35, and 100x50
@@ -128,7 +128,10 @@ Public Class MFImageAnnotationProp
                 ' Drawing into a new bitmap lets the preview outlive the memory stream, which is
                 ' disposed at the end of this block.
                 Dim thumb = New Bitmap(img, btnWidth, btnHeight)
+                Dim oldImg = btnImgPreview.Image
                 btnImgPreview.Image = thumb
+                If oldImg IsNot Nothing Then oldImg.Dispose()
+                End Using
 
             End Using
 
@@ -137,7 +140,7 @@ Public Class MFImageAnnotationProp
     End Sub
 
     Private Sub btnSelectImage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSelectImage.Click
-        Dim dialog = New OpenFileDialog
+        Using dialog = New OpenFileDialog
 
         dialog.Filter = "Image Files|*.jpg;*.png"
         dialog.Title = "Select Image"
@@ -147,6 +150,7 @@ Public Class MFImageAnnotationProp
             ' path on save.
             UpdateSelectedButton(System.Convert.ToBase64String(System.IO.File.ReadAllBytes(dialog.FileName)))
         End If
+        End Using
     End Sub
 
 End Class

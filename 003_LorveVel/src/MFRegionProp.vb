@@ -80,9 +80,9 @@ Public Class MFRegionProp
 
     Private Sub LBHideColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LBHideColor.Click
         If m_cdlg.ShowDialog = DialogResult.OK Then
-            LBHideColor.BackColor = m_cdlg.Color
-            ' Keeps the slider in step with the alpha of the chosen colour.
-            tbarAlphaColor.Value = m_cdlg.Color.A
+            LBHideColor.BackColor = Color.FromArgb(tbarAlphaColor.Value, m_cdlg.Color)
+            ' Keeps the slider in step with the alpha of the label colour.
+            tbarAlphaColor.Value = LBHideColor.BackColor.A
         End If
     End Sub
 

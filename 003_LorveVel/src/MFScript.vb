@@ -716,11 +716,13 @@ Imports TalroVel.MiForms.Validation
         sb.AppendLine("    Private Sub MCA_PictureTaken(ByVal sender As Object, ByVal e As Intel.Healthcare.Device.CameraEventArgs)")
         sb.AppendLine("      Try")
         sb.AppendLine("        Dim frame As Intel.Healthcare.Frame = e.Camera.Frames(e.Camera.Frames.Count - 1)")
-        sb.AppendLine("        Dim fn As String = System.IO.Path.GetTempFileName() + "".png""")
+        sb.AppendLine("        Dim tmp As String = System.IO.Path.GetTempFileName()")
+        sb.AppendLine("        Dim fn As String = tmp + "".png""")
         sb.AppendLine("        frame.Image.Save(fn)")
         sb.AppendLine("        e.Camera.ReleaseDevice()")
         sb.AppendLine("        _" & xform.GetFormControlByID(camera.FormControlID).Name & ".SetImage(fn)")
         sb.AppendLine("        System.IO.File.Delete(fn)")
+        sb.AppendLine("        System.IO.File.Delete(tmp)")
         sb.AppendLine("      Catch")
         sb.AppendLine("      End Try")
         sb.AppendLine("    End Sub")
@@ -822,9 +824,9 @@ Imports TalroVel.MiForms.Validation
         refActRef.WriteXML(xfile)
       Next
       Dim strTempScriptFile As String = ""
-      Compile(form, strTempScriptFile, False)
+      If Not Compile(form, strTempScriptFile, False) Then Throw New Exception("Script compilation failed")
       Dim xinfo As FileInfo = New FileInfo(strTempScriptFile)
-      Dim bBin(xinfo.Length) As Byte
+      Dim bBin(xinfo.Length - 1) As Byte
       Dim xfs As FileStream = IO.File.OpenRead(strTempScriptFile)
       xfs.Read(bBin, 0, bBin.Length)
       xfs.Close()
@@ -850,9 +852,9 @@ Imports TalroVel.MiForms.Validation
       Next
       If form.PrecompileScript Then
         Dim strTempScriptFile As String = ""
-        Compile(form, strTempScriptFile, False)
+        If Not Compile(form, strTempScriptFile, False) Then Throw New Exception("Script compilation failed")
         Dim xinfo As FileInfo = New FileInfo(strTempScriptFile)
-        Dim bBin(xinfo.Length) As Byte
+        Dim bBin(xinfo.Length - 1) As Byte
         Dim xfs As FileStream = IO.File.OpenRead(strTempScriptFile)
         xfs.Read(bBin, 0, bBin.Length)
         xfs.Close()
@@ -1052,16 +1054,17 @@ Imports TalroVel.MiForms.Validation
     ' Compile the source
     ' ---------------------------------------------------------------
     ' ---------------------------------------------------------------
+    Dim strCurrentDir As String = Directory.GetCurrentDirectory
     Try
       AddAssemblies(xengine, strUniqueDirectory, strExecPath)
 
-      Dim strCurrentDir As String = Directory.GetCurrentDirectory
       Directory.SetCurrentDirectory(strUniqueDirectory)
       bResult = xengine.CompileAssembly(Source, CompilerOptions, PrivateBinPath)
-      Directory.SetCurrentDirectory(strCurrentDir)
     Catch ex As Exception
+      Globals.LogLine("Failed to compile script: " & ex.Message)
       Return False
     Finally
+      Directory.SetCurrentDirectory(strCurrentDir)
       If bResult Then
         strFile = Path.Combine(strUniqueDirectory, xengine.Results.CompiledAssembly.FullName.Split(","c)(0))
         strFile &= ".dll"

@@ -76,11 +76,11 @@ Public Class MFScriptReference
     ''' </summary>
     Public Function ReadDLL(ByVal strFilename As String) As Boolean
         Try
-            Dim f As New FileStream(strFilename, FileMode.Open, FileAccess.Read)
-            Dim iSize As Integer = f.Length
-            ReDim m_baDLL(iSize - 1)
-            f.Read(m_baDLL, 0, iSize)
-            f.Close()
+            Using f As New FileStream(strFilename, FileMode.Open, FileAccess.Read)
+                Dim iSize As Integer = f.Length
+                ReDim m_baDLL(iSize - 1)
+                f.Read(m_baDLL, 0, iSize)
+            End Using
         Catch ex As Exception
             LogLine(ex.Message)
             Return False
@@ -119,7 +119,7 @@ Public Class MFScriptReference
                         FullPath = xopen.FileName
                         ' Recurses with the chosen file, which prompts again if that file cannot
                         ' be read either.
-                        UpdateFromFullPath()
+                        Return UpdateFromFullPath()
                     End If
                 Else
                     AutoUpdate = False

@@ -183,6 +183,7 @@ Public Class MFValidationRule
     ''' operands in string, numeric or date context are checked, and internal fields are skipped.
     ''' </summary>
     Private Function CheckFields(ByVal xexp As Expression, ByVal xnames As Hashtable, ByRef strError As String) As Boolean
+        If xexp Is Nothing Then Return True
         For Each se As SubExp In xexp.SubExps
             If xnames.Contains(se.Field.Name) = False Then
                 strError = se.Field.Name

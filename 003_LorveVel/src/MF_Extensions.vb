@@ -53,7 +53,7 @@ Option Explicit On
   ''' </summary>
   Public Function LoadData(ByVal filename As String) As Boolean
     Dim size As Int32
-    Dim hFile As System.IO.FileStream
+    Dim hFile As System.IO.FileStream = Nothing
 
     Try
       hFile = New IO.FileStream(filename, IO.FileMode.Open, IO.FileAccess.Read)
@@ -66,6 +66,7 @@ Option Explicit On
       hFile.Close()
     Catch
       ' Data may already hold the resized buffer when a failed read lands here.
+      If hFile IsNot Nothing Then hFile.Close()
       Return False
     End Try
 

@@ -104,7 +104,7 @@ Public Class OptionsDlg
     If strBGs = "" Then
       MFDMsgBox(rm.GetString("Err_NoBGRes"), _
         MsgBoxStyle.Exclamation)
-    ElseIf cbAutoSave.Checked And (tbAutoSaveInterval.Text = "0") Then
+    ElseIf cbAutoSave.Checked And (Val(tbAutoSaveInterval.Text) = 0) Then
       MFDMsgBox(rm.GetString("Err_NoAutoSaveInterval"), _
         MsgBoxStyle.Exclamation)
     Else
@@ -325,6 +325,7 @@ Public Class OptionsDlg
     Else
 
     End If
+    oDlg.Dispose()
 
 
   End Sub

@@ -41,10 +41,10 @@ Public Class SVGExporter
         decimalString = "0." & decimalString
 
         ' Output is in hundredths of the converted unit. With four places, 2.54 gives "254.0000".
-        ' The format uses the current culture's decimal separator.
+        ' The format always uses a full stop as the decimal separator.
         value = value * 100
 
-        Return value.ToString(decimalString)
+        Return value.ToString(decimalString, System.Globalization.CultureInfo.InvariantCulture)
 
     End Function
 
@@ -73,7 +73,7 @@ Public Class SVGExporter
     Private Shared Function SVGColor(ByVal polarColor As UInteger, ByVal alpha As Double) As String
 
         Dim drawColor = Drawing.ColorTranslator.FromOle(CInt(polarColor))
-        Dim svgColorValue = "rgba(" & drawColor.R & "," & drawColor.G & "," & drawColor.B & "," & alpha & ")"
+        Dim svgColorValue = "rgba(" & drawColor.R & "," & drawColor.G & "," & drawColor.B & "," & alpha.ToString(System.Globalization.CultureInfo.InvariantCulture) & ")"
         Return svgColorValue
 
     End Function
@@ -83,7 +83,7 @@ Public Class SVGExporter
     ''' </summary>
     Private Sub SVGLine(ByVal x1 As Double, ByVal x2 As Double, ByVal y1 As Double, ByVal y2 As Double, ByVal strokeWidth As Double, ByVal strokeColor As UInteger, ByVal rotation As Integer, ByVal parentNode As XmlNode)
 
-        Dim eLine As XmlNode = _XMLDoc.CreateElement("line")
+        Dim eLine As XmlNode = _XMLDoc.CreateElement("line", _XMLDoc.DocumentElement.NamespaceURI)
         parentNode.AppendChild(eLine)
 
         AddAttribute(eLine, "x1", TwipsToCM(x1))
@@ -108,7 +108,7 @@ Public Class SVGExporter
 
         If polarShape.HasShadow Then
 
-            Dim gShadow As XmlNode = _XMLDoc.CreateElement("g")
+            Dim gShadow As XmlNode = _XMLDoc.CreateElement("g", _XMLDoc.DocumentElement.NamespaceURI)
             svgNode.AppendChild(gShadow)
             nodeToUse = gShadow
 
@@ -193,7 +193,7 @@ Public Class SVGExporter
 
     Private Sub SVGImage(ByVal polarShape As POLARDRAW20Lib.Shape, ByVal svgNode As XmlNode, ByVal yCheat As Double)
 
-        Dim imgShape As XmlNode = _XMLDoc.CreateElement("image")
+        Dim imgShape As XmlNode = _XMLDoc.CreateElement("image", _XMLDoc.DocumentElement.NamespaceURI)
         svgNode.AppendChild(imgShape)
         XYWidthHeight(imgShape, polarShape.Left, polarShape.Top, polarShape.Width, polarShape.Height)
 
@@ -208,9 +208,10 @@ Public Class SVGExporter
             If data.GetDataPresent(DataFormats.Bitmap) Then
                 Dim bm As Bitmap = CType(data.GetData(DataFormats.Bitmap, True), Bitmap)
 
-                While bm Is Nothing
+                If bm Is Nothing Then
                     bm = CType(data.GetData(DataFormats.Bitmap, True), Bitmap)
-                End While
+                End If
+                If bm Is Nothing Then Return
 
                 Dim bmHeight As Double
                 Dim bmWidth As Double
@@ -231,15 +232,15 @@ Public Class SVGExporter
                 bmHeight = bm.Height / (bm.VerticalResolution / 2.54) * 100
 
                 Dim aAttr As XmlAttribute = imgShape.Attributes("width")
-                aAttr.Value = bmWidth.ToString
+                aAttr.Value = bmWidth.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 aAttr = imgShape.Attributes("height")
-                aAttr.Value = bmHeight.ToString
+                aAttr.Value = bmHeight.ToString(System.Globalization.CultureInfo.InvariantCulture)
 
                 'HACK ALERT!!!!!!
                 'Y Value gets fucked with during export make the change here
                 If yCheat <> 0 Then
                     aAttr = imgShape.Attributes("y")
-                    aAttr.Value = (Convert.ToDouble(aAttr.Value) + yCheat).ToString
+                    aAttr.Value = (Convert.ToDouble(aAttr.Value, System.Globalization.CultureInfo.InvariantCulture) + yCheat).ToString(System.Globalization.CultureInfo.InvariantCulture)
                 End If
 
                 bm.Dispose()
@@ -254,7 +255,7 @@ Public Class SVGExporter
 
     Private Sub CreateGradient(ByVal ID As String, ByVal polarGradient As Fill, ByVal defsNode As XmlNode)
 
-        Dim gradientNode As XmlNode = _XMLDoc.CreateElement("linearGradient")
+        Dim gradientNode As XmlNode = _XMLDoc.CreateElement("linearGradient", _XMLDoc.DocumentElement.NamespaceURI)
         defsNode.AppendChild(gradientNode)
 
         Dim x1, x2, y1, y2 As Double
@@ -301,8 +302,8 @@ Public Class SVGExporter
             x2 = 0
             y1 = 0
 
-            x1 = 100 * ((polarGradient.GradientAngle - 270) / 90)
-            y2 = 100 - (100 * ((polarGradient.GradientAngle - 270) / 90))
+            x1 = 100 - (100 * ((polarGradient.GradientAngle - 270) / 90))
+            y2 = 100 * ((polarGradient.GradientAngle - 270) / 90)
 
             Dim scale As Double = Math.Min(100 / x1, 100 / y2)
             x1 *= scale
@@ -314,18 +315,18 @@ Public Class SVGExporter
         ' This id must match the url(#grad...) fill reference, which is built from the same shape
         ' ID.
         AddAttribute(gradientNode, "id", "grad" & ID)
-        AddAttribute(gradientNode, "x1", x1.ToString("0.00") & "%")
-        AddAttribute(gradientNode, "x2", x2.ToString("0.00") & "%")
-        AddAttribute(gradientNode, "y1", y1.ToString("0.00") & "%")
-        AddAttribute(gradientNode, "y2", y2.ToString("0.00") & "%")
+        AddAttribute(gradientNode, "x1", x1.ToString("0.00", System.Globalization.CultureInfo.InvariantCulture) & "%")
+        AddAttribute(gradientNode, "x2", x2.ToString("0.00", System.Globalization.CultureInfo.InvariantCulture) & "%")
+        AddAttribute(gradientNode, "y1", y1.ToString("0.00", System.Globalization.CultureInfo.InvariantCulture) & "%")
+        AddAttribute(gradientNode, "y2", y2.ToString("0.00", System.Globalization.CultureInfo.InvariantCulture) & "%")
 
-        Dim stopNode As XmlNode = _XMLDoc.CreateElement("stop")
+        Dim stopNode As XmlNode = _XMLDoc.CreateElement("stop", _XMLDoc.DocumentElement.NamespaceURI)
         gradientNode.AppendChild(stopNode)
         ' BackColor is the start stop and Color the end stop.
         AddAttribute(stopNode, "offset", "0%")
         AddAttribute(stopNode, "style", "stop-color:" & SVGColor(polarGradient.BackColor))
 
-        stopNode = _XMLDoc.CreateElement("stop")
+        stopNode = _XMLDoc.CreateElement("stop", _XMLDoc.DocumentElement.NamespaceURI)
         gradientNode.AppendChild(stopNode)
         AddAttribute(stopNode, "offset", "100%")
         AddAttribute(stopNode, "style", "stop-color:" & SVGColor(polarGradient.Color))
@@ -334,7 +335,7 @@ Public Class SVGExporter
 
     Private Sub SVGRectangle(ByVal x As Double, ByVal y As Double, ByVal width As Double, ByVal height As Double, ByVal fillColor As UInteger, ByVal alpha As Double, ByVal rx As Double, ByVal ry As Double, ByVal rotation As Integer, ByVal parentNode As XmlNode)
 
-        Dim eRect As XmlNode = _XMLDoc.CreateElement("rect")
+        Dim eRect As XmlNode = _XMLDoc.CreateElement("rect", _XMLDoc.DocumentElement.NamespaceURI)
         parentNode.AppendChild(eRect)
 
         XYWidthHeight(eRect, x, y, width, height)
@@ -346,11 +347,11 @@ Public Class SVGExporter
         ' rx and ry are written as given, not passed through TwipsToCM, so callers must pass
         ' values already in output units.
         If rx > 0 Then
-            AddAttribute(eRect, "rx", rx.ToString)
+            AddAttribute(eRect, "rx", rx.ToString(System.Globalization.CultureInfo.InvariantCulture))
         End If
 
         If ry > 0 Then
-            AddAttribute(eRect, "ry", ry.ToString)
+            AddAttribute(eRect, "ry", ry.ToString(System.Globalization.CultureInfo.InvariantCulture))
         End If
 
         If rotation <> 0 Then
@@ -379,13 +380,13 @@ Public Class SVGExporter
                     If fontSizeStart > -1 Then
                         Dim currentSize As String = attr.Value.Substring(fontSizeStart + 10, attr.Value.IndexOf(";", fontSizeStart) - fontSizeStart - 10)
 
-                        Dim fontPixels As Double = Convert.ToDouble(currentSize)
+                        Dim fontPixels As Double = Convert.ToDouble(currentSize, System.Globalization.CultureInfo.InvariantCulture)
                         ' 16 becomes 12, then 42. The 3.5 factor is the same one SVGText applies
                         ' to font.Size.
                         fontPixels /= 1.33333
                         fontPixels *= 3.5
 
-                        attr.Value = attr.Value.Replace(currentSize, fontPixels.ToString)
+                        attr.Value = attr.Value.Replace(currentSize, fontPixels.ToString(System.Globalization.CultureInfo.InvariantCulture))
 
                     End If
 
@@ -398,10 +399,10 @@ Public Class SVGExporter
 
     Private Sub RTFHTML(ByVal polarShape As POLARDRAW20Lib.Shape, ByVal svgNode As XmlNode, ByVal html As String)
 
-        Dim svgGNode As XmlNode = _XMLDoc.CreateElement("g")
+        Dim svgGNode As XmlNode = _XMLDoc.CreateElement("g", _XMLDoc.DocumentElement.NamespaceURI)
         svgNode.AppendChild(svgGNode)
 
-        Dim foreignNode As XmlNode = _XMLDoc.CreateElement("foreignObject")
+        Dim foreignNode As XmlNode = _XMLDoc.CreateElement("foreignObject", _XMLDoc.DocumentElement.NamespaceURI)
         svgGNode.AppendChild(foreignNode)
 
         XYWidthHeight(foreignNode, polarShape.Left, polarShape.Top, polarShape.Width, polarShape.Height)
@@ -448,7 +449,7 @@ Public Class SVGExporter
         ' shape on top.
         If polarShape.HasShadow Then
 
-            Dim gShadow As XmlNode = _XMLDoc.CreateElement("g")
+            Dim gShadow As XmlNode = _XMLDoc.CreateElement("g", _XMLDoc.DocumentElement.NamespaceURI)
             svgNode.AppendChild(gShadow)
             nodeToUse = gShadow
 
@@ -456,7 +457,7 @@ Public Class SVGExporter
             ' the shadow corners match the button's own rx and ry.
             Dim radius As Double = 0
             If polarShape.Type = polShapeTypes.polButton Then
-                radius = CDbl(TwipsToCM(polarShape.Height * 0.25))
+                radius = Double.Parse(TwipsToCM(polarShape.Height * 0.25), System.Globalization.CultureInfo.InvariantCulture)
             End If
 
             ' Drop: one opaque copy at the full offset. Embossed: an opaque copy at half the
@@ -496,7 +497,7 @@ Public Class SVGExporter
 
         Else
 
-            Dim rect As XmlNode = _XMLDoc.CreateElement("rect")
+            Dim rect As XmlNode = _XMLDoc.CreateElement("rect", _XMLDoc.DocumentElement.NamespaceURI)
             nodeToUse.AppendChild(rect)
             XYWidthHeight(rect, polarShape.Left, polarShape.Top, polarShape.Width, polarShape.Height)
             If polarShape.HasLine Then
@@ -556,7 +557,7 @@ Public Class SVGExporter
     Private Sub SVGFreeform(ByVal polarShape As Shape, ByVal svgNode As XmlNode)
 
         Dim nodeToUse As XmlNode = svgNode
-        Dim gShape As XmlNode = _XMLDoc.CreateElement("g")
+        Dim gShape As XmlNode = _XMLDoc.CreateElement("g", _XMLDoc.DocumentElement.NamespaceURI)
         svgNode.AppendChild(gShape)
         nodeToUse = gShape
 
@@ -581,7 +582,7 @@ Public Class SVGExporter
 
     Private Sub SVGEllipse(ByVal x As Double, ByVal y As Double, ByVal width As Double, ByVal height As Double, ByVal fillColor As UInteger, ByVal alpha As Double, ByVal parentNode As XmlNode)
 
-        Dim eEllipse As XmlNode = _XMLDoc.CreateElement("ellipse")
+        Dim eEllipse As XmlNode = _XMLDoc.CreateElement("ellipse", _XMLDoc.DocumentElement.NamespaceURI)
         parentNode.AppendChild(eEllipse)
 
         AddAttribute(eEllipse, "cx", TwipsToCM(x + width / 2))
@@ -599,7 +600,7 @@ Public Class SVGExporter
 
         If polarShape.HasShadow Then
 
-            Dim gShadow As XmlNode = _XMLDoc.CreateElement("g")
+            Dim gShadow As XmlNode = _XMLDoc.CreateElement("g", _XMLDoc.DocumentElement.NamespaceURI)
             svgNode.AppendChild(gShadow)
             nodeToUse = gShadow
             Select Case polarShape.Shadow.Type
@@ -616,7 +617,7 @@ Public Class SVGExporter
 
         End If
 
-        Dim eEllipse As XmlNode = _XMLDoc.CreateElement("ellipse")
+        Dim eEllipse As XmlNode = _XMLDoc.CreateElement("ellipse", _XMLDoc.DocumentElement.NamespaceURI)
         nodeToUse.AppendChild(eEllipse)
 
         AddAttribute(eEllipse, "cx", TwipsToCM(polarShape.Left + polarShape.Width / 2))
@@ -648,7 +649,7 @@ Public Class SVGExporter
 
     Private Sub SVGText(ByVal left As Double, ByVal right As Double, ByVal top As Double, ByVal bottom As Double, ByVal font As POLARDRAW20Lib.Font, ByVal fillColor As UInteger, ByVal alpha As Double, ByVal text As String, ByVal rotation As Integer, ByVal parentNode As XmlNode)
 
-        Dim txtNode As XmlNode = _XMLDoc.CreateElement("text")
+        Dim txtNode As XmlNode = _XMLDoc.CreateElement("text", _XMLDoc.DocumentElement.NamespaceURI)
         parentNode.AppendChild(txtNode)
 
         AddAttribute(txtNode, "x", TwipsToCM(left))
@@ -657,7 +658,7 @@ Public Class SVGExporter
         AddAttribute(txtNode, "y", TwipsToCM((bottom + top) / 2 + (bottom - top) * 0.25))
         AddAttribute(txtNode, "font-family", font.Name)
         ' Font size is not passed through TwipsToCM. The 3.5 factor matches FixFonts.
-        AddAttribute(txtNode, "font-size", (font.Size * 3.5).ToString)
+        AddAttribute(txtNode, "font-size", (font.Size * 3.5).ToString(System.Globalization.CultureInfo.InvariantCulture))
 
         If font.Bold Then
             AddAttribute(txtNode, "font-weight", "bold")
@@ -693,7 +694,7 @@ Public Class SVGExporter
 
         If polarShape.HasShadow Then
 
-            Dim gShadow As XmlNode = _XMLDoc.CreateElement("g")
+            Dim gShadow As XmlNode = _XMLDoc.CreateElement("g", _XMLDoc.DocumentElement.NamespaceURI)
             svgNode.AppendChild(gShadow)
             nodeToUse = gShadow
             Select Case polarShape.Shadow.Type
@@ -727,7 +728,7 @@ Public Class SVGExporter
         AddAttribute(svgNode, "version", "1.1")
         AddAttribute(svgNode, "id", "svgPage" & pageNum.ToString)
 
-        Dim defsNode As XmlNode = _XMLDoc.CreateElement("defs")
+        Dim defsNode As XmlNode = _XMLDoc.CreateElement("defs", _XMLDoc.DocumentElement.NamespaceURI)
         svgNode.AppendChild(defsNode)
 
         If FormPage.Landscape Then
@@ -739,13 +740,13 @@ Public Class SVGExporter
             AddAttribute(svgNode, "height", TwipsToCM(FormPage.Width / 100) & "cm")
             ' Convert.ToInt32 rounds the formatted figure to a whole number, with halves going to
             ' even, so the viewBox can differ from the page size by up to half a unit. The string
-            ' is parsed back in the same current culture it was formatted in.
-            AddAttribute(svgNode, "viewBox", "0 0 " & Convert.ToInt32(Convert.ToDouble(TwipsToCM(FormPage.Height))) & " " & Convert.ToInt32(Convert.ToDouble(TwipsToCM(FormPage.Width))))
+            ' is parsed back in the same invariant culture it was formatted in.
+            AddAttribute(svgNode, "viewBox", "0 0 " & Convert.ToInt32(Convert.ToDouble(TwipsToCM(FormPage.Height), System.Globalization.CultureInfo.InvariantCulture)) & " " & Convert.ToInt32(Convert.ToDouble(TwipsToCM(FormPage.Width), System.Globalization.CultureInfo.InvariantCulture)))
             AddAttribute(svgNode, "preserveAspectRatio", "xMinYMin meet")
         Else
             AddAttribute(svgNode, "width", TwipsToCM(FormPage.Width / 100) & "cm")
             AddAttribute(svgNode, "height", TwipsToCM(FormPage.Height / 100) & "cm")
-            AddAttribute(svgNode, "viewBox", "0 0 " & Convert.ToInt32(Convert.ToDouble(TwipsToCM(FormPage.Width))) & " " & Convert.ToInt32(Convert.ToDouble(TwipsToCM(FormPage.Height))))
+            AddAttribute(svgNode, "viewBox", "0 0 " & Convert.ToInt32(Convert.ToDouble(TwipsToCM(FormPage.Width), System.Globalization.CultureInfo.InvariantCulture)) & " " & Convert.ToInt32(Convert.ToDouble(TwipsToCM(FormPage.Height), System.Globalization.CultureInfo.InvariantCulture)))
             AddAttribute(svgNode, "preserveAspectRatio", "xMinYMin meet")
         End If
 

@@ -573,10 +573,11 @@ Partial Public Class ScriptEditorActipro
 	End Sub
 
 	Private Sub searchGoToLineMenuItem_Click(sender As Object, e As EventArgs) Handles searchGoToLineMenuItem.Click
-		Dim goToLineDialog As New GoToLineForm(Me.editor)
-		' Shown modally with this form as owner, so the editor can't be used until the dialog
-		' closes.
-		goToLineDialog.ShowDialog(Me)
+		Using goToLineDialog As New GoToLineForm(Me.editor)
+			' Shown modally with this form as owner, so the editor can't be used until the dialog
+			' closes.
+			goToLineDialog.ShowDialog(Me)
+		End Using
 	End Sub
 
 	Private Sub searchIncrementalSearchMenuItem_Click(sender As Object, e As EventArgs) Handles searchIncrementalSearchMenuItem.Click

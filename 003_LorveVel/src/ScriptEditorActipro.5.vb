@@ -360,13 +360,17 @@ Partial Public Class ScriptEditorActipro
 		End If
 
 		' Hook to smart tag option
-		If (e.Source = PasteDragDropSource.Paste) AndAlso (editor.Caret.Offset > 0) Then
-			' The tag covers the text just before the caret, as long as the pasted text, clamped
-			' at 0. For example, caret 40 and 12 pasted characters give the range 28 to 40. The
-			' Caret.Offset > 0 check means a paste at the very start of the document gets no tag.
-			editor.IntelliPrompt.SmartTag.Add(New SmartTag("Paste", imageList.Images(editPasteButton.ImageIndex), "Options for <b>post-paste</b> operations."), New TextRange(Math.Max(0, editor.Caret.Offset - e.Text.Length), editor.Caret.Offset))
+		If (e.Source = PasteDragDropSource.Paste) AndAlso (e.Text IsNot Nothing) AndAlso (e.Text.Length > 0) Then
+			' The text is not inserted yet, so the tag is added once the paste has completed. It
+			' covers the pasted text, starting where the selection begins. For example, a
+			' selection starting at 28 and 12 pasted characters give the range 28 to 40.
+			Me.BeginInvoke(New Action(Of Integer, Integer)(AddressOf AddPasteSmartTag), editor.SelectedView.Selection.FirstOffset, e.Text.Length)
 		End If
 
+	End Sub
+
+	Private Sub AddPasteSmartTag(ByVal startOffset As Integer, ByVal length As Integer)
+		editor.IntelliPrompt.SmartTag.Add(New SmartTag("Paste", imageList.Images(editPasteButton.ImageIndex), "Options for <b>post-paste</b> operations."), New TextRange(startOffset, startOffset + length))
 	End Sub
 
 	Private Sub editor_SelectedViewChanged(ByVal sender As Object, ByVal e As EventArgs) Handles editor.SelectedViewChanged

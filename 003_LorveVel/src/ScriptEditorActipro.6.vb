@@ -147,7 +147,7 @@ Partial Public Class ScriptEditorActipro
                                 Dim typeNames As New System.Collections.Specialized.StringCollection()
                                 typeNames.Add(typeName)
 
-                                Dim flags(assemblies.Length) As IntelliPromptNamespaceAndTypeFlags
+                                Dim flags(assemblies.Length - 1) As IntelliPromptNamespaceAndTypeFlags
                                 For j As Integer = 0 To flags.Length - 1
                                     ' Every assembly gets the same flag value, so all of them
                                     ' are reflected the same way.
@@ -552,6 +552,7 @@ Partial Public Class ScriptEditorActipro
                 ' The style editor is modal, so the script editor cannot be used until it
                 ' closes.
                 styleForm.ShowDialog(Me)
+                styleForm.Dispose()
 
             Case AppAction.ToolsMacrosCancel
                 editor.SelectedView.RaiseEditCommand(New CancelMacroRecordingCommand())

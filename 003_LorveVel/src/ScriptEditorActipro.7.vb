@@ -161,6 +161,7 @@ Partial Public Class ScriptEditorActipro
 
             editor.Document.SaveLanguageToXml(saveFileDialog.FileName, EncryptionKey)
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Save Language Definition", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -471,9 +472,9 @@ Partial Public Class ScriptEditorActipro
         options.MatchCase = True
 
         resultSet = editor.Document.FindReplace.Find(options, 0)
-        ' Only a single match counts as an existing handler; any other count goes on to insert
-        ' a stub.
-        If (resultSet.Count = 1) Then
+        ' Any match counts as an existing handler; with no match a stub is inserted, and the
+        ' first match is brought into view.
+        If (resultSet.Count >= 1) Then
             'code exists -- just find and bring into view
             Dim position As DocumentPosition = editor.Document.OffsetToPosition(resultSet(0).StartOffset)
             ' The stub built below puts the attribute on one line, the function signature on
@@ -505,6 +506,10 @@ Partial Public Class ScriptEditorActipro
                 ' "End Class" after a header such as "Class FormBehavior_12". The stub
                 ' therefore lands just before that class's closing line.
                 script = Regex.Replace(script, "(Class FormBehavior_\d+)(.+?)(End Class)", "$1$2" & xsub_call & xsub_close & "$3", RegexOptions.Singleline)
+                If (script = editor.Document.Text) Then
+                    editor.ResumePainting()
+                    Exit Sub
+                End If
 
                 ' If licensed as viewer access, make sure  our changes don't save with viewer access
                 Select Case Globals.FeatureLevel
@@ -680,6 +685,7 @@ Partial Public Class ScriptEditorActipro
         editor.WhitespaceTabsVisible = CBool(key.GetValue("Tabs", editor.WhitespaceTabsVisible))
         editor.Document.LineModificationMarkingEnabled = CBool(key.GetValue("LineMod", editor.Document.LineModificationMarkingEnabled))
         editor.BracketHighlightingVisible = CBool(key.GetValue("BracketHighlighting", editor.BracketHighlightingVisible))
+        key.Close()
         ' The initial event is added only after automatic outlining completes, through
         ' AutoOutlineHandler.
         If (_InitialSig IsNot Nothing) Then
@@ -699,6 +705,7 @@ Partial Public Class ScriptEditorActipro
     End Sub
 
     Public Sub AddEventFromDelegate()
+        If (_InitialSig Is Nothing) Then Exit Sub
         AddEvent(_InitialSig)
         ' Cleared after the insert so later outlining passes and pending timers do not add the
         ' handler again.
@@ -707,10 +714,11 @@ Partial Public Class ScriptEditorActipro
 
     Public Sub HandleAddEventTimer(ByVal state As System.Object)
         If (_InitialSig IsNot Nothing) Then
-            aed = New AddEventDelegate(AddressOf AddEventFromDelegate)
+            Dim handler As New AddEventDelegate(AddressOf AddEventFromDelegate)
+            aed = handler
             ' Invoke blocks the timer thread until AddEventFromDelegate has run on the UI
             ' thread. A later timer finds _InitialSig cleared and does nothing.
-            Me.Invoke(aed)
+            Me.Invoke(handler)
             aed = Nothing
         End If
     End Sub

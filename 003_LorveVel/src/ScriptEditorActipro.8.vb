@@ -251,9 +251,10 @@ Partial Public Class ScriptEditorActipro
                         xref.m_strTempPath = FileInUse
                         File.Move(strTargetPath, FileInUse)
                     End If
-                    Dim FileStrm As FileStream = New FileStream(strTargetPath, FileMode.Create, FileAccess.Write)
-                    FileStrm.Write(xref.DLL, 0, xref.DLL.Length)
-                    FileStrm.Close()
+                    Using FileStrm As FileStream = New FileStream(strTargetPath, FileMode.Create, FileAccess.Write)
+                        FileStrm.Write(xref.DLL, 0, xref.DLL.Length)
+                        FileStrm.Close()
+                    End Using
                 End If
             Catch ex As System.Exception
                 ' A failed update is reported and the loop moves on to the next reference.
@@ -306,13 +307,13 @@ Partial Public Class ScriptEditorActipro
             Dim strAssemblyPath As String = String.Empty
             Dim bCreatedTempDir As Boolean = False
             Dim bCreatTempFiles As Boolean = False
-            If hshLoadedAssemblies.Contains("TalroVel.MiForms.MiFormsComponentWM.dll") Then
+            If hshLoadedAssemblies.Contains("TalroVel.MiForms.MiFormsComponentWM") Then
                 aryAssemblies.Add(hshLoadedAssemblies("TalroVel.MiForms.MiFormsComponentWM"))
             Else
                 aryAssemblies.Add(System.Reflection.Assembly.ReflectionOnlyLoadFrom("TalroVel.MiForms.MiFormsComponentWM.dll"))
             End If
         Else
-            If hshLoadedAssemblies.Contains("TalroVel.MiForms.MiFormsComponent.dll") Then
+            If hshLoadedAssemblies.Contains("TalroVel.MiForms.MiFormsComponent") Then
                 aryAssemblies.Add(hshLoadedAssemblies("TalroVel.MiForms.MiFormsComponent"))
 
             Else
@@ -350,11 +351,12 @@ Partial Public Class ScriptEditorActipro
                             System.IO.File.Move(strAssemblyPath, strAssemblyPath + DateTime.Now.Ticks.ToString())
                         End If
 
-                        Dim fs As New FileStream(strAssemblyPath, FileMode.OpenOrCreate, FileAccess.Write)
+                        Using fs As New FileStream(strAssemblyPath, FileMode.OpenOrCreate, FileAccess.Write)
 
-                        Globals.LogLine("Writing " + xref.AssemblyName + " to " + strAssemblyPath)
-                        fs.Write(xref.DLL, 0, xref.DLL.Length)
-                        fs.Close()
+                            Globals.LogLine("Writing " + xref.AssemblyName + " to " + strAssemblyPath)
+                            fs.Write(xref.DLL, 0, xref.DLL.Length)
+                            fs.Close()
+                        End Using
 
                     Catch ex As System.Exception
                         Globals.LogLine("Could not write " + xref.AssemblyName + " to disk, " + strAssemblyPath + ". Details: " + GetInnerExceptionMessage(ex))
@@ -368,11 +370,12 @@ Partial Public Class ScriptEditorActipro
                             System.IO.File.Move(strAssemblyPath, strAssemblyPath + DateTime.Now.Ticks.ToString())
                         End If
 
-                        Dim fs As New FileStream(strAssemblyPath, FileMode.OpenOrCreate, FileAccess.Write)
+                        Using fs As New FileStream(strAssemblyPath, FileMode.OpenOrCreate, FileAccess.Write)
 
-                        Globals.LogLine("Writing " + xref.AssemblyName + " to " + strAssemblyPath)
-                        fs.Write(xref.DLL, 0, xref.DLL.Length)
-                        fs.Close()
+                            Globals.LogLine("Writing " + xref.AssemblyName + " to " + strAssemblyPath)
+                            fs.Write(xref.DLL, 0, xref.DLL.Length)
+                            fs.Close()
+                        End Using
 
                     Catch ex As System.Exception
                         Globals.LogLine("Could not write " + xref.AssemblyName + " to disk, " + strAssemblyPath + ". Details: " + GetInnerExceptionMessage(ex))
@@ -476,7 +479,7 @@ Partial Public Class ScriptEditorActipro
                         Try
                             Globals.LogLine("Loading reference to " + xref.AssemblyName + " for WM")
                             ' Must match the path pass 1 wrote the embedded file to.
-                            strAssemblyPath = m_strAssemblyPath + "\" + xref.DLLName
+                            strAssemblyPath = GetAssemblyFilePath(xref.DLLName)
                             xref.FullPath = strAssemblyPath
                             dotNetProjectResolver.AddExternalReference(strAssemblyPath)
 
@@ -489,7 +492,7 @@ Partial Public Class ScriptEditorActipro
                     Else
                         Try
                             Globals.LogLine("Loading reference to " + xref.AssemblyName)
-                            strAssemblyPath = m_strAssemblyPath + "\" + xref.DLLName
+                            strAssemblyPath = GetAssemblyFilePath(xref.DLLName)
                             asm = GetAssembly(xref.AssemblyName, strAssemblyPath, hshLoadedAssemblies)
                             dotNetProjectResolver.AddExternalReference(strAssemblyPath)
                             _AssemblyNameHash.Add(xref.AssemblyName, asm.FullName)
@@ -555,7 +558,8 @@ Partial Public Class ScriptEditorActipro
 
     ''' <summary>
     ''' Search order: the stored FullPath, then the application folder, then the application folder
-    ''' combined with PrivateBinPath, then (desktop only) the GAC, GAC_MSIL and GAC_32 roots. The
+    ''' combined with PrivateBinPath, then (desktop only) the name and version subfolders of the
+    ''' GAC, GAC_MSIL and GAC_32 roots. The
     ''' first existing file wins. Returns an empty string when none exists.
     ''' </summary>
     Private Function FindAssemblyFile(xref As MFScriptReference, bWM As Boolean) As String
@@ -588,19 +592,19 @@ Partial Public Class ScriptEditorActipro
                         ' The system folder plus "\..\assembly" points at the Windows assembly
                         ' folder.
                         strAssemblyPath = Environment.GetFolderPath(Environment.SpecialFolder.System) + "\..\assembly\GAC"
-                        strAssemblyPath = Path.Combine(strAssemblyPath, strFile)
+                        strAssemblyPath = FindInGacRoot(strAssemblyPath, strFile)
                         If File.Exists(strAssemblyPath) Then
                             Return strAssemblyPath
                         End If
 
                         strAssemblyPath = Environment.GetFolderPath(Environment.SpecialFolder.System) + "\..\assembly\GAC_MSIL"
-                        strAssemblyPath = Path.Combine(strAssemblyPath, strFile)
+                        strAssemblyPath = FindInGacRoot(strAssemblyPath, strFile)
                         If File.Exists(strAssemblyPath) Then
                             Return strAssemblyPath
                         End If
 
                         strAssemblyPath = Environment.GetFolderPath(Environment.SpecialFolder.System) + "\..\assembly\GAC_32"
-                        strAssemblyPath = Path.Combine(strAssemblyPath, strFile)
+                        strAssemblyPath = FindInGacRoot(strAssemblyPath, strFile)
                         If File.Exists(strAssemblyPath) Then
                             Return strAssemblyPath
                         End If
@@ -610,6 +614,17 @@ Partial Public Class ScriptEditorActipro
                 End If
             End If
         End If
+    End Function
+
+    Private Function FindInGacRoot(strRoot As String, strFile As String) As String
+        Dim strDir As String = Path.Combine(strRoot, Path.GetFileNameWithoutExtension(strFile))
+        If Directory.Exists(strDir) Then
+            Dim aryFiles As String() = Directory.GetFiles(strDir, strFile, SearchOption.AllDirectories)
+            If aryFiles.Length > 0 Then
+                Return aryFiles(0)
+            End If
+        End If
+        Return String.Empty
     End Function
 
 

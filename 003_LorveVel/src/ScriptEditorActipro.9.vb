@@ -169,7 +169,7 @@ Partial Public Class ScriptEditorActipro
       ' GAC layout is <GAC folder>\<name>\<version folder>\<name>.dll, so the name is joined as
       ' a folder here and again as the file below.
       strPathToCheck = System.IO.Path.Combine(strPathToCheck, strAssembly)
-      If Directory.Exists(strPathToCheck) Then
+      If Directory.Exists(strPathToCheck) AndAlso Directory.GetDirectories(strPathToCheck).Length > 0 Then
         xDir = New DirectoryInfo(strPathToCheck)
         xSubDirs = xDir.GetDirectories
         ' Takes the last entry GetDirectories returns as the version folder.
@@ -188,7 +188,7 @@ Partial Public Class ScriptEditorActipro
       'Look for the assembly in the GAC_MSIL
       strPathToCheck = System.Environment.GetFolderPath(Environment.SpecialFolder.System) & "\..\assembly\GAC_MSIL"
       strPathToCheck = System.IO.Path.Combine(strPathToCheck, strAssembly)
-      If Directory.Exists(strPathToCheck) Then
+      If Directory.Exists(strPathToCheck) AndAlso Directory.GetDirectories(strPathToCheck).Length > 0 Then
         xDir = New DirectoryInfo(strPathToCheck)
         xSubDirs = xDir.GetDirectories
         xLatestSubDir = xSubDirs(xSubDirs.GetLength(0) - 1)
@@ -206,7 +206,7 @@ Partial Public Class ScriptEditorActipro
       'Look for the assembly in the GAC
       strPathToCheck = System.Environment.GetFolderPath(Environment.SpecialFolder.System) & "\..\assembly\GAC"
       strPathToCheck = System.IO.Path.Combine(strPathToCheck, strAssembly)
-      If Directory.Exists(strPathToCheck) Then
+      If Directory.Exists(strPathToCheck) AndAlso Directory.GetDirectories(strPathToCheck).Length > 0 Then
         xDir = New DirectoryInfo(strPathToCheck)
         xSubDirs = xDir.GetDirectories
         xLatestSubDir = xSubDirs(xSubDirs.GetLength(0) - 1)
@@ -542,14 +542,15 @@ Partial Public Class ScriptEditorActipro
         realCompilationTimer.Dispose()
         realCompilationTimer = Nothing
       End If
-      cd = New CompileDelegate(AddressOf CompileFromDelegate)
+      Dim handler As New CompileDelegate(AddressOf CompileFromDelegate)
+      cd = handler
       ' now call the delegate on this thread
       Dim args(0) As Object
       args(0) = state
       ' Invoke runs CompileScript on the form's UI thread and blocks this thread until it
       ' returns. Exceptions are caught here because an unhandled exception in a timer callback
       ' would end the process.
-      Invoke(cd, args)
+      Invoke(handler, args)
       cd = Nothing
     Catch ex As Exception
     End Try

@@ -73,6 +73,7 @@ Public Class SpellChecker
         _pspell.CapitalizeSentence = key.GetValue("AutoCorrect_CapFirstLetter", True)
         _pspell.CorrectCapsLock = key.GetValue("AutoCorrect_CapsLock", True)
         _pspell.AutoAddWordsToExceptionList = key.GetValue("AutoCorrect_AutoExceptions", True)
+        key.Close()
 
     End Sub
 
@@ -124,15 +125,20 @@ Public Class SpellChecker
     ''' <summary>
     ''' Scans outward from nCharIndex to the nearest whitespace on each side; nStart and nEnd are
     ''' inclusive. For "the cat sat" at index 5, nStart=4, nEnd=6 and the word is "cat". nCharIndex
-    ''' must be inside the string and on a non-whitespace character.
+    ''' must be inside the string; on a whitespace character the word is empty.
     ''' </summary>
     Sub GetWordAtCharIndex(ByVal strText As String, ByVal nCharIndex As Integer, ByRef strWord As String, ByRef nStart As Integer, ByRef nEnd As Integer)
         Dim nTextStart As Integer = nCharIndex
         Dim nTextEnd As Integer = nCharIndex
 
+        ' A click on whitespace gives no word, as before.
+        If Char.IsWhiteSpace(strText.Chars(nCharIndex)) Then
+            strWord = ""
+            Return
+        End If
+
         While nTextStart > 0
-            If Char.IsWhiteSpace(strText.Chars(nTextStart)) Then
-                nTextStart = nTextStart + 1
+            If Char.IsWhiteSpace(strText.Chars(nTextStart - 1)) Then
                 Exit While
             End If
             nTextStart = nTextStart - 1
@@ -140,8 +146,7 @@ Public Class SpellChecker
 
         nStart = nTextStart
         While nTextEnd < strText.Length - 1
-            If Char.IsWhiteSpace(strText.Chars(nTextEnd)) Then
-                nTextEnd = nTextEnd - 1
+            If Char.IsWhiteSpace(strText.Chars(nTextEnd + 1)) Then
                 Exit While
             End If
             nTextEnd = nTextEnd + 1

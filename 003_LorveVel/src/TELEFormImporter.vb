@@ -291,7 +291,7 @@ Public Class TELEFormImporter
 
         Dim strFontWeight As String = String.Empty
         strFontWeight = GetNodeValue("font-weight", n)
-        If strFontWeight = String.Empty Then
+        If strFontWeight = String.Empty OrElse strFontWeight = "normal" Then
             bBold = False
         Else
             bBold = True
@@ -299,7 +299,7 @@ Public Class TELEFormImporter
 
         Dim strFontStyle As String = String.Empty
         strFontStyle = GetNodeValue("font-style", n)
-        If strFontStyle = String.Empty Then
+        If strFontStyle = String.Empty OrElse strFontStyle = "normal" Then
             bItalic = False
         Else
             bItalic = True
@@ -329,6 +329,8 @@ Public Class TELEFormImporter
         Dim xfontBase As Drawing.Font
         Dim curNode As System.Xml.XmlNode
         Dim child As System.Xml.XmlNode
+        ' The RichTextBox keeps the fonts it is given, so they are disposed only after it is.
+        Dim xfonts As New List(Of Drawing.Font)
 
         xfontBase = GetFont(n, Nothing, xc)
 
@@ -360,6 +362,7 @@ Public Class TELEFormImporter
                             If child.Name = "Span" Then
                                 'Get the font tag
                                 font2 = GetFont(child, xfontBase, xc)
+                                xfonts.Add(font2)
 
                                 ' The font and colour are set before each run is appended, so the
                                 ' run picks them up.
@@ -374,6 +377,11 @@ Public Class TELEFormImporter
 
             strLabel = .Rtf
         End With
+        xrtf.Dispose()
+        For Each font2 In xfonts
+            font2.Dispose()
+        Next
+        xfontBase.Dispose()
 
     End Sub
 
@@ -411,6 +419,8 @@ Public Class TELEFormImporter
             Select Case curNode.Name
                 Case "Form"
                     If Not ImportForm(curNode) Then
+                        m_fv.FreezeFieldList = False
+                        If m_fv.Form IsNot Nothing Then m_fv.RefreshFieldList(Nothing)
                         Return False
                     End If
             End Select
@@ -431,7 +441,7 @@ Public Class TELEFormImporter
     End Function
 
     ''' <summary>
-    ''' PageSize X and Y are parsed with the current culture. The presence of a PageSize element
+    ''' PageSize X and Y are parsed with the invariant culture. The presence of a PageSize element
     ''' alone marks the size as custom.
     ''' </summary>
     Private Function GetMetaData(ByRef n As System.Xml.XmlNode) As Boolean
@@ -451,9 +461,9 @@ Public Class TELEFormImporter
                     For Each curSubNode In curNode.ChildNodes
                         Select Case curSubNode.Name
                             Case "X"
-                                m_X = Convert.ToDouble(curSubNode.InnerText)
+                                m_X = Convert.ToDouble(curSubNode.InnerText, Globalization.CultureInfo.InvariantCulture)
                             Case "Y"
-                                m_Y = Convert.ToDouble(curSubNode.InnerText)
+                                m_Y = Convert.ToDouble(curSubNode.InnerText, Globalization.CultureInfo.InvariantCulture)
 
                         End Select
                     Next
@@ -799,8 +809,8 @@ Public Class TELEFormImporter
             m_fv.Form.CustomPageSize = True
             m_fv.Form.CustomHeight = fHeight
             m_fv.Form.CustomWidth = fWidth
-            CType(m_fv.Form.Pages(pageNum - 1), MFFormPage).PaperSizeWidth = CMToTwips(fWidth)
-            CType(m_fv.Form.Pages(pageNum - 1), MFFormPage).PaperSizeHeight = CMToTwips(fHeight)
+            CType(m_fv.Form.Pages(pageNum - 1), MFFormPage).PaperSizeWidth = fWidth
+            CType(m_fv.Form.Pages(pageNum - 1), MFFormPage).PaperSizeHeight = fHeight
             m_fv.SetPageSize(m_fv.PDCtl)
         End If
 

@@ -89,9 +89,11 @@ Public Class UCAttachments
             CurData.Locked = cbLocked.Checked
             If CurData.Name <> tbName.Text Then
                CurData.Name = tbName.Text
-               m_nCurSel = lstAttachments.SelectedIndex
+               Dim nNewSel As Integer = lstAttachments.SelectedIndex
+               m_bSkipNameUpdate = True
                LoadAttachments(m_form)
-               lstAttachments.SelectedIndex = m_nCurSel
+               lstAttachments.SelectedIndex = nNewSel
+               m_bSkipNameUpdate = False
             End If
          Else
             m_nCurSel = lstAttachments.SelectedIndex
@@ -164,8 +166,9 @@ Public Class UCAttachments
          End If
       Else
          ' A file picked by browsing is loaded without the date check.
-         CurData.LoadData(strInFile)
-         Return True
+         If IO.File.Exists(strInFile) AndAlso CurData.LoadData(strInFile) Then
+            Return True
+         End If
       End If
 
       Return False

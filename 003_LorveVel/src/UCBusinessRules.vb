@@ -464,7 +464,10 @@ Public Class UCBusinessRules
                     .SaveUC(xbus.Feedback)
                 End If
             End With
+        Else
+            m_bIgnoreChange = False
         End If
+        xFrm.Dispose()
 
 
     End Sub

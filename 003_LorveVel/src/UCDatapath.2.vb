@@ -486,10 +486,9 @@ Partial Public Class UCDatapath
                     'This eventually gets converted to Anydata, which is 255 chars MAX
                     Dim sFldLen As String = CType(row(4), String)
                     If Not (sFldLen = "") Then
-                        Dim nFldLen As Integer = CType(row(4), Integer)
                         ' The limit is inclusive: a size of 255 passes and 256 fails. An empty
-                        ' size cell is not checked.
-                        If nFldLen > 255 Then
+                        ' size cell is not checked, and a non-numeric size is rejected.
+                        If Not IsNumeric(sFldLen) OrElse CDbl(sFldLen) > 255 Then
                             MFDMsgBox(rm.GetString("ValErr_DMBadTextFieldSize"), MsgBoxStyle.Exclamation)
                             Return False
                         End If
@@ -626,14 +625,16 @@ Partial Public Class UCDatapath
                 xdm.Type = MFDatamap.DMType.Memo
             End If
 
-            ' A null size and an empty size both store 0.
+            ' A null, empty or non-numeric size stores 0.
             If IsDBNull(row(4)) Then
                 xdm.Size = 0
             ElseIf row(4) = "" Then
                 'Empty textfields actually cause m_dtDatamap to write "", can blow up conversion.
                 xdm.Size = 0
-            Else
+            ElseIf IsNumeric(row(4)) Then
                 xdm.Size = CType(row(4), Integer)
+            Else
+                xdm.Size = 0
             End If
 
             If IsDBNull(row(5)) Then

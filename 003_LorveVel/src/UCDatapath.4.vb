@@ -351,7 +351,7 @@ Partial Public Class UCDatapath
 #Region " Add Extension "
 
 	Private Sub BNAddExtension_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BNAddExtension.Click
-		Dim openFileDialog As New OpenFileDialog()
+		Using openFileDialog As New OpenFileDialog()
 		openFileDialog.RestoreDirectory = True
 		openFileDialog.Filter = rm.GetString("FileDlgFilter_exe")
 
@@ -372,6 +372,7 @@ Partial Public Class UCDatapath
 				Globals.MFDMsgBox(strMsg, MsgBoxStyle.OkOnly)
 			End If
 		End If
+		End Using
 	End Sub
 
 #End Region
@@ -398,7 +399,7 @@ Partial Public Class UCDatapath
 	End Sub
 
 	Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnBusRules.Click
-		Dim frm As New FrmBusinessRules
+		Using frm As New FrmBusinessRules
 
 		' Saving first puts the current settings into the selected datapath object before its
 		' rules are edited. If saving fails, the editor is not opened. The rules are written back
@@ -415,6 +416,7 @@ Partial Public Class UCDatapath
 				frm.SaveUC(datapath.BusinessRules)
 			End If
 		End If
+		End Using
 	End Sub
 
 	Private Sub UpdateControlsForScope()
@@ -744,6 +746,9 @@ Partial Public Class UCDatapath
 		Else
 			If Me.CBIMType.SelectedIndex = 1 Then
 				If Me.TBIMX.Text = "" Or Me.TBIMY.Text = "" Or Me.TBIMW.Text = "" Or Me.TBIMH.Text = "" Then
+					Globals.MFDMsgBox(rm.GetString("ValErr_IMRegionRequired"), MsgBoxStyle.OkOnly)
+					Return False
+				ElseIf Not IsNumeric(Me.TBIMX.Text) Or Not IsNumeric(Me.TBIMY.Text) Or Not IsNumeric(Me.TBIMW.Text) Or Not IsNumeric(Me.TBIMH.Text) Then
 					Globals.MFDMsgBox(rm.GetString("ValErr_IMRegionRequired"), MsgBoxStyle.OkOnly)
 					Return False
 				ElseIf CDbl(Me.TBIMX.Text) < 0 Or CDbl(Me.TBIMY.Text) < 0 Or CDbl(Me.TBIMW.Text) < 0 Or CDbl(Me.TBIMH.Text) < 0 Then

@@ -16,6 +16,7 @@ Public Class UCExtensions
         m_form = xform
 
         m_xLookupHash.Clear()
+        lstExtensions.Items.Clear()
 
         Dim x As Integer
         For x = 0 To xform.ExtensionData.Count - 1

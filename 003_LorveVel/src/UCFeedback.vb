@@ -63,6 +63,16 @@ Public Class UCFeedback
         UpdateControls()
     End Sub
 
+    Private Function ToIntOr(ByVal strText As String, ByVal nOld As Integer) As Integer
+        Try
+            Return CType(strText, Integer)
+        Catch ex As InvalidCastException
+            Return nOld
+        Catch ex As OverflowException
+            Return nOld
+        End Try
+    End Function
+
     Private Function ValidateData() As Boolean
         If TBName.Text = "" Then
             MFDMsgBox(rm.GetString("ValErr_NameRequired"), MsgBoxStyle.OkOnly)
@@ -102,13 +112,13 @@ Public Class UCFeedback
         End Select
         xfb.Text = TBText.Text
         xfb.Color = STColor.BackColor.ToArgb()
-        ' CType throws on an empty or non-numeric box; ValidateData checks only the name.
-        xfb.Num = CType(TBNum.Text, Integer)
-        xfb.Duration = CType(TBDuration.Text, Integer)
-        xfb.Interval = CType(TBInterval.Text, Integer)
-        xfb.Frequency = CType(TBFrequency.Text, Integer)
+        ' An empty or non-numeric box keeps the stored value; ValidateData checks only the name.
+        xfb.Num = ToIntOr(TBNum.Text, xfb.Num)
+        xfb.Duration = ToIntOr(TBDuration.Text, xfb.Duration)
+        xfb.Interval = ToIntOr(TBInterval.Text, xfb.Interval)
+        xfb.Frequency = ToIntOr(TBFrequency.Text, xfb.Frequency)
         xfb.TabletDismissable = CBTabletDismissable.Checked
-        xfb.AutoDismiss = CType(TBAutoDismiss.Text, Integer)
+        xfb.AutoDismiss = ToIntOr(TBAutoDismiss.Text, xfb.AutoDismiss)
         xfb.AudioDataName = CBAudioDataName.SelectedItem
         xfb.SpeakAs = CBSpeakAs.SelectedIndex
 

@@ -172,18 +172,28 @@ Public Class UCSubForms
         If lstSubForms.SelectedIndex = -1 Then
             Exit Sub
         End If
-        UpdateSubform(lstSubForms.SelectedIndex)
+        Dim nIndex As Integer = lstSubForms.SelectedIndex
+        If UpdateSubform(nIndex) = True Then
+            LoadSubforms(m_form)
+            lstSubForms.SelectedIndex = nIndex
+        End If
         UpdateDetails()
     End Sub
 
     Private Sub btnUpdateAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdateAll.Click
         Dim nCount As Integer
+        Dim nIndex As Integer = lstSubForms.SelectedIndex
+        Dim bUpdated As Boolean = False
 
         ' After LoadSubforms the list count equals the template count, so each index is a valid
         ' template position.
         For nCount = 0 To lstSubForms.Items.Count - 1
-            UpdateSubform(nCount)
+            If UpdateSubform(nCount) = True Then bUpdated = True
         Next
+        If bUpdated Then
+            LoadSubforms(m_form)
+            lstSubForms.SelectedIndex = nIndex
+        End If
         ' Shown details are refreshed because names, IDs and dates may have changed.
         UpdateDetails()
     End Sub

@@ -80,6 +80,7 @@ Public Class UCTabOrder
             m_aryControlIdx.Add(i)
         Next
         LBControls.EndUpdate()
+        UpdateButtons()
     End Sub
 
     ''' <summary>

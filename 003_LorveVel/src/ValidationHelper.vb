@@ -71,17 +71,22 @@ Public Class ValidationHelper
             Return New TalroVel.MiForms.Validation.Field(xctlCB.Name, "_form.GetFormControlByName(""" & xctlCB.Name & """).Value", "_Form.getValue('" & xctlCB.Name & "')", checkboxFunction, checkboxCalculation, False, "", "", False, "_form.GetFormControlByName(""" & xctlCB.Name & """).HasInk", "_Form.hasInk('" & xctlCB.Name & "')", "", "", "", "", "", "", xctlCB.Name + " (" + xctlCB.Value + ", " + xctlCB.Caption + ")")
         ElseIf TypeOf xctl Is MFInkEdit Then
             hasInkFunction = ""
+            hasInkCalculation = ""
         ElseIf TypeOf xctl Is MFBarcode Then
             hasInkFunction = ""
+            hasInkCalculation = ""
         ElseIf TypeOf xctl Is MFGPS Then
             hasInkFunction = ""
+            hasInkCalculation = ""
         ElseIf TypeOf xctl Is MFGrid Then
             hasInkFunction = ""
+            hasInkCalculation = ""
         ElseIf TypeOf xctl Is MFImageAnnotation Then
             hasImageFunction = "_" & xctl.Name & ".HasImage"
             hasImageCalculation = "_Form.hasImage('" & xctl.Name & "')"
         ElseIf TypeOf xctl Is MFAudioAnnotation Then
             hasInkFunction = ""
+            hasInkCalculation = ""
             hasRecordingsFunction = "_" & xctl.Name & ".HasRecordings"
         End If
 

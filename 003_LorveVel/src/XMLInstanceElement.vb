@@ -305,6 +305,7 @@ Public Class XMLInstanceElement
       If Not _bSimple Then Return ""
       ' ToArray(String) throws InvalidCastException if any option is not a String.
       Dim options As ArrayList = (DirectCast(_xtype, SimpleType)).Options
+      If options Is Nothing Then Return ""
       Return String.Join(";", DirectCast(options.ToArray(Type.GetType("System.String")), String()))
     End Get
   End Property
@@ -456,7 +457,7 @@ Public Class XMLInstanceElement
       If nSeqNum = 0 Then
         XMLInstanceTree.GetXpathCount(strParentPath, Name, nSeqNum, nNodeSeq)
       Else
-        nNodeSeq = xparent.CountActiveChildrenByName(Name) + 1
+        nNodeSeq = xparent.CountActiveChildrenByName(ID) + 1
       End If
       SequenceNumber() = nSeqNum
       ' Simple content is the parent's own text, so it shares the parent's path.
@@ -926,13 +927,13 @@ Public Class XMLInstanceElement
     Dim strSeparator As String
     strSeparator = "/"
     ' For example, "/<0001>order/<0003>item[2]" becomes "/order/item_2" and then "order_item_2".
-    ' "/<0001>order/@id" becomes "/order//id", then "/order/id", then "order_id".
+    ' "/<0001>order/@id" becomes "/order/@id", then "/order/id", then "order_id".
     strXPath = System.Text.RegularExpressions.Regex.Replace(_strXPath, "\[", "_") 'convert to first underscore for next statement
     'This line takes out the <0001> node number holders
     strXPath = System.Text.RegularExpressions.Regex.Replace(strXPath, "(<\d+>|\])", "")
     'This line converts the leading remaining / or // leading chars of the xpath in to a 
     'xpath separator /
-    strXPath = System.Text.RegularExpressions.Regex.Replace(strXPath, "@|//+", "/")
+    strXPath = System.Text.RegularExpressions.Regex.Replace(strXPath, "/*@|//+", "/")
     strFldarr = strXPath.Split(strSeparator.ToCharArray())
     If strFldarr.Length > 1 Then
       ' A single-level path "/order" splits into an empty string and "order", which gives
@@ -1040,12 +1041,13 @@ Public Class XMLInstanceElement
       While (strSeq.Length < 4)
         strSeq = "0" + strSeq
       End While
-      XPath = XPath.Replace(("<" + str + ">"), ("<" + strSeq + ">"))
+      Dim nPos As Integer = XPath.LastIndexOf("<")
+      XPath = XPath.Substring(0, nPos) + "<" + strSeq + XPath.Substring(nPos + 5)
     Else
       ' Deeper elements take the path prefix from TrueParent, whose path must already be fixed.
       ' The prefix length is taken from that updated path, which relies on the four-digit width
       ' leaving the length unchanged.
-      XPath = XPath.Replace(XPath.Substring(0, _xTrueParent.XPath.Length), _xTrueParent.XPath)
+      XPath = _xTrueParent.XPath & XPath.Substring(_xTrueParent.XPath.Length)
     End If
     Dim c As XMLInstanceElement
     ' Children are fixed after their parent, which the prefix step above depends on.

@@ -694,15 +694,15 @@ Public Class XMLSchemaFormBuilder
                     Exit For
                 End If
             Next
-            ' The lexicon and the control's custom lexicon setting are assigned only when no
-            ' lexicon of this name exists yet.
+            ' The control's custom lexicon setting is always assigned. The lexicon is added only
+            ' when no lexicon of this name exists yet.
+            ctg.Lexicon = MFCTextGroup.CTextFieldLexicon.Custom
+            ctg.CustomLexicon = xlex.Name
             If Not bDoesLexiconExist Then
                 xlex.Wordlist = strPattern
                 ' replace digit and alpha symbols with regex equivalents
                 xlex.Wordlist = xlex.Wordlist.Replace("\d", "[0-9]")
                 xlex.Wordlist = xlex.Wordlist.Replace("\a", "[A-Z]")
-                ctg.Lexicon = MFCTextGroup.CTextFieldLexicon.Custom
-                ctg.CustomLexicon = xlex.Name
                 ' add to form collection. Note: DE should offer opportunity to save this Lexicon in a file
                 _xFV.Form.CustomLexica.Add(xlex)
             End If

@@ -226,8 +226,7 @@ Public Class XMLSchemaScriptGenerator
             Dim xst As TalroVel.MiForms.Schema.SimpleType = xie.SchemaElement.Type
 
             Dim tmp As String = ""
-            ' Blocks are emitted in this order for each field. MinLength and MaxLength are not
-            ' part of it.
+            ' Blocks are emitted in this order for each field.
             tmp += AddFixedScript(xct)
             tmp += AddOptionsScript(xct.Name, xst.Options)
             tmp += AddPatternsScript(xct.Name, xst.Patterns)
@@ -236,6 +235,8 @@ Public Class XMLSchemaScriptGenerator
             tmp += AddMaxInclusiveScript(xct.Name, xst.MaxInclusiveSpecified, xst.MaxInclusive)
             tmp += AddMaxExclusiveScript(xct.Name, xst.MaxExclusiveSpecified, xst.MaxExclusive)
             tmp += AddLengthScript(xct.Name, xst.LengthSpecified, xst.Length)
+            tmp += AddMinLengthScript(xct.Name, xst.MinLengthSpecified, xst.MinLength)
+            tmp += AddMaxLengthScript(xct.Name, xst.MaxLengthSpecified, xst.MaxLength)
             If tmp <> "" Then
                 '  Remove the last crlf
                 tmp = tmp.Substring(0, tmp.LastIndexOf(ControlChars.CrLf))
@@ -296,18 +297,16 @@ Public Class XMLSchemaScriptGenerator
                 ' Drops the trailing comma, so strCL is a field list such as "A,B".
                 strCL = strCL.Substring(0, strCL.Length - 1)
                 strScript += "e.ForceAllValidations) Then" & ControlChars.CrLf
-                strScript += "        If "
+                strScript += "        If ("
                 For Each xct As MFFormControl In xal
-                    ' Xor chains left to right. With two fields this passes only when exactly
-                    ' one is filled, so both empty fails too. With three or more it passes
-                    ' whenever an odd number are filled. Example: A filled, B empty gives True
-                    ' Xor False = True.
-                    strScript += "_" & xct.Name & ".Value <> """" Xor "
+                    ' Each filled field adds one (CInt(True) is -1), and the check passes only
+                    ' when exactly one field is filled, so all empty fails too.
+                    strScript += "-CInt(_" & xct.Name & ".Value <> """") + "
                 Next
-                ' This cuts the trailing "Xor " (four characters) and keeps the space before
-                ' "Then", giving `_A.Value <> "" Xor _B.Value <> "" Then`.
-                strScript = strScript.Substring(0, strScript.Length - 4)
-                strScript += "Then" & ControlChars.CrLf
+                ' This cuts the trailing "+ " (two characters) and keeps the space before
+                ' the closing bracket, giving `(-CInt(_A.Value <> "") + -CInt(_B.Value <> "") ) = 1 Then`.
+                strScript = strScript.Substring(0, strScript.Length - 2)
+                strScript += ") = 1 Then" & ControlChars.CrLf
                 strScript += "          bResult = True" & ControlChars.CrLf
                 strScript += "        Else" & ControlChars.CrLf
                 strScript += "          bResult = False" & ControlChars.CrLf

@@ -67,7 +67,7 @@ Public Class FrmShapeLister
             If (oShape.ID = oSW.ShapeID) Then Exit For
         Next
 
-        If oShape IsNot Nothing Then
+        If oShape IsNot Nothing AndAlso oShape.ID = oSW.ShapeID Then
             PropertyGrid1.SelectedObject = oShape
             ' Rendering is paused while the selection is replaced, then one Render call repaints.
             PDCtl.EnableRendering = False

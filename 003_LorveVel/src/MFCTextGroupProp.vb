@@ -643,8 +643,9 @@ Public Class MFCTextGroupProp
     End Sub
 
     ''' <summary>
-    ''' Each file line counts as one position here, and the chosen menu item's Index picks the line
-    ''' at that position. strLine is left as Nothing when the file has fewer lines than that.
+    ''' Each file line with a name before its first tab counts as one position here, as in the
+    ''' menu, and the chosen menu item's Index picks the line at that position. strLine is left
+    ''' as Nothing when the file has fewer such lines than that.
     ''' </summary>
     Private Sub TemplateContextMenu_ChoiceMade(ByVal source As Object, ByVal e As System.EventArgs)
         Dim strLine As String = ""
@@ -660,7 +661,7 @@ Public Class MFCTextGroupProp
             strLine = fileReader.ReadLine
             If strLine Is Nothing Then
                 fDone = True
-            Else
+            ElseIf strLine.IndexOf(ControlChars.Tab) > 0 Then
                 If tabIdx = menuItem.Index Then
                     fDone = True
                 Else

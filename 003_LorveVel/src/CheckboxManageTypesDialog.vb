@@ -27,10 +27,13 @@ Public Class CheckboxManageTypesDialog
         Do While Not strType Is Nothing
             Dim intIndex As Integer
             intIndex = strType.IndexOf(Chr(9))
-            ' A line with no tab, or one starting with a tab, gets no list entry.
+            ' A line with no tab, or one starting with a tab, is listed as it stands, so LBTypes
+            ' positions match m_xTypeList for every line.
             If (intIndex > 0) Then
                 strName = strType.Substring(0, intIndex)
                 Me.LBTypes.Items.Add(strName)
+            Else
+                Me.LBTypes.Items.Add(strType)
             End If
             ' The whole line is kept so saving writes each geometry back unchanged.
             m_xTypeList.Add(strType)

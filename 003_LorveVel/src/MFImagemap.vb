@@ -248,16 +248,16 @@ Public Class MFImagemap
 			If m_nType = IMType.Region Then
 				' Region attributes:
 				' * X [Single, required if TYPE=REGION, in Inches] 
-				xfile.WriteAttributeString("X", m_fX)
+				xfile.WriteAttributeString("X", m_fX.ToString(System.Globalization.CultureInfo.InvariantCulture))
 
 				' * Y [Single, required if TYPE=REGION, in Inches] 
-				xfile.WriteAttributeString("Y", m_fY)
+				xfile.WriteAttributeString("Y", m_fY.ToString(System.Globalization.CultureInfo.InvariantCulture))
 
 				' * HEIGHT [Single, required if TYPE=REGION, in Inches] 
-				xfile.WriteAttributeString("HEIGHT", m_fH)
+				xfile.WriteAttributeString("HEIGHT", m_fH.ToString(System.Globalization.CultureInfo.InvariantCulture))
 
 				' * WIDTH [Single, required if TYPE=REGION, in Inches] 
-				xfile.WriteAttributeString("WIDTH", m_fW)
+				xfile.WriteAttributeString("WIDTH", m_fW.ToString(System.Globalization.CultureInfo.InvariantCulture))
 
 			End If
 		Else
@@ -284,7 +284,7 @@ Public Class MFImagemap
 		End Select
 
 		' * RESOLUTION [Integer, optional] 
-		xfile.WriteAttributeString("RESOLUTION", CType(m_nResolution, Single) / 2.54)
+		xfile.WriteAttributeString("RESOLUTION", (CType(m_nResolution, Single) / 2.54).ToString(System.Globalization.CultureInfo.InvariantCulture))
 
 		' * COLORDEPTH [Integer, optional] 
 		xfile.WriteAttributeString("COLORDEPTH", m_nColorDepth)

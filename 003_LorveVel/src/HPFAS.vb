@@ -341,7 +341,7 @@ Public Class HPFAS
         xfs.Read(bytesToWrite, 0, nLen)
         xfs.Close()
         Try
-            xfs = IO.File.Open(xfilename, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
+            xfs = IO.File.Open(xfilename, IO.FileMode.Create, IO.FileAccess.Write)
         Catch ex As Exception
             Exit Sub
         End Try

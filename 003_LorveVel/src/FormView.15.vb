@@ -59,7 +59,7 @@ Partial Public Class FormView
             ' The folder is remembered even if the file is rejected below.
             RegMgr.WriteDir("OpenXMLSchema", LongName)
 
-            If Not LongName.EndsWith(".xsd") Then
+            If Not LongName.EndsWith(".xsd", StringComparison.OrdinalIgnoreCase) Then
                 Globals.MFDMsgBox(Globals.rm.GetString("NonXSDdoc"), MsgBoxStyle.Exclamation, Globals.rm.GetString("NonXSDdocTitle"))
                 Exit Sub
             End If
@@ -466,7 +466,7 @@ Partial Public Class FormView
                     Exit Sub
                 End If
                 ' This extension check is reached only when the form already has an XFD palette.
-                If Not myDlg.FileName.EndsWith(".xfd") Then
+                If Not myDlg.FileName.EndsWith(".xfd", StringComparison.OrdinalIgnoreCase) Then
                     MFDMsgBox(rm.GetString("NonXFDfileMsg"), MsgBoxStyle.Exclamation, rm.GetString("NonXFDfileMsgTitle"))
                     Exit Sub
                 End If

@@ -304,6 +304,8 @@ Public Class DocumentTests
             Assert.Equal("s3cret", xform.FormLock.Password)
             Assert.True(fv.Dirty)
             Assert.StartsWith("Survey 2", fv.Text)
+            ' The new size is applied page by page; the page shown again keeps filling the view.
+            Assert.Equal(DockStyle.Fill, fv.PDCtl.Dock)
 
             OnDialog(Of MFFormProp)(Sub(dlg)
                                         dlg.TBName.Text = "Dropped"

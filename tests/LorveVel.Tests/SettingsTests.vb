@@ -376,9 +376,9 @@ Public Class SettingsTests
             Assert.Equal({1, 2}, {a.Row, b.Row})
             Assert.True(b.Column > a.Column)
 
-            ' Two lines of rich text become two plain texts in their place.
+            ' Two lines of rich text, one with mixed fonts, become two plain texts in their place.
             OnDialog(Of FrmRichText)(Sub(dlg)
-                                         dlg.SpellCheckRichText1.Text = "First line" & vbLf & "Second line"
+                                         dlg.SpellCheckRichText1.Rtf = "{\rtf1 First line\par Second {\b bold}\par}"
                                          dlg.BtnOK.PerformClick()
                                      End Sub)
             mf.SetMode(FormView.FPMode.AddRichText)
@@ -386,7 +386,7 @@ Public Class SettingsTests
             Dim n As Integer = ShapeCount(fv)
             ClickMenu(mf, "Edit", "Convert Rich Text to Plain Text")
             Dim texts = Enumerable.Range(1, ShapeCount(fv)).Select(Function(i) fv.PDCtl.ActivePage.Shapes.Item(i)).Where(Function(shp) shp.Type = POLARDRAW20Lib.polShapeType.polShapeText).Select(Function(shp) shp.Text.Plain).ToArray()
-            Assert.Equal({"First line", "Second line"}, texts)
+            Assert.Equal({"First line", "Second bold"}, texts)
             Assert.Equal(n + 1, ShapeCount(fv))
         End Using
     End Sub

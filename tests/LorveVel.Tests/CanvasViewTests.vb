@@ -327,6 +327,13 @@ Public Class CanvasViewTests
             Assert.Equal({ctls(2), ctls(0), ctls(1)}, Fields(fv, 0))
             Assert.Equal({"Field_3", "Field", "Weight"}, fv.FieldList.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(x) x.Text).ToArray())
             Assert.EndsWith(" *", fv.Text)
+
+            ' On an edit-locked page no label edit starts, and Delete keeps its shortcut.
+            fv.Form.FormLock.IsLocked = True
+            CType(fv.Form.Pages(0), MFFormPage).FormLock_LockEdit = True
+            fv.FieldList.Nodes(0).Nodes(0).BeginEdit()
+            Application.DoEvents()
+            Assert.Equal(Shortcut.Del, mf.MnuItmEditDelete.Shortcut)
         End Using
     End Sub
 

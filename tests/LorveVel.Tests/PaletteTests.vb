@@ -271,7 +271,9 @@ Public Class PaletteTests
         Using mf As MainForm = StartDesigner()
             Dim fv As FormView = NewForm(mf)
             Dim forms As TreeNode() = Nothing
-            OnFileDialog(WriteFile("study.xml", Odm))
+            ' Yes answers the question, asked further down, whether to replace the palette.
+            OnMessageBox(DialogResult.Yes)
+            OnFileDialog(WriteFile("study.XML", Odm))
             OnDialog(Of CDISC_DataPalette.ODMtree)(Sub(t)
                                                       Dim tv As TreeView = t.Controls.OfType(Of TreeView)().Single()
                                                       forms = {Find(tv.Nodes, "Form: Adverse events (F_AE)"), Find(tv.Nodes, "Form: Vitals (F_VITALS)")}
@@ -292,6 +294,11 @@ Public Class PaletteTests
             Assert.Equal("SE_BASE", hidden("StudyEventOID"))
             Assert.Equal("v1", hidden("MetaDataVersionOID"))
             Assert.True(Fields(fv).All(Function(c) TypeOf c Is MFHidden))
+
+            ' Agreeing to replace it, then cancelling the file choice, keeps the palette.
+            OnCommon(Of OpenFileDialog)(Sub(o) Application.OpenForms.Cast(Of Form)().First(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible).DialogResult = DialogResult.Cancel, False)
+            ClickMenu(mf, "Data Palettes", "Add Data Palette", "CDISC ODM")
+            Assert.Same(d.DataPalette, fv.Form.DataPalettes.Single())
         End Using
     End Sub
 
@@ -435,6 +442,11 @@ Public Class PaletteTests
             d.rbServer.Checked = True
             Assert.True(d.tbFilename.Enabled)
             Assert.Equal({"True", "/tmp/claim.xml", "1"}, {CStr(d.DataPalette.AutoExport), d.DataPalette.ExportFilename, CStr(d.DataPalette.Scope)})
+            ' Browsing for a folder keeps the file name.
+            d.tbFilename.Text = "/claim.xml"
+            OnCommon(Of FolderBrowserDialog)(Sub(f) f.SelectedPath = Work)
+            d.btnBrowseDirs.PerformClick()
+            Assert.Equal(Path.Combine(Work, "claim.xml"), d.DataPalette.ExportFilename)
         End Using
     End Sub
 

@@ -30,6 +30,8 @@ Public Class ImportTests
         "<Paragraph text-align=""left""><Span>Thank </Span><Span font-weight=""bold"">you</Span></Paragraph></CSRichText></Entity></Entity>" &
         "</Page><Page><Name>Back</Name><Width>215900</Width><Height>279400</Height>" &
         "<Entity type=""Entry"" name=""MFDL_Total""><Pos x=""25400"" y=""25400"" width=""50800"" height=""12700""/><tf:object type=""Image Zone"" id=""MFDL_Total""/></Entity>" &
+        "<Entity type=""Text""><Pos x=""25400"" y=""50800"" width=""127000"" height=""12700""/><CSRichText font-family=""Arial"" font-size=""4233"">" &
+        "<Paragraph text-align=""left""><Span font-weight=""normal"" font-style=""normal"">Plain </Span><Span font-weight=""normal"" font-style=""normal"">text</Span></Paragraph></CSRichText></Entity>" &
         "</Page></Form>"
 
     <Fact>
@@ -80,6 +82,12 @@ Public Class ImportTests
             Assert.Equal({"5760x720"}, box(1440, 2880))
             Assert.Equal({"2880x1440"}, box(1440, 14400))
             Assert.Equal({"1440x720"}, box(8640, 1440))
+
+            ' Spans marked normal are neither bold nor italic.
+            fv.GotoPage(1, False)
+            Dim rtf As String = fv.PDCtl.ActivePage.Shapes.Item(fv.PDCtl.ActivePage.Shapes.Count).Text.RTFText
+            Assert.Contains("Plain text", rtf)
+            Assert.DoesNotMatch("\\[bi](?![a-z])(?!0)", rtf)
         End Using
     End Sub
 

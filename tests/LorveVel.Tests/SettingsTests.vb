@@ -105,26 +105,33 @@ Public Class SettingsTests
     Public Sub RichTextEditorColoursTextAndReplacesAMisspeltWordWithASuggestion()
         Using mf As MainForm = StartDesigner()
             Dim fv As FormView = NewForm(mf)
-            Dim suggestions As New List(Of String), strEdited As String = ""
+            Dim suggestions As New List(Of String), strEdited As String = "", strAtEnd As String = ""
             OnDialog(Of FrmRichText)(Sub(dlg)
                                          Dim rt = dlg.SpellCheckRichText1
+                                         ' Right-clicks the word at nChar and picks "spelling".
+                                         Dim pick = Function(nChar As Integer) As String
+                                                        Mouse(rt, "OnMouseUp", MouseButtons.Right, rt.GetPositionFromCharIndex(nChar) + New Size(2, 2))
+                                                        Dim items = dlg.CMBISpellSuggestions.Items.OfType(Of TD.SandBar.MenuButtonItem)().ToList()
+                                                        suggestions.AddRange(items.Select(Function(x) x.Text))
+                                                        Dim mi = CType(GetType(TD.SandBar.ToolbarItemBase).GetField("Item", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(items.First(Function(x) x.Text = "spelling")), ToolStripItem)
+                                                        mi.PerformClick()
+                                                        Return rt.Text
+                                                    End Function
+                                         ' The last word is replaced without the space after it.
+                                         rt.Text = "A test speling "
+                                         strAtEnd = pick(9)
                                          rt.Text = "A speling test"
                                          rt.SelectAll()
                                          Dim picker As Control = CType(dlg.CPIColor, TD.SandBar.ControlContainerItem).ContainedControl
                                          picker.GetType().GetMethod("Choose", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(picker, {Color.Red})
-                                         Dim pt As Point = rt.GetPositionFromCharIndex(4)
-                                         Mouse(rt, "OnMouseUp", MouseButtons.Right, pt + New Size(2, 2))
-                                         Dim items = dlg.CMBISpellSuggestions.Items.OfType(Of TD.SandBar.MenuButtonItem)().ToList()
-                                         suggestions.AddRange(items.Select(Function(x) x.Text))
-                                         Dim mi = CType(GetType(TD.SandBar.ToolbarItemBase).GetField("Item", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(items.First(Function(x) x.Text = "spelling")), ToolStripItem)
-                                         mi.PerformClick()
-                                         strEdited = rt.Text
+                                         strEdited = pick(4)
                                          dlg.BtnOK.PerformClick()
                                      End Sub)
             mf.SetMode(FormView.FPMode.AddRichText)
             Drag(fv, 300, 200, 450, 260)
             Assert.Contains("spelling", suggestions)
             Assert.Equal("A spelling test", strEdited)
+            Assert.Equal("A test spelling ", strAtEnd)
             Dim strRtf As String = fv.PDCtl.ActivePage.Shapes.Item(ShapeCount(fv)).Text.RTFText
             Assert.Contains("spelling", strRtf)
             Assert.Contains("\red255\green0\blue0", strRtf)

@@ -146,6 +146,12 @@ Public Class ExportTests
             Next
         Next
         Assert.Contains(">Last name</text>", Text.Encoding.UTF8.GetString(Convert.FromBase64String(pages(0).SelectSingleNode("BACKGROUND_VECTOR_IMAGE").InnerText)))
+        ' The shapes are in the SVG namespace, as the svg element is.
+        Dim svgDoc As New XmlDocument()
+        svgDoc.LoadXml(Text.Encoding.UTF8.GetString(Convert.FromBase64String(pages(0).SelectSingleNode("BACKGROUND_VECTOR_IMAGE").InnerText)))
+        Dim ns As New XmlNamespaceManager(svgDoc.NameTable)
+        ns.AddNamespace("s", "http://www.w3.org/2000/svg")
+        Assert.NotEqual(0, svgDoc.SelectNodes("//s:text", ns).Count)
         ' The WPF variant writes the same pages and fields.
         Dim wpf As New XmlDocument()
         wpf.Load(strWpf)

@@ -341,6 +341,18 @@ Public Class RulesScriptTests
                     ed.Document.Text = ed.Document.Text.Replace("Undefined", "1")
                     miCompile.PerformClick()
                     log.Add("clean " & lv.Items.Count)
+
+                    ' With the class renamed no stub can be placed, and the text is left as it is.
+                    ed.Document.Text = ed.Document.Text.Replace("FormBehavior_", "MyForm_")
+                    Dim strRenamed = ed.Document.Text
+                    tree.SelectedNode = Nodes(tree.Nodes).First(Function(n) n.Text = "BeforeSave")
+                    Try
+                        Raise(tree, "OnDoubleClick", EventArgs.Empty)
+                        log.Add("renamed " & (ed.Document.Text = strRenamed))
+                    Catch ex As TargetInvocationException
+                        log.Add("renamed " & ex.InnerException.Message)
+                    End Try
+                    ed.Document.Text = ed.Document.Text.Replace("MyForm_", "FormBehavior_")
                     dlg.Close()
                 End Sub)
             ClickMenu(mf, "Form", "Edit Script")
@@ -351,7 +363,7 @@ Public Class RulesScriptTests
                                                  dlg.Close()
                                              End Sub)
             ClickMenu(mf, "Form", "Edit Script")
-            Assert.Equal({"marked False", "marked True", "stubs 1", "at body True", "error True True", "goes True", "clean 0", "reopened True False"}, log)
+            Assert.Equal({"marked False", "marked True", "stubs 1", "at body True", "error True True", "goes True", "clean 0", "renamed True", "reopened True False"}, log)
             Assert.Contains("Public Sub Form_AfterOpen(ByVal e As AfterOpenEventArgs)" & vbCrLf & "        Dim n As Integer = 1", fv.Form.Script.Source)
             Assert.True(fv.Dirty)
         End Using

@@ -42,11 +42,11 @@ Public Class MFScriptProject
     ''' </summary>
     Public Sub LoadData(ByVal filename As String)
         Try
-            Dim f As New IO.FileStream(filename, IO.FileMode.Open, IO.FileAccess.Read)
-            Dim iSize As Integer = f.Length
-            ReDim m_bData(iSize - 1)
-            f.Read(m_bData, 0, iSize)
-            f.Close()
+            Using f As New IO.FileStream(filename, IO.FileMode.Open, IO.FileAccess.Read)
+                Dim iSize As Integer = f.Length
+                ReDim m_bData(iSize - 1)
+                f.Read(m_bData, 0, iSize)
+            End Using
         Catch
         End Try
     End Sub

@@ -436,7 +436,8 @@ Partial Public Class FormView
                 m_PrintDoc.PrinterSettings.ToPage = page
                 ' Each page is printed as its own job to its own temp .eps file. FromPage, ToPage
                 ' and _PrintPageList all hold this one 1-based page number.
-                Dim zfile As String = System.IO.Path.GetTempFileName & ".eps"
+                Dim ztmp As String = System.IO.Path.GetTempFileName
+                Dim zfile As String = ztmp & ".eps"
                 If info Is Nothing Then m_PrintDoc.PrinterSettings.PrintFileName = zfile Else info.SetValue(m_PrintDoc.PrinterSettings, zfile) ' Mono has no outputPort
                 _PrintPageList = New ArrayList
                 _PrintPageList.Add(page)
@@ -449,6 +450,7 @@ Partial Public Class FormView
                 Dim EPSBytes(lng - 1) As Byte
                 Dim czz As Integer = EPSfs.Read(EPSBytes, 0, lng)
                 EPSfs.Close()
+                System.IO.File.Delete(ztmp)
                 xpage.EPSData = EPSBytes
             Next
             _PrintPageList = Nothing

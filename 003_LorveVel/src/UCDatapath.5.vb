@@ -32,10 +32,12 @@ Partial Public Class UCDatapath
         im.Page = CBIMPage.SelectedIndex + 1
         im.MiField = CStr(CBIMMiField.SelectedItem)
         im.CustField = TBIMCustField.Text
-        im.X = CSng(TBIMX.Text)
-        im.Y = CSng(TBIMY.Text)
-        im.W = CSng(TBIMW.Text)
-        im.H = CSng(TBIMH.Text)
+        ' Validation checks the region only for the region type, so for other types a box that is
+        ' not numeric keeps the stored value.
+        If IsNumeric(TBIMX.Text) Then im.X = CSng(TBIMX.Text)
+        If IsNumeric(TBIMY.Text) Then im.Y = CSng(TBIMY.Text)
+        If IsNumeric(TBIMW.Text) Then im.W = CSng(TBIMW.Text)
+        If IsNumeric(TBIMH.Text) Then im.H = CSng(TBIMH.Text)
 
         ' The list is rebuilt because CustField is the displayed text and may have changed. The
         ' flag stops the reselection below from starting another save.

@@ -242,6 +242,34 @@ Public Class CanvasFieldTests
             Assert.Equal(Enumerable.Repeat(strBox, n), boxes())
             ClickMenu(mf, "Edit", "Redo")
             Assert.Equal(Enumerable.Repeat(strBox, n + 1), boxes())
+
+            ' Feedback (on a 4.x form): the only entry deletes, the next one added takes a new name,
+            ' and an entry moved up keeps its own name. An empty row gap is refused with a message.
+            fv.Form.SystemVersion = MFForm.SystemVersions.Version4_x
+            Dim msgs As New List(Of String)
+            OnDialog(Of MFCheckboxGroupProp)(Sub(d)
+                                                 d.TabControl1.SelectedTab = d.TPFeedback
+                                                 With d.UcFeedback1
+                                                     .BtnAddNew.PerformClick()
+                                                     OnMessageBox(DialogResult.Yes)
+                                                     .BtnDelete.PerformClick()
+                                                     .BtnAddNew.PerformClick()
+                                                     .TBName.Text = "Alarm"
+                                                     .BtnAddNew.PerformClick()
+                                                     .LBFeedback.SelectedIndex = 1
+                                                     .BtnUp.PerformClick()
+                                                 End With
+                                                 Dim strGap As String = d.tbRowsGap.Text
+                                                 d.tbRowsGap.Text = ""
+                                                 OnMessageBox(DialogResult.OK, msgs)
+                                                 d.BtnOK.PerformClick()
+                                                 d.tbRowsGap.Text = strGap
+                                                 d.BtnOK.PerformClick()
+                                             End Sub)
+            DoubleClickFreeform(fv, pt.X, pt.Y)
+            Assert.Equal(1, msgs.Count)
+            Dim fbs As ArrayList = CType(fv.Form.Pages(0).ControlList, ArrayList).Cast(Of MFFormControl)().Last().Feedback
+            Assert.Equal({"Feedback 2", "Alarm"}, fbs.Cast(Of MFFeedback)().Select(Function(f) f.Name).ToArray())
         End Using
     End Sub
 

@@ -11,7 +11,7 @@ Public Class PaletteTests
         "<xs:element name=""age""><xs:simpleType><xs:restriction base=""xs:integer""><xs:minInclusive value=""0""/><xs:maxInclusive value=""120""/></xs:restriction></xs:simpleType></xs:element>" &
         "<xs:element name=""sex""><xs:simpleType><xs:restriction base=""xs:string""><xs:enumeration value=""F""/><xs:enumeration value=""M""/></xs:restriction></xs:simpleType></xs:element>" &
         "<xs:sequence minOccurs=""0""><xs:element name=""phone"" maxOccurs=""3""><xs:simpleType><xs:restriction base=""xs:string""><xs:pattern value=""[0-9]{3}-[0-9]{4}""/></xs:restriction></xs:simpleType></xs:element></xs:sequence>" &
-        "<xs:choice><xs:element name=""email"" type=""xs:string""/><xs:element name=""fax"" type=""xs:string""/></xs:choice>" &
+        "<xs:choice><xs:element name=""email"" type=""xs:string""/><xs:element name=""fax""><xs:simpleType><xs:restriction base=""xs:string""><xs:minLength value=""2""/></xs:restriction></xs:simpleType></xs:element></xs:choice>" &
         "</xs:sequence><xs:attribute name=""version"" type=""xs:string"" fixed=""1""/></xs:complexType></xs:element>" &
         "<xs:element name=""note"" type=""xs:string""/></xs:schema>"
 
@@ -152,6 +152,14 @@ Public Class PaletteTests
             Assert.DoesNotContain("Add instance", Entries(it.CMBIElementAction))
             Choose(it.CMBIElementAction, "Remove instance")
             Assert.Equal(2, seq.Nodes.Count)
+            ' The optional sequence, its only instance, is kept inactive when removed and added back.
+            RightClick(tv, seq)
+            Choose(it.CMBIElementAction, "Remove instance")
+            Assert.Same(seq, tv.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "<sequence>"))
+            Assert.False(DirectCast(seq.Tag, XMLInstanceElement).Active)
+            RightClick(tv, seq)
+            Choose(it.CMBIElementAction, "Add instance")
+            Assert.True(DirectCast(seq.Tag, XMLInstanceElement).Active)
             Dim age As TreeNode = Find(tv.Nodes, "age")
             RightClick(tv, age)
             Assert.StartsWith("Picklist", Entries(it.CMBIElementAction)(1))
@@ -163,6 +171,7 @@ Public Class PaletteTests
             Pump()
             Dim ctls = Fields(fv).ToDictionary(Function(c) c.XPath, Function(c) c.GetType().Name)
             Assert.Equal("MFHidden", ctls("/<0001>visit/@version"))
+            Assert.Equal("visit_version", Fields(fv).Single(Function(c) c.XPath = "/<0001>visit/@version").Name)
             Assert.Equal("MFCTextGroup", ctls("/<0001>visit/<0002>age"))
             Assert.Equal("MFCheckboxGroup", ctls("/<0001>visit/<0003>sex"))
             Assert.Equal("MFCTextGroup", ctls("/<0001>visit/<0005>phone[2]"))
@@ -173,6 +182,7 @@ Public Class PaletteTests
             Assert.Contains("_visit_age.Value <= 120", strScript)
             Assert.Contains("(_visit_sex.Value = ""F"") Or (_visit_sex.Value = ""M"")", strScript)
             Assert.Contains("[0-9]{3}-[0-9]{4}", strScript)
+            Assert.Contains("_visit_fax.Value.Length >= 2", strScript)
             Assert.Equal("visit", fv.Form.XMLRootElement)
 
             ' Form > Edit XML Schema reopens the form's own tree.

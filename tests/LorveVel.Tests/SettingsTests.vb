@@ -43,7 +43,7 @@ Public Class SettingsTests
                                                  dlg.CBCTGeometry.SelectedItem = "Large"
                                                  dlg.CBCTStyle.SelectedIndex = 1
                                                  OnDialog(Of GenericTBPrompt)(Sub(p)
-                                                                                  p.TBPrompt.Text = "Wide lines"
+                                                                                  p.TBPrompt.Text = "Größe"
                                                                                   p.BtnOK.PerformClick()
                                                                               End Sub)
                                                  dlg.BtnSave.PerformClick()
@@ -56,10 +56,10 @@ Public Class SettingsTests
                                                  dlg.BtnOK.PerformClick()
                                              End Sub)
                 ClickMenu(mf, "Tools", "Drawing Preferences")
-                Assert.Contains("<StyleName>Wide lines</StyleName>", strSaved)
+                Assert.Contains("<StyleName>Größe</StyleName>", strSaved)
                 Assert.Equal("2.50", strLoaded)
                 Assert.Equal(2.5F, fv.Form.DPrefs.LineWidth)
-                Assert.DoesNotContain("Wide lines", strAfterDelete)
+                Assert.DoesNotContain("Größe", strAfterDelete)
                 Assert.Equal(0, Globals.dstyles.Count)
 
                 ' A new rectangle and a new text field take the preferences.

@@ -107,13 +107,23 @@ Public Class ExportTests
         File.Delete(strFile)
         Dim strWpf As String = Path.Combine(Dir, "export-wpf.mft")
         File.Delete(strWpf)
+        Dim strDe As String = Path.Combine(Dir, "export-de.mft")
         WithBackgroundResolutions("72,150", Sub()
                                                 Using mf As MainForm = StartDesigner()
-                                                    BuildForm(mf)
+                                                    Dim fv As FormView = BuildForm(mf)
                                                     OnSaveDialog(strFile)
                                                     ClickMenu(mf, "File", "Export", "MFT Template")
                                                     OnSaveDialog(strWpf)
                                                     ClickMenu(mf, "File", "Export", "WPF MFT Template")
+                                                    ' A number field exported where the decimal separator is a comma.
+                                                    fv.AddCTextGroup(1000, 9000, New MFCTextGroup With {.Name = "Amount", .Template = "NNN.NN", .TreatAsNumber = True, .SizeX = 400, .SizeY = 400}, True)
+                                                    Dim ci As Globalization.CultureInfo = Globalization.CultureInfo.CurrentCulture
+                                                    Globalization.CultureInfo.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                                                    Try
+                                                        Assert.True(fv.ExportMFForm(strDe, False))
+                                                    Finally
+                                                        Globalization.CultureInfo.CurrentCulture = ci
+                                                    End Try
                                                 End Using
                                             End Sub)
         Assert.Equal(AscW("<"c), CInt(File.ReadAllBytes(strFile)(0))) ' UTF-8 with no BOM
@@ -156,6 +166,10 @@ Public Class ExportTests
         Dim wpf As New XmlDocument()
         wpf.Load(strWpf)
         Assert.Equal(pages.Cast(Of XmlNode).Select(AddressOf Names), wpf.DocumentElement.SelectNodes("PAGE").Cast(Of XmlNode).Select(AddressOf Names))
+        Dim de As New XmlDocument()
+        de.Load(strDe)
+        Dim amount As XmlElement = de.SelectSingleNode("//CTEXT_GROUP[@NAME='Amount']")
+        Assert.Equal("NUMERIC 2", amount.GetAttribute("FORMATTYPE") & " " & amount.GetAttribute("DECPLACES"))
     End Sub
 
     ' An Anoto range without pad data writes its pattern maps but no pad file.

@@ -363,6 +363,16 @@ Public Class CanvasViewTests
             Assert.Equal(listed, back)
             ' Top to bottom: the last field placed stands highest.
             Assert.Equal({ctls(2), ctls(1), ctls(0)}, Fields(fv, 0))
+
+            ' With a field locked in its place, Sort by Position is off from the start.
+            ctls(0).FormLock_LockTabOrder = True
+            Dim bSortable As Boolean = True
+            OnDialog(Of TabOrder)(Sub(d)
+                                      bSortable = d.UcTabOrder1.BtnSortByPosition.Enabled
+                                      d.BtnCancel.PerformClick()
+                                  End Sub)
+            ClickMenu(mf, "Form", "Tab Order")
+            Assert.False(bSortable)
         End Using
     End Sub
 

@@ -70,29 +70,29 @@ Public Class MFGPS
 		' position below is read from that shape.
 		pdShape = xpd.ActivePage.Shapes.ItemFromID(m_nShapeID)
 		
-		Dim nLeftMM As Integer = pdShape.Left
-		Dim nRightMM As Integer = pdShape.Right
-		Dim nBottomMM As Integer = pdShape.Bottom
-		Dim nTopMM As Integer = pdShape.Top
-		' The shape's edge values are multiplied by 0.001764 to get inches, so 1000 units give
-		' 1.764 and are written as "1.76". Min and Abs keep the position at the top-left corner
-		' and the size positive even when the shape's edges are reversed.
-		Dim fXInches As Single = Min(nLeftMM, nRightMM) * 0.001764
-		Dim fYInches As Single = Min(nTopMM, nBottomMM) * 0.001764
-		Dim fWidthInches As Single = Abs(nRightMM - nLeftMM) * 0.001764
-		Dim fHeightInches As Single = Abs(nBottomMM - nTopMM) * 0.001764
+		Dim nLeftTwips As Integer = pdShape.Left
+		Dim nRightTwips As Integer = pdShape.Right
+		Dim nBottomTwips As Integer = pdShape.Bottom
+		Dim nTopTwips As Integer = pdShape.Top
+		' The shape's edge values are twips, multiplied by 0.001764 to get centimetres, so 1000
+		' units give 1.764 and are written as "1.76". Min and Abs keep the position at the top-left
+		' corner and the size positive even when the shape's edges are reversed.
+		Dim fXCm As Single = Min(nLeftTwips, nRightTwips) * 0.001764
+		Dim fYCm As Single = Min(nTopTwips, nBottomTwips) * 0.001764
+		Dim fWidthCm As Single = Abs(nRightTwips - nLeftTwips) * 0.001764
+		Dim fHeightCm As Single = Abs(nBottomTwips - nTopTwips) * 0.001764
 		
-		xfile.WriteAttributeString("POSITION", (SingleToString(fXInches, "0.00") & ("," & SingleToString(fYInches, "0.00"))))
-		xfile.WriteAttributeString("SIZE", (SingleToString(fWidthInches, "0.00") & ("," & SingleToString(fHeightInches, "0.00"))))
+		xfile.WriteAttributeString("POSITION", (SingleToString(fXCm, "0.00") & ("," & SingleToString(fYCm, "0.00"))))
+		xfile.WriteAttributeString("SIZE", (SingleToString(fWidthCm, "0.00") & ("," & SingleToString(fHeightCm, "0.00"))))
 
 		' XPATH is left out when it is empty rather than written as an empty attribute.
 		If m_strXPath <> "" Then
 			xfile.WriteAttributeString("XPATH", m_strXPath)
 		End If
 
-		' Called after all of this element's own attributes have been written. The same inch
+		' Called after all of this element's own attributes have been written. The same centimetre
 		' values are passed on, so the common part uses the geometry that was just written.
-		WriteCommonXML(xfile, fXInches, fYInches, fWidthInches, fHeightInches, False)
+		WriteCommonXML(xfile, fXCm, fYCm, fWidthCm, fHeightCm, False)
 		
 		xfile.WriteEndElement()
 		
@@ -192,24 +192,24 @@ Public Class MFGrid
 		Dim pdShape As POLARDRAW20Lib.Shape
 		pdShape = xpd.ActivePage.Shapes.ItemFromID(m_nShapeID)
 		
-		Dim nLeftMM As Integer = pdShape.Left
-		Dim nRightMM As Integer = pdShape.Right
-		Dim nBottomMM As Integer = pdShape.Bottom
-		Dim nTopMM As Integer = pdShape.Top
-		Dim fXInches As Single = Min(nLeftMM, nRightMM) * 0.001764
-		Dim fYInches As Single = Min(nTopMM, nBottomMM) * 0.001764
-		Dim fWidthInches As Single = Abs(nRightMM - nLeftMM) * 0.001764
-		Dim fHeightInches As Single = Abs(nBottomMM - nTopMM) * 0.001764
+		Dim nLeftTwips As Integer = pdShape.Left
+		Dim nRightTwips As Integer = pdShape.Right
+		Dim nBottomTwips As Integer = pdShape.Bottom
+		Dim nTopTwips As Integer = pdShape.Top
+		Dim fXCm As Single = Min(nLeftTwips, nRightTwips) * 0.001764
+		Dim fYCm As Single = Min(nTopTwips, nBottomTwips) * 0.001764
+		Dim fWidthCm As Single = Abs(nRightTwips - nLeftTwips) * 0.001764
+		Dim fHeightCm As Single = Abs(nBottomTwips - nTopTwips) * 0.001764
 		
-		xfile.WriteAttributeString("POSITION", (SingleToString(fXInches, "0.00") & ("," & SingleToString(fYInches, "0.00"))))
-		xfile.WriteAttributeString("SIZE", (SingleToString(fWidthInches, "0.00") & ("," & SingleToString(fHeightInches, "0.00"))))
+		xfile.WriteAttributeString("POSITION", (SingleToString(fXCm, "0.00") & ("," & SingleToString(fYCm, "0.00"))))
+		xfile.WriteAttributeString("SIZE", (SingleToString(fWidthCm, "0.00") & ("," & SingleToString(fHeightCm, "0.00"))))
 		xfile.WriteAttributeString("DESCRIPTIVE_COLUMN", CStr(Me.DescriptiveColumn))
 
 		If m_strXPath <> "" Then
 			xfile.WriteAttributeString("XPATH", m_strXPath)
 		End If
 		
-		WriteCommonXML(xfile, fXInches, fYInches, fWidthInches, fHeightInches, False)
+		WriteCommonXML(xfile, fXCm, fYCm, fWidthCm, fHeightCm, False)
 		
 		' Starting this child element closes the GRID start tag. Every GRID attribute must
 		' therefore be written before this line.
@@ -549,23 +549,23 @@ Public Class MFHotspot
 		Dim pdShape As POLARDRAW20Lib.Shape
 		pdShape = xpd.ActivePage.Shapes.ItemFromID(m_nShapeID)
 		
-		Dim nLeftMM As Integer = pdShape.Left
-		Dim nRightMM As Integer = pdShape.Right
-		Dim nBottomMM As Integer = pdShape.Bottom
-		Dim nTopMM As Integer = pdShape.Top
-		Dim fXInches As Single = Min(nLeftMM, nRightMM) * 0.001764
-		Dim fWidthInches As Single = Abs(nRightMM - nLeftMM) * 0.001764
-		Dim fYInches As Single = Min(nTopMM, nBottomMM) * 0.001764
-		Dim fHeightInches As Single = Abs(nBottomMM - nTopMM) * 0.001764
+		Dim nLeftTwips As Integer = pdShape.Left
+		Dim nRightTwips As Integer = pdShape.Right
+		Dim nBottomTwips As Integer = pdShape.Bottom
+		Dim nTopTwips As Integer = pdShape.Top
+		Dim fXCm As Single = Min(nLeftTwips, nRightTwips) * 0.001764
+		Dim fWidthCm As Single = Abs(nRightTwips - nLeftTwips) * 0.001764
+		Dim fYCm As Single = Min(nTopTwips, nBottomTwips) * 0.001764
+		Dim fHeightCm As Single = Abs(nBottomTwips - nTopTwips) * 0.001764
 		
-		xfile.WriteAttributeString("POSITION", (SingleToString(fXInches, "0.00") & ("," & SingleToString(fYInches, "0.00"))))
-		xfile.WriteAttributeString("SIZE", (SingleToString(fWidthInches, "0.00") & ("," & SingleToString(fHeightInches, "0.00"))))
+		xfile.WriteAttributeString("POSITION", (SingleToString(fXCm, "0.00") & ("," & SingleToString(fYCm, "0.00"))))
+		xfile.WriteAttributeString("SIZE", (SingleToString(fWidthCm, "0.00") & ("," & SingleToString(fHeightCm, "0.00"))))
 
 		If m_strXPath <> "" Then
 			xfile.WriteAttributeString("XPATH", m_strXPath)
 		End If
 
-		WriteCommonXML(xfile, fXInches, fYInches, fWidthInches, fHeightInches, False)
+		WriteCommonXML(xfile, fXCm, fYCm, fWidthCm, fHeightCm, False)
 		
 		xfile.WriteEndElement()
 		
@@ -720,23 +720,23 @@ Public Class MFImageAnnotation
 		Dim pdShape As POLARDRAW20Lib.Shape
 		pdShape = xpd.ActivePage.Shapes.ItemFromID(m_nShapeID)
 		
-		Dim nLeftMM As Integer = pdShape.Left
-		Dim nRightMM As Integer = pdShape.Right
-		Dim nBottomMM As Integer = pdShape.Bottom
-		Dim nTopMM As Integer = pdShape.Top
-		Dim fXInches As Single = Min(nLeftMM, nRightMM) * 0.001764
-		Dim fYInches As Single = Min(nTopMM, nBottomMM) * 0.001764
-		Dim fWidthInches As Single = Abs(nRightMM - nLeftMM) * 0.001764
-		Dim fHeightInches As Single = Abs(nBottomMM - nTopMM) * 0.001764
+		Dim nLeftTwips As Integer = pdShape.Left
+		Dim nRightTwips As Integer = pdShape.Right
+		Dim nBottomTwips As Integer = pdShape.Bottom
+		Dim nTopTwips As Integer = pdShape.Top
+		Dim fXCm As Single = Min(nLeftTwips, nRightTwips) * 0.001764
+		Dim fYCm As Single = Min(nTopTwips, nBottomTwips) * 0.001764
+		Dim fWidthCm As Single = Abs(nRightTwips - nLeftTwips) * 0.001764
+		Dim fHeightCm As Single = Abs(nBottomTwips - nTopTwips) * 0.001764
 		
-		xfile.WriteAttributeString("POSITION", (SingleToString(fXInches, "0.00") & ("," & SingleToString(fYInches, "0.00"))))
-		xfile.WriteAttributeString("SIZE", (SingleToString(fWidthInches, "0.00") & ("," & SingleToString(fHeightInches, "0.00"))))
+		xfile.WriteAttributeString("POSITION", (SingleToString(fXCm, "0.00") & ("," & SingleToString(fYCm, "0.00"))))
+		xfile.WriteAttributeString("SIZE", (SingleToString(fWidthCm, "0.00") & ("," & SingleToString(fHeightCm, "0.00"))))
 
 		If m_strXPath <> "" Then
 			xfile.WriteAttributeString("XPATH", m_strXPath)
 		End If
 
-		WriteCommonXML(xfile, fXInches, fYInches, fWidthInches, fHeightInches, False)
+		WriteCommonXML(xfile, fXCm, fYCm, fWidthCm, fHeightCm, False)
 		
         
         ' IMAGE_DATA is written only when preset image content exists. An empty string means the
@@ -749,7 +749,7 @@ Public Class MFImageAnnotation
             Using imageStream As New System.IO.MemoryStream(Convert.FromBase64String(m_staticImageContent))
                 Using staticImage As New Bitmap(imageStream)
                 ' WIDTH and HEIGHT are the image's own size in pixels, not the field's size in
-                ' inches.
+                ' centimetres.
                 xfile.WriteAttributeString("WIDTH", staticImage.Width.ToString())
                 xfile.WriteAttributeString("HEIGHT", staticImage.Height.ToString())                
                 End Using

@@ -267,7 +267,7 @@ Imports TalroVel.MiForms
 		Dim n As UInteger
 		If Not LoadVectorRepresentation(xpd) Then Return False
 
-		Dim nPageWidthInInches As Single, nPageHeightInInches As Single, fTemp As Single
+		Dim fPageWidthCm As Single, fPageHeightCm As Single, fTemp As Single
 
 		Dim strXmlBackground As String = ""
 		Dim alUngroupedShapes As New ArrayList
@@ -287,18 +287,18 @@ Imports TalroVel.MiForms
 		xpd.ActivePage.Selection.ShapeRange.Ungroup(True)
 
 		'--- Get the page width also, to determine if we need to convert the size value to landscape
-		nPageWidthInInches = CSng(xpd.ActivePage.Width * 0.001764)
-		nPageHeightInInches = CSng(xpd.ActivePage.Height * 0.001764)
+		fPageWidthCm = CSng(xpd.ActivePage.Width * 0.001764)
+		fPageHeightCm = CSng(xpd.ActivePage.Height * 0.001764)
 
 		If xpd.Landscape Then
 			'Swap Values
-			fTemp = nPageWidthInInches
-			nPageWidthInInches = nPageHeightInInches
-			nPageHeightInInches = fTemp
+			fTemp = fPageWidthCm
+			fPageWidthCm = fPageHeightCm
+			fPageHeightCm = fTemp
 		End If
 		xfile.WriteStartElement("PAGE")
 		xfile.WriteAttributeString("SEQ_NUM", CStr(seqnum))
-		xfile.WriteAttributeString("SIZE", Culture.SingleToString(nPageWidthInInches, "0.00") & "," & Culture.SingleToString(nPageHeightInInches, "0.00"))
+		xfile.WriteAttributeString("SIZE", Culture.SingleToString(fPageWidthCm, "0.00") & "," & Culture.SingleToString(fPageHeightCm, "0.00"))
 		If nSysVersion <> MFForm.SystemVersions.Version4_x Then
 			xfile.WriteAttributeString("NAME", m_strName)
 		End If
@@ -425,10 +425,10 @@ Imports TalroVel.MiForms
 
 				' This is pixels per centimetre, which matches the centimetre SIZE values. For
 				' example, 200 dpi gives 78.74.
-				Dim fResolutionInchesPerPixel As Single = CSng(nBackgroundImgRes / 2.54)
+				Dim fPixelsPerCm As Single = CSng(nBackgroundImgRes / 2.54)
 				' Write element
 				xfile.WriteStartElement("BACKGROUND_IMAGE")
-				xfile.WriteAttributeString("RESOLUTION", Culture.SingleToString(fResolutionInchesPerPixel, "0.00"))
+				xfile.WriteAttributeString("RESOLUTION", Culture.SingleToString(fPixelsPerCm, "0.00"))
 				xfile.WriteString(strXmlBackground)
 				xfile.WriteEndElement()
 			Next

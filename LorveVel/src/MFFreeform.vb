@@ -198,28 +198,28 @@ Imports TalroVel.MiForms
 	''' to whole points.
 	''' </summary>
 	Public Overrides Function BuildPDFForm(ByRef xfields As AFORMAUTLib.Fields, ByRef xpd As AxPOLARDRAW20Lib.AxPOLARDraw, pagenum As Integer, xprefs As DrawingPrefs) As Boolean
-		Dim nLeftInches As Integer, nTopInches As Integer, nWidthInches As Integer, nHeightInches As Integer
+		Dim nLeftPt As Integer, nTopPt As Integer, nWidthPt As Integer, nHeightPt As Integer
 		Dim xshape As POLARDRAW20Lib.Shape
 		Dim xfield As AFORMAUTLib.Field
 
 		xshape = xpd.ActivePage.Shapes.ItemFromID(m_nShapeID)
 
 		'convert shapes to PDF measurements and place where we think is appropriate
-		nLeftInches = CInt(Math.Min(xshape.Left, xshape.Right) / 20)
+		nLeftPt = CInt(Math.Min(xshape.Left, xshape.Right) / 20)
 
 		If xpd.ActivePage.Landscape Then
-			nTopInches = CInt((xpd.ActivePage.Width - Math.Min(xshape.Top, xshape.Bottom)) / 20)
+			nTopPt = CInt((xpd.ActivePage.Width - Math.Min(xshape.Top, xshape.Bottom)) / 20)
 		Else
-			nTopInches = CInt((xpd.ActivePage.Height - Math.Min(xshape.Top, xshape.Bottom)) / 20)
+			nTopPt = CInt((xpd.ActivePage.Height - Math.Min(xshape.Top, xshape.Bottom)) / 20)
 		End If
 
-		nWidthInches = CInt(Math.Abs(xshape.Width) / 20)
-		nHeightInches = CInt(Math.Abs(xshape.Height) / 20)
+		nWidthPt = CInt(Math.Abs(xshape.Width) / 20)
+		nHeightPt = CInt(Math.Abs(xshape.Height) / 20)
 		' The field's bottom is top minus height, since y grows upward in PDF.
-		xfield = CType(xfields.Add(Me.GetPDFSafeName, "text", CShort(pagenum), nLeftInches, nTopInches, nLeftInches + nWidthInches, nTopInches - nHeightInches), AFORMAUTLib.Field)
+		xfield = CType(xfields.Add(Me.GetPDFSafeName, "text", CShort(pagenum), nLeftPt, nTopPt, nLeftPt + nWidthPt, nTopPt - nHeightPt), AFORMAUTLib.Field)
 
 		' For example, a 12-point font makes fields taller than 18 points multiline.
-		If nHeightInches > 1.5 * xprefs.FontSize Then
+		If nHeightPt > 1.5 * xprefs.FontSize Then
 			xfield.IsMultiline = True
 		Else
 			xfield.IsMultiline = False

@@ -125,17 +125,17 @@ Public Class HTMLForm
 
         ' Abs keeps sizes positive for shapes with a negative extent. For example, a height of
         ' 3600 gives 180.
-        Dim nwidtwips As Integer = CInt(Math.Abs(xsh.Width) / 20)
-        Dim nhghttwips As Integer = CInt(Math.Abs(xsh.Height) / 20)
+        Dim nWidthPt As Integer = CInt(Math.Abs(xsh.Width) / 20)
+        Dim nHeightPt As Integer = CInt(Math.Abs(xsh.Height) / 20)
         ' A row is taken as 1.5 times the font size. For example, 180 / (1.5 * 10) gives 12 rows,
         ' and one row or fewer gives a single-line input.
-        Dim nrows As Integer = CInt(nhghttwips / (1.5 * xprefs.FontSize))
+        Dim nrows As Integer = CInt(nHeightPt / (1.5 * xprefs.FontSize))
         xfw.WriteLine("<TR><TD VALIGN=""top"">" & xctl.Caption & "</TD>")
         xfw.WriteLine("<TD VALIGN=""top"">")
         If nrows > 1 Then 'multilineedit
             ' A character is taken as 0.6 times the font size. For example, a width of 7200 gives
             ' 360 / 6 = 60 columns.
-            Dim ncols As Integer = CInt(nwidtwips / (xprefs.FontSize * 0.6))
+            Dim ncols As Integer = CInt(nWidthPt / (xprefs.FontSize * 0.6))
             xfw.WriteLine("<TEXTAREA NAME=""" & xctl.Name & """ WRAP=""virtual"" ROWS=""" & CStr(nrows) & """ COLS=""" & CStr(ncols) & """>" & xctl.PrefillClean & "</TEXTAREA>")
         Else
             xfw.WriteLine("<INPUT NAME=""" & xctl.Name & """ VALUE=""" & xctl.PrefillClean & """>")

@@ -84,7 +84,7 @@ Partial Public Class FormView
         Dim physOffsetY As Single
         Dim physWidth As Single
         Dim physHeight As Single
-        Dim xPixPerMM, yPixPerMM As Single
+        Dim fPageWidthIn, fPageHeightIn As Single
         Dim xres, yres As Single
 
         Try
@@ -97,15 +97,15 @@ Partial Public Class FormView
             '' has to be cast as single otherwise we get a integer divide bug!
             xres = Convert.ToSingle(GetDeviceCaps(hDC, 8))
             yres = Convert.ToSingle(GetDeviceCaps(hDC, VERTRES))
-            xPixPerMM = Convert.ToSingle(GetDeviceCaps(hDC, 4)) / 25.4F
-            yPixPerMM = Convert.ToSingle(GetDeviceCaps(hDC, 6)) / 25.4F
+            fPageWidthIn = Convert.ToSingle(GetDeviceCaps(hDC, 4)) / 25.4F
+            fPageHeightIn = Convert.ToSingle(GetDeviceCaps(hDC, 6)) / 25.4F
         Catch ex As Exception ' no gdi32 GetDeviceCaps off Windows: no hard margins, dpi of the DC's Graphics
             Dim gDC As Graphics = Graphics.FromHdc(hDC)
-            xres = gDC.DpiX : yres = gDC.DpiY : xPixPerMM = 1 : yPixPerMM = 1
+            xres = gDC.DpiX : yres = gDC.DpiY : fPageWidthIn = 1 : fPageHeightIn = 1
             GC.SuppressFinalize(gDC) ' libgdiplus may hand back the printing Graphics itself, which its owner frees
         End Try
-        xdpi = Math.Ceiling(xres / xPixPerMM)
-        ydpi = Math.Ceiling(yres / yPixPerMM)
+        xdpi = Math.Ceiling(xres / fPageWidthIn)
+        ydpi = Math.Ceiling(yres / fPageHeightIn)
         Dim commondpi() As Integer = {300, 600, 1200}
         For Each dpivalue As Integer In commondpi
             If xdpi > 0.995 * dpivalue And xdpi < (dpivalue * 1.005) Then
@@ -115,10 +115,10 @@ Partial Public Class FormView
                 ydpi = dpivalue
             End If
         Next
-        Left = physOffsetX / (xres / xPixPerMM) * 1440
-        Top = physOffsetY / (yres / yPixPerMM) * 1440
-        Bottom = Top + (yPixPerMM * 1440)
-        Right = Left + (xPixPerMM * 1440)
+        Left = physOffsetX / (xres / fPageWidthIn) * 1440
+        Top = physOffsetY / (yres / fPageHeightIn) * 1440
+        Bottom = Top + (fPageHeightIn * 1440)
+        Right = Left + (fPageWidthIn * 1440)
     End Sub
 
     ''' <summary>
@@ -281,18 +281,18 @@ Partial Public Class FormView
                 ZoomComboBox.Text = "10"
             End If
 
-            Dim xmyzoom As Integer = 100
+            Dim nZoom As Integer = 100
             Try
-                xmyzoom = CInt(ZoomComboBox.Text)
+                nZoom = CInt(ZoomComboBox.Text)
             Catch ex As Exception
-                'xmyzoom is already set to 100
+                'nZoom is already set to 100
             End Try
 
-            If xmyzoom < 10 Then
-                xmyzoom = 10
+            If nZoom < 10 Then
+                nZoom = 10
             End If
-            If xmyzoom > 1600 Then
-                xmyzoom = 1600
+            If nZoom > 1600 Then
+                nZoom = 1600
             End If
 
             ' Rendering is off during FitTo so the fitted view is not painted before the zoom is
@@ -300,7 +300,7 @@ Partial Public Class FormView
             PDCtl.EnableRendering = False
             PDCtl.ActiveWindow.FitTo(POLARDRAW20Lib.polFitType.polFitPage)
             PDCtl.EnableRendering = True
-            m_zoom = xmyzoom
+            m_zoom = nZoom
             PDCtl.Zoom = CInt(m_zoom)
             UpdateStatusBar()
             PDCtl.Focus()

@@ -95,10 +95,10 @@ Partial Public Class FormView
 
             '' get the total details fromt he device cpas to calculate the scaling to 14.4
             '' has to be cast as single otherwise we get a integer divide bug!
-            xres = Convert.ToSingle(GetDeviceCaps(hDC, 8))
+            xres = Convert.ToSingle(GetDeviceCaps(hDC, HORZRES))
             yres = Convert.ToSingle(GetDeviceCaps(hDC, VERTRES))
-            fPageWidthIn = Convert.ToSingle(GetDeviceCaps(hDC, 4)) / 25.4F
-            fPageHeightIn = Convert.ToSingle(GetDeviceCaps(hDC, 6)) / 25.4F
+            fPageWidthIn = Convert.ToSingle(GetDeviceCaps(hDC, HORZSIZE)) / 25.4F
+            fPageHeightIn = Convert.ToSingle(GetDeviceCaps(hDC, VERTSIZE)) / 25.4F
         Catch ex As Exception ' no gdi32 GetDeviceCaps off Windows: no hard margins, dpi of the DC's Graphics
             Dim gDC As Graphics = Graphics.FromHdc(hDC)
             xres = gDC.DpiX : yres = gDC.DpiY : fPageWidthIn = 1 : fPageHeightIn = 1

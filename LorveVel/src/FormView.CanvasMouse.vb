@@ -33,7 +33,7 @@ Partial Public Class FormView
                 hshShapes.Add(shp.ID, 1)
             Next i
 
-            Dim iCantBreak As Integer = 0
+            Dim nMembersFound As Integer = 0
 
             For i = 0 To m_aryBrokenGroup.Count - 1
                 iGroupMember = m_aryBrokenGroup(i)
@@ -43,14 +43,14 @@ Partial Public Class FormView
                     shp.Lock.AgainstDeletion = False
                     m_bIgnoreSelChange = True
                     shp.AddToSelection()
-                    iCantBreak += 1
+                    nMembersFound += 1
                     LogLine("[UnbreakGroup] unbreaking shape " & CStr(iGroupMember) & ": " & shp.Name)
                 End If
             Next i
 
-            ' iCantBreak counts members still on the page. With none left there is nothing to
+            ' nMembersFound counts members still on the page. With none left there is nothing to
             ' regroup, so only the pending state is cleared.
-            If iCantBreak = 0 Then
+            If nMembersFound = 0 Then
                 m_aryBrokenGroup.Clear()
                 m_ctlBrokenGroupCtl = Nothing
                 Exit Sub
@@ -227,7 +227,7 @@ Partial Public Class FormView
             If PDCtl.ActivePage.Selection.ShapeRange.Count = 1 Then
                 shp = PDCtl.ActivePage.Selection.ShapeRange.Item(1)
                 If shp.Managed Then
-                    Dim sct As Boolean = False
+                    Dim bAddSeparator As Boolean = False
                     Dim siga As ScriptSignature
                     MnuItmEditProp.Enabled = True
 
@@ -255,7 +255,7 @@ Partial Public Class FormView
                                 MBIEvents.Items.Add(mbi)
                             Next mc
 
-                            sct = True
+                            bAddSeparator = True
                         End If
                     End If
 
@@ -265,10 +265,10 @@ Partial Public Class FormView
 
                     For Each siga In siga_list
                         mbiItem = New MenuButtonItem(siga.EventName)
-                        ' sct puts a separator before the group's own events when per-checkbox
-                        ' submenus come first.
-                        If sct Then
-                            sct = False
+                        ' bAddSeparator puts a separator before the group's own events when
+                        ' per-checkbox submenus come first.
+                        If bAddSeparator Then
+                            bAddSeparator = False
                             mbiItem.BeginGroup = True
                         End If
                         mbiItem.Checked = m_form.Script.HasHandler(siga.AttributeSig)

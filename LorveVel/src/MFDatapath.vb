@@ -491,7 +491,7 @@ Public Class MFDatapath
         Dim nCount As Integer = xform.PageCount
         Dim m As System.Text.RegularExpressions.Match
 
-        Dim bEvenyPage As Boolean = True
+        Dim bFirstItem As Boolean = True
         Dim bIncludedAsterisk As Boolean = False
         Dim bFormatPassed As Boolean 'temporary
 
@@ -508,7 +508,7 @@ Public Class MFDatapath
             If str = "*" Then
                 'can get by without no comma but there is a comma
 
-                If bEvenyPage Then
+                If bFirstItem Then
                     bIncludedAsterisk = True
                     For i = 1 To nCount
                         xary.Add(i)
@@ -558,7 +558,7 @@ Public Class MFDatapath
             End If
 
             'only the first item is allowed to be '*'
-            bEvenyPage = False
+            bFirstItem = False
         Next
 
         Return True

@@ -629,18 +629,18 @@ Public Class XMLInstanceElement
       Case Else 'string
         ' A fixed length wins. Otherwise the default of 12 is raised to minLength, then lowered
         ' to maxLength.
-        Dim strCharCount As Integer = DefaultStringChars
+        Dim nCharCount As Integer = DefaultStringChars
         If s.LengthSpecified Then
-          strCharCount = s.Length
+          nCharCount = s.Length
         Else
           If s.MinLengthSpecified Then
-            If s.MinLength > strCharCount Then
-              strCharCount = s.MinLength
+            If s.MinLength > nCharCount Then
+              nCharCount = s.MinLength
             End If
           End If
           If (s.MaxLengthSpecified) Then
-            If s.MaxLength < strCharCount Then
-              strCharCount = s.MaxLength
+            If s.MaxLength < nCharCount Then
+              nCharCount = s.MaxLength
             End If
           End If
         End If
@@ -654,14 +654,14 @@ Public Class XMLInstanceElement
             Next
             ' Both branches set the count to the longest option, so an enumeration always
             ' decides the width. For example, "red" and "green" give "xxxxx".
-            If nMax < strCharCount Then
-              strCharCount = nMax
-            ElseIf nMax > strCharCount Then
-              strCharCount = nMax
+            If nMax < nCharCount Then
+              nCharCount = nMax
+            ElseIf nMax > nCharCount Then
+              nCharCount = nMax
             End If
           End If
         End If
-        For i As Integer = 1 To strCharCount
+        For i As Integer = 1 To nCharCount
           _strTextFieldTemplate &= "x"
         Next
     End Select

@@ -50,52 +50,52 @@ Public Class HPFAS
         Dim strBuf As String
         Dim strFASFormID As String
         Dim strCmp As String
-        Dim bFormData2() As Byte
-        Dim bFormData0() As Byte
-        Dim bFormData1() As Byte
-        Dim bFields As String
-        Dim bdy As String
+        Dim bytPart() As Byte
+        Dim bytPdf() As Byte
+        Dim bytGroups() As Byte
+        Dim strFields As String
+        Dim strBody As String
         Dim strDestinationURL As String
-        Dim bndry As String
+        Dim strBoundary As String
         Dim strStatus As String
         Dim bw As System.IO.BinaryWriter
         Dim strServerRsp As String
         Dim strSCServiceIdentifier As String
         Dim ck As System.Net.Cookie
-        Dim bdyData2() As Byte
+        Dim bytLogin() As Byte
 
-        Dim req2 As HttpWebRequest
+        Dim reqLogin As HttpWebRequest
         Dim req As HttpWebRequest
         Dim reqASH As HttpWebRequest
         Dim rsp As HttpWebResponse
-        Dim rsp2 As HttpWebResponse
-        Dim rsp3 As HttpWebResponse
+        Dim rspLogin As HttpWebResponse
+        Dim rspGroups As HttpWebResponse
         Dim rdr As System.IO.StreamReader
 
-        req2 = CType(System.Net.HttpWebRequest.Create("http://" & strSCServer & ":" & strSCServerPort & "/sc/login.do"), System.Net.HttpWebRequest)
-        req2.Method = "POST"
-        req2.ContentType = "application/x-www-form-urlencoded"
-        bFields = "login=" & System.Web.HttpUtility.UrlEncode(strUser) & "&password=" & System.Web.HttpUtility.UrlEncode(strPassword) & "&submit=Log+on"
-        req2.ContentLength = System.Text.Encoding.UTF8.GetBytes(bFields).Length
+        reqLogin = CType(System.Net.HttpWebRequest.Create("http://" & strSCServer & ":" & strSCServerPort & "/sc/login.do"), System.Net.HttpWebRequest)
+        reqLogin.Method = "POST"
+        reqLogin.ContentType = "application/x-www-form-urlencoded"
+        strFields = "login=" & System.Web.HttpUtility.UrlEncode(strUser) & "&password=" & System.Web.HttpUtility.UrlEncode(strPassword) & "&submit=Log+on"
+        reqLogin.ContentLength = System.Text.Encoding.UTF8.GetBytes(strFields).Length
         Try
-            bw = New System.IO.BinaryWriter(req2.GetRequestStream)
-            bdyData2 = System.Text.Encoding.UTF8.GetBytes(bFields)
-            bw.Write(bdyData2, 0, bdyData2.Length)
+            bw = New System.IO.BinaryWriter(reqLogin.GetRequestStream)
+            bytLogin = System.Text.Encoding.UTF8.GetBytes(strFields)
+            bw.Write(bytLogin, 0, bytLogin.Length)
         Catch exp As Exception
             Globals.MFDMsgBox(Globals.rm.GetString("FASErr_LoginProblem"), MsgBoxStyle.Exclamation)
             Return 0
         End Try
         bw.Close()
 
-        rsp2 = CType(req2.GetResponse, System.Net.HttpWebResponse)
-        rdr = New System.IO.StreamReader(rsp2.GetResponseStream)
+        rspLogin = CType(reqLogin.GetResponse, System.Net.HttpWebResponse)
+        rdr = New System.IO.StreamReader(rspLogin.GetResponseStream)
         strServerRsp = rdr.ReadToEnd
         If strServerRsp.IndexOf("You have entered the wrong username") <> -1 Then
             Globals.MFDMsgBox(Globals.rm.GetString("FASErr_InvalidLogin"), MsgBoxStyle.Exclamation)
             Return 0
         End If
-        Dim nms As System.Net.WebHeaderCollection
-        nms = rsp2.Headers
+        Dim headers As System.Net.WebHeaderCollection
+        headers = rspLogin.Headers
 
         Dim strSetCookie As String = ""
 
@@ -103,10 +103,10 @@ Public Class HPFAS
         ck = Nothing
         Dim myContainer As New System.Net.CookieContainer()
 
-        While i <= nms.Count - 1
-            strCmp = nms.Keys(i)
+        While i <= headers.Count - 1
+            strCmp = headers.Keys(i)
             If strCmp = "Set-Cookie" Then
-                strSetCookie = nms(i)
+                strSetCookie = headers(i)
             End If
             i = i + 1
         End While
@@ -135,53 +135,53 @@ Public Class HPFAS
         End While
         myContainer.Add(ck)
 
-        bndry = "-----------------------------225721648624323"
+        strBoundary = "-----------------------------225721648624323"
         req = CType(System.Net.WebRequest.Create("http://" & strSCServer & ":" & strSCServerPort & "/sc/installService.do?action=install"), System.Net.HttpWebRequest)
         req.CookieContainer = myContainer
         req.Method = "POST"
-        req.ContentType = "multipart/form-data; boundary=" & bndry
-        bndry = "--" & bndry
-        bdy = ""
-        bdy &= bndry & vbCrLf
-        bdy &= "Content-Disposition: form-data; name=""description""" & vbCrLf & vbCrLf
-        bdy &= strDescription & vbCrLf
-        bdy &= bndry & vbCrLf
-        bdy &= "Content-Disposition: form-data; name=""destination""" & vbCrLf & vbCrLf
+        req.ContentType = "multipart/form-data; boundary=" & strBoundary
+        strBoundary = "--" & strBoundary
+        strBody = ""
+        strBody &= strBoundary & vbCrLf
+        strBody &= "Content-Disposition: form-data; name=""description""" & vbCrLf & vbCrLf
+        strBody &= strDescription & vbCrLf
+        strBody &= strBoundary & vbCrLf
+        strBody &= "Content-Disposition: form-data; name=""destination""" & vbCrLf & vbCrLf
         strFASFormID = GetFASFormID(strFormID, strVersion)
         strDestinationURL = "http://" & strASHServer & ":" & strASHServerPort & "/MOD/MiFormsAsh?FormID=" & strFASFormID
         If bVerification Then
             strDestinationURL = strDestinationURL & "&Verification=1"
         End If
-        bdy &= strDestinationURL
-        bdy &= vbCrLf
-        bdy &= bndry & vbCrLf
+        strBody &= strDestinationURL
+        strBody &= vbCrLf
+        strBody &= strBoundary & vbCrLf
 
-        bdy &= "Content-Disposition: form-data; name=""licenseFile""; filename=""" & strFASFormID & ".pdf""" & vbCrLf
-        bdy &= "Content-Type: application/pdf" & vbCrLf
-        bdy &= vbCrLf
-        bFormData0 = ReadFile(strPDF)
+        strBody &= "Content-Disposition: form-data; name=""licenseFile""; filename=""" & strFASFormID & ".pdf""" & vbCrLf
+        strBody &= "Content-Type: application/pdf" & vbCrLf
+        strBody &= vbCrLf
+        bytPdf = ReadFile(strPDF)
         ' Now add the PDF bytes after this 
 
-        bFields = vbCrLf
-        bFields &= bndry & vbCrLf
-        bFields &= "Content-Disposition: form-data; name=""securityLevel""" & vbCrLf & vbCrLf
-        bFields &= "0" & vbCrLf
-        bFields &= bndry & vbCrLf
-        bFields &= "Content-Disposition: form-data; name=""publicKey""" & vbCrLf & vbCrLf
-        bFields &= vbCrLf
-        bFields &= bndry & vbCrLf
-        bFields &= "Content-Disposition: form-data; name=""submit""" & vbCrLf & vbCrLf
-        bFields &= "Publish" & vbCrLf
-        bFields &= bndry & "--" & vbCrLf
+        strFields = vbCrLf
+        strFields &= strBoundary & vbCrLf
+        strFields &= "Content-Disposition: form-data; name=""securityLevel""" & vbCrLf & vbCrLf
+        strFields &= "0" & vbCrLf
+        strFields &= strBoundary & vbCrLf
+        strFields &= "Content-Disposition: form-data; name=""publicKey""" & vbCrLf & vbCrLf
+        strFields &= vbCrLf
+        strFields &= strBoundary & vbCrLf
+        strFields &= "Content-Disposition: form-data; name=""submit""" & vbCrLf & vbCrLf
+        strFields &= "Publish" & vbCrLf
+        strFields &= strBoundary & "--" & vbCrLf
 
-        req.ContentLength = System.Text.Encoding.UTF8.GetBytes(bdy).Length + System.Text.Encoding.UTF8.GetBytes(bFields).Length + bFormData0.Length
+        req.ContentLength = System.Text.Encoding.UTF8.GetBytes(strBody).Length + System.Text.Encoding.UTF8.GetBytes(strFields).Length + bytPdf.Length
         Try
             bw = New System.IO.BinaryWriter(req.GetRequestStream)
-            bFormData2 = System.Text.Encoding.UTF8.GetBytes(bdy)
-            bw.Write(bFormData2, 0, bFormData2.Length)
-            bw.Write(bFormData0, 0, bFormData0.Length)
-            bFormData2 = System.Text.Encoding.UTF8.GetBytes(bFields)
-            bw.Write(bFormData2, 0, bFormData2.Length)
+            bytPart = System.Text.Encoding.UTF8.GetBytes(strBody)
+            bw.Write(bytPart, 0, bytPart.Length)
+            bw.Write(bytPdf, 0, bytPdf.Length)
+            bytPart = System.Text.Encoding.UTF8.GetBytes(strFields)
+            bw.Write(bytPart, 0, bytPart.Length)
             bw.Close()
             rsp = CType(req.GetResponse, System.Net.HttpWebResponse)
             rdr = New System.IO.StreamReader(rsp.GetResponseStream)
@@ -218,24 +218,24 @@ Public Class HPFAS
         reqASH.CookieContainer = myContainer
         reqASH.Method = "POST"
         reqASH.ContentType = "application/x-www-form-urlencoded"
-        bFields = "serviceIdentifier=" & strSCServiceIdentifier
+        strFields = "serviceIdentifier=" & strSCServiceIdentifier
         strBuf = System.Web.HttpUtility.UrlEncode(strDescription)
         strBuf = System.Text.RegularExpressions.Regex.Replace(strBuf, "%[0-9a-f][0-9a-f]", New System.Text.RegularExpressions.MatchEvaluator(AddressOf MatchEval))
-        bFields &= "&description=" & strBuf
+        strFields &= "&description=" & strBuf
         strBuf = System.Web.HttpUtility.UrlEncode(strDestinationURL)
         strBuf = System.Text.RegularExpressions.Regex.Replace(strBuf, "%[0-9a-f][0-9a-f]", New System.Text.RegularExpressions.MatchEvaluator(AddressOf MatchEval))
-        bFields &= "&destination=" & strBuf
-        bFields &= "&formId=" & strFASFormID
-        bFields &= "&selectedUserGroups=ALL"
+        strFields &= "&destination=" & strBuf
+        strFields &= "&formId=" & strFASFormID
+        strFields &= "&selectedUserGroups=ALL"
         Try
-            bFormData1 = System.Text.Encoding.UTF8.GetBytes(bFields)
-            reqASH.ContentLength = bFormData1.Length
+            bytGroups = System.Text.Encoding.UTF8.GetBytes(strFields)
+            reqASH.ContentLength = bytGroups.Length
             bw = New System.IO.BinaryWriter(reqASH.GetRequestStream)
-            bw.Write(bFormData1, 0, bFormData1.Length)
+            bw.Write(bytGroups, 0, bytGroups.Length)
             bw.Close()
 
-            rsp3 = CType(reqASH.GetResponse, System.Net.HttpWebResponse)
-            rdr = New System.IO.StreamReader(rsp3.GetResponseStream)
+            rspGroups = CType(reqASH.GetResponse, System.Net.HttpWebResponse)
+            rdr = New System.IO.StreamReader(rspGroups.GetResponseStream)
             strStatus = rdr.ReadToEnd()
             rdr.Close()
         Catch exash As System.Net.WebException

@@ -11,13 +11,13 @@ Partial Public Class FormView
 
     Private Sub BuildPDFForm(ByVal strFilename As String, ByVal bFAS As Boolean, ByVal bInsertDLD As Boolean, ByRef frmStatus As FrmUploadStatus)
 
-        Dim acrobatApp As Acrobat.CAcroAVDoc
+        Dim avDoc As Acrobat.CAcroAVDoc
         Dim pdfDoc As Acrobat.CAcroPDDoc
         Dim fasOps As New HPFAS
-        Dim vbd As AFORMAUTLib.Fields
-        Dim iMe As AFORMAUTLib.AFormApp
+        Dim formFields As AFORMAUTLib.Fields
+        Dim formsApp As AFORMAUTLib.AFormApp
         Dim strDLDfile As String
-        Dim tmpFilename As String
+        Dim strFormCopy As String
 
         'check if we need to insert a DLD page
         If bInsertDLD Then
@@ -31,11 +31,11 @@ Partial Public Class FormView
 
             ' The caller's file is first copied aside, because the next step overwrites it with
             ' the blank DLD file.
-            tmpFilename = System.IO.Path.GetTempFileName()
+            strFormCopy = System.IO.Path.GetTempFileName()
             Try
-                System.IO.File.Copy(strFilename, tmpFilename, True)
+                System.IO.File.Copy(strFilename, strFormCopy, True)
             Catch excp As Exception
-                MFDMsgBox(String.Format(rm.GetString("Err_PDFCopyFile"), strFilename, tmpFilename, excp.ToString))
+                MFDMsgBox(String.Format(rm.GetString("Err_PDFCopyFile"), strFilename, strFormCopy, excp.ToString))
                 Exit Sub
             End Try
             Try
@@ -51,42 +51,42 @@ Partial Public Class FormView
             End Try
             ' The form ID and version are stamped into the blank copy before Acrobat opens it.
             fasOps.AdjustFormID(strFilename, m_form.FormID, m_form.Version)
-            acrobatApp = CreateObject("AcroExch.AVDoc")
-            acrobatApp.Open(strFilename, "")
+            avDoc = CreateObject("AcroExch.AVDoc")
+            avDoc.Open(strFilename, "")
 
-            pdfDoc = acrobatApp.GetPDDoc
-            Dim dtmpdoc As Acrobat.CAcroAVDoc
-            Dim dtmpPDDoc As Acrobat.CAcroPDDoc
-            dtmpdoc = CreateObject("AcroExch.AVDoc")
-            dtmpdoc.Open(tmpFilename, "")
-            dtmpPDDoc = dtmpdoc.GetPDDoc
+            pdfDoc = avDoc.GetPDDoc
+            Dim formAvDoc As Acrobat.CAcroAVDoc
+            Dim formPdDoc As Acrobat.CAcroPDDoc
+            formAvDoc = CreateObject("AcroExch.AVDoc")
+            formAvDoc.Open(strFormCopy, "")
+            formPdDoc = formAvDoc.GetPDDoc
             ' Inserting at -1 puts the form's pages ahead of the blank DLD pages. The form pages
             ' keep indexes 0 to PageCount-1, and the later delete can remove the upper half.
-            pdfDoc.InsertPages(-1, dtmpPDDoc, 0, dtmpPDDoc.GetNumPages, 0)
+            pdfDoc.InsertPages(-1, formPdDoc, 0, formPdDoc.GetNumPages, 0)
 
             ' Save(1, ...) does a full save. The temp document is then closed with 1, so Acrobat
             ' does not prompt to save it.
             pdfDoc.Save(1, strFilename)
-            dtmpdoc.Close(1)
-            ReleaseComObject(dtmpdoc)
-            ReleaseComObject(dtmpPDDoc)
+            formAvDoc.Close(1)
+            ReleaseComObject(formAvDoc)
+            ReleaseComObject(formPdDoc)
             If Not frmStatus Is Nothing Then
                 frmStatus.pbStatus.PerformStep()
             End If
         Else
-            acrobatApp = CreateObject("AcroExch.AVDoc")
-            acrobatApp.Open(strFilename, "")
-            pdfDoc = acrobatApp.GetPDDoc
-            acrobatApp.BringToFront()
+            avDoc = CreateObject("AcroExch.AVDoc")
+            avDoc.Open(strFilename, "")
+            pdfDoc = avDoc.GetPDDoc
+            avDoc.BringToFront()
         End If
 
         Try
-            iMe = CreateObject("AFormAut.App")
-            vbd = iMe.Fields
+            formsApp = CreateObject("AFormAut.App")
+            formFields = formsApp.Fields
             ' m_form fills the Acrobat field collection from the scratch drawing control. The
             ' AFormAut app is released once the fields are built.
-            m_form.BuildPDFForm(vbd, m_scratchPD, frmStatus)
-            ReleaseComObject(iMe)
+            m_form.BuildPDFForm(formFields, m_scratchPD, frmStatus)
+            ReleaseComObject(formsApp)
 
             If bInsertDLD Then
                 'add DLD annotations
@@ -101,15 +101,15 @@ Partial Public Class FormView
                 pdfDoc.Save(1, strFilename)
                 ' The copied annotations are saved and the document closed before reopening, so
                 ' the page deletion works on the file that already holds them.
-                acrobatApp.Close(1)
-                ReleaseComObject(acrobatApp)
+                avDoc.Close(1)
+                ReleaseComObject(avDoc)
                 ReleaseComObject(pdfDoc)
 
                 'reopen the new form and delete the temp pages
-                acrobatApp = CreateObject("AcroExch.AVDoc")
-                acrobatApp.Open(strFilename, "")
+                avDoc = CreateObject("AcroExch.AVDoc")
+                avDoc.Open(strFilename, "")
 
-                pdfDoc = acrobatApp.GetPDDoc
+                pdfDoc = avDoc.GetPDDoc
                 ' After InsertPages the file holds the form's own pages followed by the blank DLD
                 ' pages, so deleting zero-based pages PageCount to PageCount*2-1 drops the blanks.
                 ' With 3 pages that removes pages 3 to 5 of 6. This only works if the blank file
@@ -129,9 +129,9 @@ Partial Public Class FormView
             End If
             'actuate the changes
             pdfDoc.Save(1, strFilename)
-            acrobatApp.Close(1)
+            avDoc.Close(1)
 
-            ReleaseComObject(acrobatApp)
+            ReleaseComObject(avDoc)
             ReleaseComObject(pdfDoc)
             If Not frmStatus Is Nothing Then
                 frmStatus.pbStatus.PerformStep()

@@ -18,7 +18,7 @@ Partial Public Class FormView
         Dim i As Integer
         Dim shpNew As POLARDRAW20Lib.shape
         Dim DELshapes As ArrayList
-        Dim rtFOO As New RichTextBox
+        Dim rtbSource As New RichTextBox
         Dim colorCurr As Drawing.Color
         Dim fntCurr As Font
         DELshapes = New ArrayList
@@ -37,10 +37,10 @@ Partial Public Class FormView
                 If eShape.Text.RTFText.Length > 0 Then
 
                     ' is there any visible text to export?
-                    rtFOO.Rtf = eShape.Text.RTFText
+                    rtbSource.Rtf = eShape.Text.RTFText
                     ' The source shape is deleted only when the rich text yields at least one
                     ' line; with no lines nothing is added and the shape is kept.
-                    If rtFOO.Lines.Length > 0 Then
+                    If rtbSource.Lines.Length > 0 Then
                         DELshapes.Add(eShape)
                     End If
 
@@ -54,18 +54,18 @@ Partial Public Class FormView
                     Dim TT As Integer = System.Math.Min(eShape.Top, eShape.Bottom)
 
                     ' Mono reads the closing paragraph mark back as an empty last line, which gets no text.
-                    For Each value As String In rtFOO.Text.TrimEnd(ControlChars.Lf).Split(ControlChars.Lf)
+                    For Each value As String In rtbSource.Text.TrimEnd(ControlChars.Lf).Split(ControlChars.Lf)
                         shpNew = PDCtl.ActivePage.Shapes.AddText(value, LL, TT)
                         valueLen = value.Length    ' record the length in characters
                         ' startIDX tracks where each line begins in the rich text box's text, so
                         ' only that line's formatting is read. For lines "ab" and "cde":
                         ' select(0,2), then startIDX = 3, select(3,3).
-                        rtFOO.Select(startIDX, valueLen)    ' select the text in the rich text box
+                        rtbSource.Select(startIDX, valueLen)    ' select the text in the rich text box
                         startIDX += (valueLen + 1)    ' +1 for the carriage return
-                        colorCurr = rtFOO.SelectionColor
-                        fntCurr = rtFOO.SelectionFont
+                        colorCurr = rtbSource.SelectionColor
+                        fntCurr = rtbSource.SelectionFont
                         If fntCurr Is Nothing Then
-                            fntCurr = rtFOO.Font
+                            fntCurr = rtbSource.Font
                         End If
                         ' The line's text colour goes into Fill.Color. ToOle gives the 0x00BBGGRR
                         ' form, so pure red becomes 255.

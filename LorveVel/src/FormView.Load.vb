@@ -16,20 +16,20 @@ Partial Public Class FormView
     'Set valid background image resolutions from the registry.
     Public Sub SetBGResolutions()
 
-        Dim strTik As String
+        Dim strResolutions As String
         Dim arrTik As ArrayList
         Dim element As String
         Dim repKey As RegistryKey
 
         repKey = RegMgr.OpenOrCreateMFDSubKey("")
         arrTik = New ArrayList
-        strTik = CStr(repKey.GetValue("BackgroundResolutions", ""))
+        strResolutions = CStr(repKey.GetValue("BackgroundResolutions", ""))
         ' The list is cleared first so that calling this again on the same form does not add
         ' duplicate entries.
         Me.m_form.BGResolutions.Clear()
         ' Only the seven listed values are accepted. For example "72,150,999" adds 72 and 150, and
         ' " 96" with a space matches nothing. An empty or missing value leaves the list empty.
-        For Each element In strTik.Split(","c)
+        For Each element In strResolutions.Split(","c)
             Select Case element
                 Case "72"
                     Me.m_form.BGResolutions.Add(CUInt(72))
@@ -190,14 +190,14 @@ Partial Public Class FormView
         If m_form.SystemVersion <> MFForm.SystemVersions.Version10_0 Then
             'Systems before this have never saved their version numbers.
             'Compensate for changes.
-            Dim bou As Boolean
-            bou = False
+            Dim bUpdateVersion As Boolean
+            bUpdateVersion = False
             ' When the registry value is not "1" the update is mandatory, and declining closes the
             ' form. Otherwise declining keeps the form loaded at its stored version.
             If RegMgr.ReadStrValue("EnableSystemVersioning", "") <> "1" Then
                 If MFDMsgBox(String.Format(rm.GetString("Q_ForcedUpdateVersion"), rm.GetBrandedString("ProductFamily")) _
                             , MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                    bou = True
+                    bUpdateVersion = True
                 Else
                     'Discard form and close.
                     Dirty = False
@@ -207,10 +207,10 @@ Partial Public Class FormView
             Else
                 If MFDMsgBox(String.Format(rm.GetString("Q_UpdateVersion"), rm.GetBrandedString("ProductFamily")) _
                            , MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                    bou = True
+                    bUpdateVersion = True
                 End If
             End If
-            If bou Then
+            If bUpdateVersion Then
                 m_form.CompensateForEarlierVersion(CInt(m_form.SystemVersion), 9)
                 m_form.SystemVersion = MFForm.SystemVersions.Version10_0
             End If
@@ -344,7 +344,7 @@ Partial Public Class FormView
         Dim i As Integer
         Dim currentPage As Integer
         Dim strOldFormID As String
-        Dim ocus As Boolean
+        Dim bOldCustomPageSize As Boolean
         Dim oldX As Single, oldY As Single
 
         dlg = New MFFormProp
@@ -364,7 +364,7 @@ Partial Public Class FormView
 
         ' The old size values are captured before SaveFormValues writes the dialog's values into
         ' the form.
-        ocus = m_form.CustomPageSize
+        bOldCustomPageSize = m_form.CustomPageSize
         oldX = m_form.CustomWidth
         oldY = m_form.CustomHeight
 
@@ -380,7 +380,7 @@ Partial Public Class FormView
         currentPage = m_form.PageNum
         ' Every page is visited to apply the new size. i tracks the page index alongside the
         ' enumeration, and the original page is shown again afterwards.
-        If m_form.CustomPageSize <> ocus Then
+        If m_form.CustomPageSize <> bOldCustomPageSize Then
             For Each frmPage In m_form.Pages
                 GotoPage(i, False)
                 SetPageSize(m_PDCtls(CInt(i)))

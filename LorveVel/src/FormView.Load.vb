@@ -17,12 +17,10 @@ Partial Public Class FormView
     Public Sub SetBGResolutions()
 
         Dim strResolutions As String
-        Dim arrTik As ArrayList
         Dim element As String
         Dim repKey As RegistryKey
 
         repKey = RegMgr.OpenOrCreateMFDSubKey("")
-        arrTik = New ArrayList
         strResolutions = CStr(repKey.GetValue("BackgroundResolutions", ""))
         ' The list is cleared first so that calling this again on the same form does not add
         ' duplicate entries.

@@ -574,9 +574,9 @@ Partial Public Class FormView
              Optional ByRef xcbg As MFCheckboxGroup = Nothing, Optional ByVal bCreateCaption As Boolean = False, _
             Optional nCols As Integer = 1, Optional nRows As Integer = 0, _
             Optional bDownThenAcross As Boolean = True) As Selection
-        Dim gxx As Drawing.Graphics = CreateGraphics()
+        Dim g As Drawing.Graphics = CreateGraphics()
         Try
-            xcbg.InstantiateManagedObjects(m_scratchPD, gxx, x, y, bCreateCaption, m_form.DPrefs, nCols, nRows, bDownThenAcross, Nothing)
+            xcbg.InstantiateManagedObjects(m_scratchPD, g, x, y, bCreateCaption, m_form.DPrefs, nCols, nRows, bDownThenAcross, Nothing)
         Catch ex As Exception
             DumpException(ex)
         End Try
@@ -591,14 +591,14 @@ Partial Public Class FormView
         ' give its size directly; an empty selection gives 0 by 0.
         Dim scbg As Selection = CreateCheckboxGroup(0, 0, xcbg, bCreateCaption, nCols, nRows, bDownThenAcross)
 
-        Dim xx11 As Integer
-        Dim yy11 As Integer
+        Dim nMaxRight As Integer
+        Dim nMaxBottom As Integer
         For si As Integer = 1 To scbg.ShapeRange.Count
             Dim sx As Shape = scbg.ShapeRange.Item(si)
-            xx11 = Math.Max(sx.Right, xx11)
-            yy11 = Math.Max(sx.Bottom, yy11)
+            nMaxRight = Math.Max(sx.Right, nMaxRight)
+            nMaxBottom = Math.Max(sx.Bottom, nMaxBottom)
         Next
-        Dim rx As New Drawing.Rectangle(0, 0, xx11, yy11)
+        Dim rx As New Drawing.Rectangle(0, 0, nMaxRight, nMaxBottom)
         Return rx
     End Function
     Public Function AddCheckboxGroup(ByVal x As Long, ByVal y As Long, _

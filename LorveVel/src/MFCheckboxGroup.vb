@@ -351,8 +351,8 @@ Public Class MFCheckboxGroup
         xg.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
 
         'get font height and frange
-        Dim _ABC As StringFormat = CType(StringFormat.GenericTypographic.Clone, StringFormat)
-        _ABC.FormatFlags = StringFormatFlags.MeasureTrailingSpaces
+        Dim _sfTypographic As StringFormat = CType(StringFormat.GenericTypographic.Clone, StringFormat)
+        _sfTypographic.FormatFlags = StringFormatFlags.MeasureTrailingSpaces
         Dim _fontH As New Font(xprefs.CBFontTypeface, ((m_fSizeY - (m_fInset * 2)) / TwipsPerPoint))
 
         xpd.ActivePage.Shapes.Delete()                 ' unless we kill these, SetPosition() recursion goes crazy
@@ -701,7 +701,7 @@ Public Class MFCheckboxGroup
         ' The Graphics passed in is disposed here, so a caller cannot use it after this call.
         xg.Dispose()                                ' have to tell NET I'm done with my handle
         _fontH.Dispose()
-        _ABC.Dispose()
+        _sfTypographic.Dispose()
 
         '
         '   finally, group all the selected elements into group 0
@@ -798,7 +798,7 @@ Public Class MFCheckboxGroup
         Dim nHeight As Integer
         Dim nWidth As Integer
         Dim nLeft As Integer
-        Dim nTemp As Integer
+        Dim nTopPt As Integer
         Dim iii As Integer
         Dim _field As AFORMAUTLib.Field = Nothing
         Dim _shapeCheckbox As POLARDRAW20Lib.Shape = Nothing
@@ -843,9 +843,9 @@ Public Class MFCheckboxGroup
             ' 20, a top at 1440 becomes 720.
             nLeft = CInt(Math.Min(_shapeCheckbox.Left, _shapeCheckbox.Right) / TwipsPerPoint)
             If xpd.ActivePage.Landscape Then
-                nTemp = CInt((xpd.ActivePage.Width - Math.Min(_shapeCheckbox.Top, _shapeCheckbox.Bottom)) / TwipsPerPoint)
+                nTopPt = CInt((xpd.ActivePage.Width - Math.Min(_shapeCheckbox.Top, _shapeCheckbox.Bottom)) / TwipsPerPoint)
             Else
-                nTemp = CInt((xpd.ActivePage.Height - Math.Min(_shapeCheckbox.Top, _shapeCheckbox.Bottom)) / TwipsPerPoint)
+                nTopPt = CInt((xpd.ActivePage.Height - Math.Min(_shapeCheckbox.Top, _shapeCheckbox.Bottom)) / TwipsPerPoint)
             End If
             nWidth = CInt(Math.Abs(_shapeCheckbox.Width / TwipsPerPoint))
             nHeight = CInt(Math.Abs(_shapeCheckbox.Height / TwipsPerPoint))
@@ -853,10 +853,10 @@ Public Class MFCheckboxGroup
             If Mutex Then
                 ' Every radio widget is added under the group's one PDF name, which makes them a
                 ' single radio group. Their export values are set once after the loop.
-                _field = xfields.Add(GetPDFSafeName(), "radiobutton", CShort(pagenum), nLeft, nTemp, nLeft + nWidth, nTemp - nHeight)
+                _field = xfields.Add(GetPDFSafeName(), "radiobutton", CShort(pagenum), nLeft, nTopPt, nLeft + nWidth, nTopPt - nHeight)
                 _exportValues(x) = mfcb.Value
             Else
-                _field = xfields.Add(mfcb.GetPDFSafeName(), "checkbox", CShort(pagenum), nLeft, nTemp, nLeft + nWidth, nTemp - nHeight)
+                _field = xfields.Add(mfcb.GetPDFSafeName(), "checkbox", CShort(pagenum), nLeft, nTopPt, nLeft + nWidth, nTopPt - nHeight)
                 _exportValues(0) = mfcb.Value
 
                 _field.SetExportValues(_exportValues)                  ' these have to be inside the loop, as "exportValues" preserves state for all checkboxes

@@ -799,14 +799,12 @@ Public Class MFCheckboxGroup
         Dim nWidth As Integer
         Dim nLeft As Integer
         Dim nTopPt As Integer
-        Dim iii As Integer
         Dim _field As AFORMAUTLib.Field = Nothing
         Dim _shapeCheckbox As POLARDRAW20Lib.Shape = Nothing
         Dim _exportValues() As String
         Dim _lhshapes As Hashtable
         '
         ' this function select the group, and then "select" each individual checkbox component
-        iii = 0
         ' first, select our control
         _shapeCheckbox = xpd.ActivePage.Shapes.ItemFromID(m_nShapeID)
         xpd.ActivePage.Selection.Clear()

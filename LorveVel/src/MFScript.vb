@@ -878,14 +878,14 @@ Imports TalroVel.MiForms.Validation
     If m_bWindowsMobile Then
       Dim str As String
       Dim strret As String
-      Dim bytUFO() As Byte
+      Dim bytSkeletonWM() As Byte
 
       Dim xstr As Stream = xasm.GetManifestResourceStream("LorveVel.ScriptClassSkeletonWM.txt")
-      ReDim bytUFO(xstr.Length - 1)
-      xstr.Read(bytUFO, 0, xstr.Length)
+      ReDim bytSkeletonWM(xstr.Length - 1)
+      xstr.Read(bytSkeletonWM, 0, xstr.Length)
       xstr.Close()
       Dim aEncoding As New System.Text.ASCIIEncoding
-      str = aEncoding.GetString(bytUFO)
+      str = aEncoding.GetString(bytSkeletonWM)
 
       strret = str
       Return strret
@@ -893,19 +893,19 @@ Imports TalroVel.MiForms.Validation
       Return GetNewestJSSkeleton()
     End If
 
-    Dim str_ As String
-    Dim strret_ As String
-    Dim bytUFO_() As Byte
+    Dim strSkeleton As String
+    Dim strResult As String
+    Dim bytSkeleton() As Byte
 
-    Dim xstr_ As Stream = xasm.GetManifestResourceStream("LorveVel.ScriptClassSkeleton.txt")
-    ReDim bytUFO_(xstr_.Length - 1)
-    xstr_.Read(bytUFO_, 0, xstr_.Length)
-    xstr_.Close()
-    Dim aEncoding_ As New System.Text.ASCIIEncoding
-    str_ = aEncoding_.GetString(bytUFO_)
+    Dim xstrSkeleton As Stream = xasm.GetManifestResourceStream("LorveVel.ScriptClassSkeleton.txt")
+    ReDim bytSkeleton(xstrSkeleton.Length - 1)
+    xstrSkeleton.Read(bytSkeleton, 0, xstrSkeleton.Length)
+    xstrSkeleton.Close()
+    Dim xAsciiEncoding As New System.Text.ASCIIEncoding
+    strSkeleton = xAsciiEncoding.GetString(bytSkeleton)
 
-    strret_ = str_
-    Return strret_
+    strResult = strSkeleton
+    Return strResult
   End Function
 
   Public Shared Function GetNewestJSSkeleton() As String

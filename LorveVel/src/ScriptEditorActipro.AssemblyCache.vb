@@ -18,14 +18,14 @@ Partial Public Class ScriptEditorActipro
     ''' or repeat it afterwards; then both CompileScript passes run at once.
     ''' </summary>
     Private Sub miCompile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miCompile.Click
-        If Not realCompilationTimer Is Nothing Then
-            realCompilationTimer.Dispose()
-            realCompilationTimer = Nothing
+        If Not compileTimer Is Nothing Then
+            compileTimer.Dispose()
+            compileTimer = Nothing
         End If
 
-        If Not fakeCompilationTimer Is Nothing Then
-            fakeCompilationTimer.Dispose()
-            fakeCompilationTimer = Nothing
+        If Not syntaxCheckTimer Is Nothing Then
+            syntaxCheckTimer.Dispose()
+            syntaxCheckTimer = Nothing
         End If
 
         CompileScript(False)

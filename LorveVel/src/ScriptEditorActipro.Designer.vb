@@ -157,13 +157,13 @@ Partial Public Class ScriptEditorActipro
 #Region "Private Fields"
 
     Private initialAddTimer As System.Threading.Timer
-    Private aed As AddEventDelegate
+    Private addEventHandler As AddEventDelegate
 
-    Private cd As CompileDelegate
+    Private compileHandler As CompileDelegate
 
-    Private realCompilationTimer As System.Threading.Timer
+    Private compileTimer As System.Threading.Timer
 
-    Private fakeCompilationTimer As System.Threading.Timer
+    Private syntaxCheckTimer As System.Threading.Timer
 
 #End Region
 

@@ -127,24 +127,24 @@ Partial Public Class ScriptEditorActipro
 	Private Sub editor_DocumentTextChanged(ByVal sender As Object, ByVal e As DocumentModificationEventArgs) Handles editor.DocumentTextChanged
 
 		'---- Real-time compilation (has a longer delay) ------
-		If Me.realCompilationTimer Is Nothing Then
+		If Me.compileTimer Is Nothing Then
 			' A one-shot timer (period Infinite) whose state argument True tells
 			' handleCompileTimer to run the real compile. The 15000 ms delay is restarted on every
 			' edit, so the compile runs only after 15 s without changes. System.Threading.Timer
 			' calls back on a thread-pool thread, not the UI thread.
-			Me.realCompilationTimer = New System.Threading.Timer(New Threading.TimerCallback(AddressOf handleCompileTimer), True, 15000, Threading.Timeout.Infinite)
+			Me.compileTimer = New System.Threading.Timer(New Threading.TimerCallback(AddressOf handleCompileTimer), True, 15000, Threading.Timeout.Infinite)
 		Else
-			realCompilationTimer.Change(15000, Threading.Timeout.Infinite)
+			compileTimer.Change(15000, Threading.Timeout.Infinite)
 		End If
 
-		'---- Fake real-time compilation ------
-		If Me.fakeCompilationTimer Is Nothing Then
-			' Same callback with state False for the fake compile, on a shorter 5000 ms one-shot
+		'---- Quick syntax check (shorter delay) ------
+		If Me.syntaxCheckTimer Is Nothing Then
+			' Same callback with state False for the syntax check, on a shorter 5000 ms one-shot
 			' delay. The two timers are independent, so both fire after a pause in editing, 5 s
 			' and 15 s after the last change.
-			Me.fakeCompilationTimer = New System.Threading.Timer(New Threading.TimerCallback(AddressOf handleCompileTimer), False, 5000, Threading.Timeout.Infinite)
+			Me.syntaxCheckTimer = New System.Threading.Timer(New Threading.TimerCallback(AddressOf handleCompileTimer), False, 5000, Threading.Timeout.Infinite)
 		Else
-			fakeCompilationTimer.Change(5000, Threading.Timeout.Infinite)
+			syntaxCheckTimer.Change(5000, Threading.Timeout.Infinite)
 		End If
 	End Sub
 
@@ -153,12 +153,12 @@ Partial Public Class ScriptEditorActipro
 		' Any key, including navigation keys that change no text, postpones both pending compiles.
 		' The timers are only created by the first text change, so keys pressed before any edit
 		' start nothing.
-		If Me.fakeCompilationTimer IsNot Nothing Then
-			fakeCompilationTimer.Change(5000, Threading.Timeout.Infinite)
+		If Me.syntaxCheckTimer IsNot Nothing Then
+			syntaxCheckTimer.Change(5000, Threading.Timeout.Infinite)
 		End If
 
-		If Me.realCompilationTimer IsNot Nothing Then
-			realCompilationTimer.Change(15000, Threading.Timeout.Infinite)
+		If Me.compileTimer IsNot Nothing Then
+			compileTimer.Change(15000, Threading.Timeout.Infinite)
 		End If
 
 

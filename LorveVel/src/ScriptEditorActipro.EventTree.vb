@@ -715,11 +715,11 @@ Partial Public Class ScriptEditorActipro
     Public Sub HandleAddEventTimer(ByVal state As System.Object)
         If (_InitialSig IsNot Nothing) Then
             Dim handler As New AddEventDelegate(AddressOf AddEventFromDelegate)
-            aed = handler
+            addEventHandler = handler
             ' Invoke blocks the timer thread until AddEventFromDelegate has run on the UI
             ' thread. A later timer finds _InitialSig cleared and does nothing.
             Me.Invoke(handler)
-            aed = Nothing
+            addEventHandler = Nothing
         End If
     End Sub
 

@@ -529,21 +529,21 @@ Partial Public Class ScriptEditorActipro
   End Sub
 
   ''' <summary>
-  ''' Runs on a thread-pool thread. state tells which one-shot timer fired: True for the real
-  ''' compile timer, False for the fake one. That timer is disposed and cleared so a new one can
+  ''' Runs on a thread-pool thread. state tells which one-shot timer fired: True for
+  ''' compileTimer, False for syntaxCheckTimer. That timer is disposed and cleared so a new one can
   ''' be created for the next compile.
   ''' </summary>
   Private Sub handleCompileTimer(state As Object)
     Try
       If CBool(state) = False Then
-        fakeCompilationTimer.Dispose()
-        fakeCompilationTimer = Nothing
+        syntaxCheckTimer.Dispose()
+        syntaxCheckTimer = Nothing
       Else
-        realCompilationTimer.Dispose()
-        realCompilationTimer = Nothing
+        compileTimer.Dispose()
+        compileTimer = Nothing
       End If
       Dim handler As New CompileDelegate(AddressOf CompileFromDelegate)
-      cd = handler
+      compileHandler = handler
       ' now call the delegate on this thread
       Dim args(0) As Object
       args(0) = state
@@ -551,7 +551,7 @@ Partial Public Class ScriptEditorActipro
       ' returns. Exceptions are caught here because an unhandled exception in a timer callback
       ' would end the process.
       Invoke(handler, args)
-      cd = Nothing
+      compileHandler = Nothing
     Catch ex As Exception
     End Try
   End Sub

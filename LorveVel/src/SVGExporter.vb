@@ -162,7 +162,7 @@ Public Class SVGExporter
         Return newBitmap
     End Function
 
-    Private Sub XYWidthHeight(ByVal xmlNode As XmlNode, ByVal x As Double, ByVal y As Double, ByVal width As Double, ByVal height As Double)
+    Private Sub SetBoxAttributes(ByVal xmlNode As XmlNode, ByVal x As Double, ByVal y As Double, ByVal width As Double, ByVal height As Double)
 
         Dim actualX As Double
         Dim actualWidth As Double
@@ -191,11 +191,11 @@ Public Class SVGExporter
         AddAttribute(xmlNode, "height", TwipsToCM(actualHeight))
     End Sub
 
-    Private Sub SVGImage(ByVal polarShape As POLARDRAW20Lib.Shape, ByVal svgNode As XmlNode, ByVal yCheat As Double)
+    Private Sub SVGImage(ByVal polarShape As POLARDRAW20Lib.Shape, ByVal svgNode As XmlNode, ByVal yOffset As Double)
 
         Dim imgShape As XmlNode = _XMLDoc.CreateElement("image", _XMLDoc.DocumentElement.NamespaceURI)
         svgNode.AppendChild(imgShape)
-        XYWidthHeight(imgShape, polarShape.Left, polarShape.Top, polarShape.Width, polarShape.Height)
+        SetBoxAttributes(imgShape, polarShape.Left, polarShape.Top, polarShape.Width, polarShape.Height)
 
         'Take polaroid, convert in to bitmap, and save to stream
         _PolarDraw.ActivePage.Selection.Clear()
@@ -238,9 +238,9 @@ Public Class SVGExporter
 
                 'HACK ALERT!!!!!!
                 'Y Value gets fucked with during export make the change here
-                If yCheat <> 0 Then
+                If yOffset <> 0 Then
                     aAttr = imgShape.Attributes("y")
-                    aAttr.Value = (Convert.ToDouble(aAttr.Value, System.Globalization.CultureInfo.InvariantCulture) + yCheat).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    aAttr.Value = (Convert.ToDouble(aAttr.Value, System.Globalization.CultureInfo.InvariantCulture) + yOffset).ToString(System.Globalization.CultureInfo.InvariantCulture)
                 End If
 
                 bm.Dispose()
@@ -338,7 +338,7 @@ Public Class SVGExporter
         Dim eRect As XmlNode = _XMLDoc.CreateElement("rect", _XMLDoc.DocumentElement.NamespaceURI)
         parentNode.AppendChild(eRect)
 
-        XYWidthHeight(eRect, x, y, width, height)
+        SetBoxAttributes(eRect, x, y, width, height)
         AddAttribute(eRect, "stroke", "none")
 
         Dim aFill As XmlAttribute
@@ -397,7 +397,7 @@ Public Class SVGExporter
 
     End Sub
 
-    Private Sub RTFHTML(ByVal polarShape As POLARDRAW20Lib.Shape, ByVal svgNode As XmlNode, ByVal html As String)
+    Private Sub SVGRichText(ByVal polarShape As POLARDRAW20Lib.Shape, ByVal svgNode As XmlNode, ByVal html As String)
 
         Dim svgGNode As XmlNode = _XMLDoc.CreateElement("g", _XMLDoc.DocumentElement.NamespaceURI)
         svgNode.AppendChild(svgGNode)
@@ -405,7 +405,7 @@ Public Class SVGExporter
         Dim foreignNode As XmlNode = _XMLDoc.CreateElement("foreignObject", _XMLDoc.DocumentElement.NamespaceURI)
         svgGNode.AppendChild(foreignNode)
 
-        XYWidthHeight(foreignNode, polarShape.Left, polarShape.Top, polarShape.Width, polarShape.Height)
+        SetBoxAttributes(foreignNode, polarShape.Left, polarShape.Top, polarShape.Width, polarShape.Height)
 
         ' Parse line breaks...
         Dim htmlSplit() As String = html.Split(New Char() {ControlChars.Cr})
@@ -489,7 +489,7 @@ Public Class SVGExporter
 
                 htmlString = htmlString.Replace("border-style:solid;", "")
 
-                RTFHTML(polarShape, nodeToUse, htmlString)
+                SVGRichText(polarShape, nodeToUse, htmlString)
 
             Else
                 SVGImage(polarShape, nodeToUse, 0)
@@ -499,7 +499,7 @@ Public Class SVGExporter
 
             Dim rect As XmlNode = _XMLDoc.CreateElement("rect", _XMLDoc.DocumentElement.NamespaceURI)
             nodeToUse.AppendChild(rect)
-            XYWidthHeight(rect, polarShape.Left, polarShape.Top, polarShape.Width, polarShape.Height)
+            SetBoxAttributes(rect, polarShape.Left, polarShape.Top, polarShape.Width, polarShape.Height)
             If polarShape.HasLine Then
                 AddAttribute(rect, "stroke", SVGColor(polarShape.Line.Color))
                 AddAttribute(rect, "stroke-width", TwipsToCM(polarShape.Line.Width))

@@ -35,7 +35,7 @@ Partial Public Class FormView
     ''' False, and the message shows only when bShowMessage is True.
     ''' </summary>
     Private Function IsFormControlDeleteLocked(ByVal bShowMessage As Boolean) As Boolean
-        Dim bFlag As Boolean = False
+        Dim bLocked As Boolean = False
         If m_form.FormLock.IsLocked Then
             Dim i, numShapes As Integer
             ' ShapeRange is indexed from 1, so the loop runs 1 To Count.
@@ -47,17 +47,17 @@ Partial Public Class FormView
                     If .Managed Then
                         Dim xFormControl As MFFormControl = DirectCast(m_shapeToControl(m_form.PageNum).Item(.ID), MFFormControl)
                         If xFormControl.FormLock_LockDelete Then
-                            bFlag = True
+                            bLocked = True
                             Exit For
                         End If
                     End If
                 End With
             Next
         End If
-        If bFlag Then
+        If bLocked Then
             If bShowMessage Then MFDMsgBox(rm.GetString("FrmLock_DeleteCurrentControlsLocked"), MsgBoxStyle.Information, "Form control deleting locked")
         End If
-        Return bFlag
+        Return bLocked
     End Function
 
     ''' <summary>
@@ -65,7 +65,7 @@ Partial Public Class FormView
     ''' first locked control found ends the scan.
     ''' </summary>
     Private Function IsFormControlTabOrderLocked(ByVal bShowMessage As Boolean) As Boolean
-        Dim bFlag As Boolean = False
+        Dim bLocked As Boolean = False
         If m_form.FormLock.IsLocked Then
             Dim i, numShapes As Integer
             numShapes = PDCtl.ActivePage.Selection.ShapeRange.Count
@@ -74,33 +74,33 @@ Partial Public Class FormView
                     If .Managed Then
                         Dim xFormControl As MFFormControl = DirectCast(m_shapeToControl(m_form.PageNum).Item(.ID), MFFormControl)
                         If xFormControl.FormLock_LockTabOrder Then
-                            bFlag = True
+                            bLocked = True
                             Exit For
                         End If
                     End If
                 End With
             Next
         End If
-        If bFlag Then
+        If bLocked Then
             If bShowMessage Then MFDMsgBox(rm.GetString("FrmLock_ChangeTabOrderLocked"), MsgBoxStyle.Information, "Form control tab order locked")
         End If
-        Return bFlag
+        Return bLocked
     End Function
 
     ''' <summary>
     ''' Depends only on the form-level lock flags, not on the current selection.
     ''' </summary>
     Private Function IsAddingNewFormControlLocked(ByVal bShowMessage As Boolean) As Boolean
-        Dim bFlag As Boolean = False
+        Dim bLocked As Boolean = False
         If m_form.FormLock.IsLocked Then
             If m_form.FormLock.FieldAddNewFieldsLocked Then
-                bFlag = True
+                bLocked = True
             End If
         End If
-        If bFlag Then
+        If bLocked Then
             If bShowMessage Then MFDMsgBox(rm.GetString("FrmLock_AddNewControlsLocked"), MsgBoxStyle.Information, "Adding form controls locked")
         End If
-        Return bFlag
+        Return bLocked
     End Function
 
 #End Region

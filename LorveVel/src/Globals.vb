@@ -328,7 +328,7 @@ Module Globals
     Function GetGeometry(strFilename As String, strName As String, ByRef w As Integer, ByRef h As Integer, ByRef inset As Integer) As Boolean
         Dim sin As StreamReader
         Dim strLine As String
-        Dim stabparm() As String
+        Dim aryFields() As String
 
         ' Open text files (one for each line type) existing in the CB
         ' Read in control type geometry
@@ -342,17 +342,17 @@ Module Globals
         Do While Not strLine Is Nothing
 
             ' strLine contains name followed by 4 values separated by tabs
-            stabparm = strLine.Split(Chr(9))
+            aryFields = strLine.Split(Chr(9))
 
             ' Values ordered as name width height inset
-            If stabparm.Length = 4 Then
+            If aryFields.Length = 4 Then
                 ' search the text file for the name of the control type
-                If stabparm(0) = strName Then
+                If aryFields(0) = strName Then
 
                     ' on match
-                    w = CInt(stabparm(1))
-                    h = CInt(stabparm(2))
-                    inset = CInt(stabparm(3))
+                    w = CInt(aryFields(1))
+                    h = CInt(aryFields(2))
+                    inset = CInt(aryFields(3))
 
                     sin.Close()
                     Return True

@@ -418,8 +418,8 @@ Partial Public Class UCDatapath
         ' Swaps with the previous entry and selection follows the moved item. For example, index 2
         ' becomes index 1.
         Dim datapath As MFDatapath = DirectCast(m_aryDatapaths(nIndex), MFDatapath)
-        Dim otheranswer As MFDatapath = DirectCast(m_aryDatapaths(nIndex - 1), MFDatapath)
-        m_aryDatapaths(nIndex) = otheranswer
+        Dim xdpNeighbour As MFDatapath = DirectCast(m_aryDatapaths(nIndex - 1), MFDatapath)
+        m_aryDatapaths(nIndex) = xdpNeighbour
         m_aryDatapaths(nIndex - 1) = datapath
 
         LoadDatapathList()
@@ -446,8 +446,8 @@ Partial Public Class UCDatapath
 
         ' Swaps with the next entry and selection follows the moved item to nIndex + 1.
         Dim datapath As MFDatapath = DirectCast(m_aryDatapaths(nIndex), MFDatapath)
-        Dim otheranswer As MFDatapath = DirectCast(m_aryDatapaths(nIndex + 1), MFDatapath)
-        m_aryDatapaths(nIndex) = otheranswer
+        Dim xdpNeighbour As MFDatapath = DirectCast(m_aryDatapaths(nIndex + 1), MFDatapath)
+        m_aryDatapaths(nIndex) = xdpNeighbour
         m_aryDatapaths(nIndex + 1) = datapath
 
         LoadDatapathList()

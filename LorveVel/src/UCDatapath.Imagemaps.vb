@@ -441,24 +441,24 @@ Partial Public Class UCDatapath
         'Only allow digits, commas, hyphens, and, if first, an asterisk
         Dim xStart As Integer = TBPDFPageRange.SelectionStart
         Dim xLen As Integer = TBPDFPageRange.SelectionLength
-        Dim stxt As String
-        stxt = TBPDFPageRange.Text
-        Dim sfixed As String
+        Dim strTyped As String
+        strTyped = TBPDFPageRange.Text
+        Dim strCleaned As String
 
-        sfixed = System.Text.RegularExpressions.Regex.Replace(stxt, "[^\d\-\,\*]", "") 'Remove anything but digits, commas, hyphens, and asterisks
-        sfixed = System.Text.RegularExpressions.Regex.Replace(sfixed, "^\*.+", "*") 'An asterisk at the beginning stands alone
-        sfixed = System.Text.RegularExpressions.Regex.Replace(sfixed, "^(.+)\*.*", "$1") 'No asterisk after a range
+        strCleaned = System.Text.RegularExpressions.Regex.Replace(strTyped, "[^\d\-\,\*]", "") 'Remove anything but digits, commas, hyphens, and asterisks
+        strCleaned = System.Text.RegularExpressions.Regex.Replace(strCleaned, "^\*.+", "*") 'An asterisk at the beginning stands alone
+        strCleaned = System.Text.RegularExpressions.Regex.Replace(strCleaned, "^(.+)\*.*", "$1") 'No asterisk after a range
         ' A run of mixed separators collapses to its first character, so "1,-2" becomes "1,2" and
         ' "1,,2--3" becomes "1,2-3".
-        sfixed = System.Text.RegularExpressions.Regex.Replace(sfixed, "([,\-])[,\-]+", "$1") 'No duplicate commas/hyphens
-        sfixed = System.Text.RegularExpressions.Regex.Replace(sfixed, "^[,\-]+", "") 'No commas/hyphens at beginning
+        strCleaned = System.Text.RegularExpressions.Regex.Replace(strCleaned, "([,\-])[,\-]+", "$1") 'No duplicate commas/hyphens
+        strCleaned = System.Text.RegularExpressions.Regex.Replace(strCleaned, "^[,\-]+", "") 'No commas/hyphens at beginning
 
         ' Setting Text raises TextChanged again, and that second pass finds nothing to strip. A
         ' caret lying past the removed characters is moved left by their count: typing a letter
         ' after "1,2" leaves "1,2" with the caret back at 3.
-        If (sfixed <> stxt) Then
-            Dim nRemove As Integer = stxt.Length - sfixed.Length
-            TBPDFPageRange.Text = sfixed
+        If (strCleaned <> strTyped) Then
+            Dim nRemove As Integer = strTyped.Length - strCleaned.Length
+            TBPDFPageRange.Text = strCleaned
             If (xLen > 0) Then 'Something was selected by the user; maybe we need to resize our selection.
                 If (xLen > nRemove) Then
                     xLen -= nRemove

@@ -648,7 +648,7 @@ UpdateSel:
         ' The shape ID must be in the current page's map; a missing control fails at Serialize.
         ctl = CType(m_shapeToControl.Item(m_form.PageNum).Item(e.lShapeID), MFFormControl)
 
-        Values = ctl.Serialize(m_binfor)
+        Values = ctl.Serialize(m_binFormatter)
 
         ' Hashtable.Add throws ArgumentException on a duplicate key, so the clipboard table must
         ' not already hold this shape ID.

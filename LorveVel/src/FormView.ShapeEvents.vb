@@ -51,7 +51,7 @@ Partial Public Class FormView
         stream = New MemoryStream(utf8buf)
         ' Deserializing makes a fresh control, so the pasted field shares no state with the one
         ' that was copied.
-        xctl = DirectCast(m_binfor.Deserialize(stream), MFFormControl)
+        xctl = DirectCast(m_binFormatter.Deserialize(stream), MFFormControl)
 
         ' The old name is kept so the picklist datamaps that pointed at it can be moved to the new
         ' name.
@@ -475,7 +475,7 @@ Partial Public Class FormView
         cmd = New UndoCtlProp
 
         'create a snapshot of the state of the control going into the commnad
-        cmd.Before = xctl.Serialize(m_binfor)
+        cmd.Before = xctl.Serialize(m_binFormatter)
         cmd.BeforeID = xctl.ShapeID
 
         'in RTL mode, the selected shape and the shape being edited might be different, so to handle
@@ -721,7 +721,7 @@ Partial Public Class FormView
             If Not bNonInteractive Then
 
                 'create a snapshot of the control after it has been edited
-                cmd.After = xctl.Serialize(m_binfor)
+                cmd.After = xctl.Serialize(m_binFormatter)
 
                 ' After a rebuild the pasted shape has a new ID; otherwise the shape keeps its ID.
                 If bChangeShape Then

@@ -262,8 +262,8 @@ Partial Public Class FormView
                 Else    ' do this for other unmanaged shapes (e.g. the curly braces)
                     ' update line color + width (used for stuff like curly braces)
                     shp.Line.Color = System.Convert.ToUInt32(ColorTranslator.ToOle(System.Drawing.Color.FromArgb(m_form.DPrefs.LineColorInt)))
-                    ' Width is the preference times 20, so a LineWidth of 1.5 gives 30.
-                    shp.Line.Width = 20 * m_form.DPrefs.LineWidth
+                    ' Width is the preference times TwipsPerPoint, so a LineWidth of 1.5 gives 30.
+                    shp.Line.Width = TwipsPerPoint * m_form.DPrefs.LineWidth
                 End If
             End If
         Next

@@ -345,7 +345,7 @@ Partial Public Class FormView
             Return (val * 240)
         End If
         If (mu = polMeasurementUnits.polMeasurementUnitPoints) Then
-            Return (val * 20.0#)
+            Return (val * TwipsPerPoint)
         End If
         If (mu = polMeasurementUnits.polMeasurementUnitTwips) Then
             Return (val)
@@ -376,7 +376,7 @@ Partial Public Class FormView
             Return (val / 240)
         End If
         If (mu = polMeasurementUnits.polMeasurementUnitPoints) Then
-            Return (val / 20.0#)
+            Return (val / TwipsPerPoint)
         End If
         If (mu = polMeasurementUnits.polMeasurementUnitTwips) Then
             Return (val)

@@ -344,8 +344,8 @@ Partial Public Class FormView
         Else
             'if the user has set the default line width and color, apply them
             With newShape
-                ' The preference is scaled by 20 and rounded, e.g. a width of 1.5 gives 30.
-                .Line.Width = CInt(20 * m_form.DPrefs.LineWidth)
+                ' The preference is scaled by TwipsPerPoint and rounded, e.g. a width of 1.5 gives 30.
+                .Line.Width = CInt(TwipsPerPoint * m_form.DPrefs.LineWidth)
                 newColor = Color.FromArgb(m_form.DPrefs.LineColorInt)
                 ' OLE colors are in BGR order, e.g. red (255, 0, 0) becomes &H0000FF; alpha is
                 ' dropped.

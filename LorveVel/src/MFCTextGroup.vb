@@ -502,7 +502,7 @@ Imports TalroVel.MiForms
         xsf = CType(StringFormat.GenericTypographic.Clone(), StringFormat)
         xsf.FormatFlags = StringFormatFlags.MeasureTrailingSpaces
         ' Example: SizeY 400 and Inset 20 give (400 - 40) / 20 * 0.85 = 15.3 points.
-        xgfont = New Font("Arial", (m_fSizeY - (m_fInset * 2)) / 20 * 0.85)
+        xgfont = New Font("Arial", (m_fSizeY - (m_fInset * 2)) / TwipsPerPoint * 0.85)
 
         xpd.ActivePage.Shapes.Delete()
 
@@ -537,9 +537,9 @@ Imports TalroVel.MiForms
             If xchar.CharFmt = CharSpec.CharFormat.Literal Then
                 Dim nx As Single = fx
                 Dim strName As String = "Template" & ngroupcomponentcount
-                ' The width is scaled by 20, the inverse of the /20 used for the font size, so it
+                ' The width is scaled by TwipsPerPoint, the inverse of the division used for the font size, so it
                 ' compares with m_fSizeX. The next line centres the literal in its cell.
-                fcharwidth = xg.MeasureString(xchar.Literal.ToString(), xgfont, 65536, xsf).Width * 20
+                fcharwidth = xg.MeasureString(xchar.Literal.ToString(), xgfont, 65536, xsf).Width * TwipsPerPoint
                 nx = nx + (m_fSizeX - fcharwidth) / 2
                 xgpd = xpd.ActivePage.Shapes.AddText(xchar.Literal, nx, fy + m_fInset)
                 xgpd.Name = strName
@@ -596,7 +596,7 @@ Imports TalroVel.MiForms
                             RestoreShadow(m_targetShadow, xgpd)
                         Else
                             'Note: If you want target to be non-printable, use xgpd.PrintableEx = polExPrintableKeep
-                            xgpd.Line.Width = xprefs.CTLineWidth * 20
+                            xgpd.Line.Width = xprefs.CTLineWidth * TwipsPerPoint
                             xgpd.Line.Color = Convert.ToUInt32(ColorTranslator.ToOle(xcolor))
                             xgpd.IsFilled = False
                         End If
@@ -630,7 +630,7 @@ Imports TalroVel.MiForms
                             RestoreShadow(m_targetShadow, xgpd)
                         Else
                             'Note: If you want target to be non-printable, use xgpd.PrintableEx = polExPrintableKeep
-                            xgpd.Line.Width = xprefs.CTLineWidth * 20
+                            xgpd.Line.Width = xprefs.CTLineWidth * TwipsPerPoint
                             xgpd.Line.Color = Convert.ToUInt32(ColorTranslator.ToOle(xcolor))
                             xgpd.IsFilled = False
                         End If
@@ -657,7 +657,7 @@ Imports TalroVel.MiForms
                                 RestoreShadow(m_targetShadow, xgpd)
                             Else
                                 'Note: If you want target to be non-printable, use xgpd.PrintableEx = polExPrintableKeep
-                                xgpd.Line.Width = xprefs.CTLineWidth * 20
+                                xgpd.Line.Width = xprefs.CTLineWidth * TwipsPerPoint
                                 xgpd.Line.Color = Convert.ToUInt32(ColorTranslator.ToOle(xcolor))
                                 xgpd.IsFilled = False
                             End If
@@ -737,20 +737,20 @@ Imports TalroVel.MiForms
 
     Overrides Function BuildPDFForm(ByRef xfields As AFORMAUTLib.Fields, ByRef xpd As AxPOLARDRAW20Lib.AxPOLARDraw, ByVal pagenum As Integer, ByVal xprefs As DrawingPrefs) As Boolean
         Dim xgpd As POLARDRAW20Lib.Shape = xpd.ActivePage.Shapes.ItemFromID(m_nShapeID)
-        Dim nleft As Integer = Math.Min(xgpd.Left, xgpd.Right) / 20
+        Dim nleft As Integer = Math.Min(xgpd.Left, xgpd.Right) / TwipsPerPoint
         Dim ntop As Integer
         Dim nwidth As Integer
         Dim nheight As Integer
         Dim xfield As AFORMAUTLib.Field
         If xpd.ActivePage.Landscape Then
             ' PDF y grows upward, so top is measured down from the page height, which is taken
-            ' from Width in landscape. Shape units are divided by 20 throughout.
-            ntop = (xpd.ActivePage.Width - Math.Min(xgpd.Top, xgpd.Bottom)) / 20
+            ' from Width in landscape. Shape units are divided by TwipsPerPoint throughout.
+            ntop = (xpd.ActivePage.Width - Math.Min(xgpd.Top, xgpd.Bottom)) / TwipsPerPoint
         Else
-            ntop = (xpd.ActivePage.Height - Math.Min(xgpd.Top, xgpd.Bottom)) / 20
+            ntop = (xpd.ActivePage.Height - Math.Min(xgpd.Top, xgpd.Bottom)) / TwipsPerPoint
         End If
-        nwidth = (Math.Abs(xgpd.Width) / 20)
-        nheight = (Math.Abs(xgpd.Height) / 20)
+        nwidth = (Math.Abs(xgpd.Width) / TwipsPerPoint)
+        nheight = (Math.Abs(xgpd.Height) / TwipsPerPoint)
 
 
         xfield = xfields.Add(GetPDFSafeName(), "text", pagenum, nleft, ntop, nleft + nwidth, ntop - nheight)

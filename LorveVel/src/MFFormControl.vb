@@ -628,7 +628,7 @@ Imports System.Xml
             ' from the ARGB preference.
             xT.Line.Color = Convert.ToUInt32(ColorTranslator.ToOle(cColorFont))
             ' For example, a LineWidth of 0.75 gives 15.
-            xT.Line.Width = CInt(xprefs.LineWidth * 20) 'in twips
+            xT.Line.Width = CInt(xprefs.LineWidth * TwipsPerPoint) 'in twips
             xT.AddToSelection()
 
         End If

@@ -192,7 +192,7 @@ Imports TalroVel.MiForms
 	End Sub
 
 	''' <summary>
-	''' Page units divided by 20 give PDF points, so 1440 / 20 = 72. PDF measures from the bottom,
+	''' Page units divided by TwipsPerPoint give PDF points, so 1440 / 20 = 72. PDF measures from the bottom,
 	''' so the top is the page's vertical extent minus the shape top. That extent is Width on
 	''' landscape pages. On an 11-inch page, 15840, a top of 1440 gives 720. CInt rounds each value
 	''' to whole points.
@@ -205,16 +205,16 @@ Imports TalroVel.MiForms
 		xshape = xpd.ActivePage.Shapes.ItemFromID(m_nShapeID)
 
 		'convert shapes to PDF measurements and place where we think is appropriate
-		nLeftPt = CInt(Math.Min(xshape.Left, xshape.Right) / 20)
+		nLeftPt = CInt(Math.Min(xshape.Left, xshape.Right) / TwipsPerPoint)
 
 		If xpd.ActivePage.Landscape Then
-			nTopPt = CInt((xpd.ActivePage.Width - Math.Min(xshape.Top, xshape.Bottom)) / 20)
+			nTopPt = CInt((xpd.ActivePage.Width - Math.Min(xshape.Top, xshape.Bottom)) / TwipsPerPoint)
 		Else
-			nTopPt = CInt((xpd.ActivePage.Height - Math.Min(xshape.Top, xshape.Bottom)) / 20)
+			nTopPt = CInt((xpd.ActivePage.Height - Math.Min(xshape.Top, xshape.Bottom)) / TwipsPerPoint)
 		End If
 
-		nWidthPt = CInt(Math.Abs(xshape.Width) / 20)
-		nHeightPt = CInt(Math.Abs(xshape.Height) / 20)
+		nWidthPt = CInt(Math.Abs(xshape.Width) / TwipsPerPoint)
+		nHeightPt = CInt(Math.Abs(xshape.Height) / TwipsPerPoint)
 		' The field's bottom is top minus height, since y grows upward in PDF.
 		xfield = CType(xfields.Add(Me.GetPDFSafeName, "text", CShort(pagenum), nLeftPt, nTopPt, nLeftPt + nWidthPt, nTopPt - nHeightPt), AFORMAUTLib.Field)
 

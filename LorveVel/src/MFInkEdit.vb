@@ -208,7 +208,7 @@ Public Class MFInkEdit
 
 #Region " Other Methods "
 	''' <summary>
-	''' Builds a PDF text field over the drawing shape. Shape coordinates are divided by 20 and
+	''' Builds a PDF text field over the drawing shape. Shape coordinates are divided by TwipsPerPoint and
 	''' stored in Integers, which round to the nearest value with halves going to even: 1440 gives
 	''' 72, and 50 gives 2.
 	''' </summary>
@@ -221,16 +221,16 @@ Public Class MFInkEdit
 		Dim xshape As POLARDRAW20Lib.Shape
 		xshape = xpd.ActivePage.Shapes.ItemFromID(m_nShapeID)
 
-		l = Math.Min(xshape.Left, xshape.Right) / 20
+		l = Math.Min(xshape.Left, xshape.Right) / TwipsPerPoint
 		' The PDF rectangle counts up from the page bottom, so the top edge is the page extent
 		' minus the shape's smaller Top. A landscape page uses Width as that extent.
 		If xpd.ActivePage.Landscape Then
-			t = (xpd.ActivePage.Width - Math.Min(xshape.Top, xshape.Bottom)) / 20
+			t = (xpd.ActivePage.Width - Math.Min(xshape.Top, xshape.Bottom)) / TwipsPerPoint
 		Else
-			t = (xpd.ActivePage.Height - Math.Min(xshape.Top, xshape.Bottom)) / 20
+			t = (xpd.ActivePage.Height - Math.Min(xshape.Top, xshape.Bottom)) / TwipsPerPoint
 		End If
-		w = Math.Abs(xshape.Width) / 20
-		h = Math.Abs(xshape.Height) / 20
+		w = Math.Abs(xshape.Width) / TwipsPerPoint
+		h = Math.Abs(xshape.Height) / TwipsPerPoint
 
 		Dim xfield As AFORMAUTLib.Field
 		' The corners are passed as left, top, right, bottom, so the bottom is t - h.

@@ -197,14 +197,14 @@ Public Class MFPicklist
 		Dim xshape As POLARDRAW20Lib.Shape
 		xshape = xpd.ActivePage.Shapes.ItemFromID(m_nShapeID)
 
-		l = Math.Min(xshape.Left, xshape.Right) / 20
+		l = Math.Min(xshape.Left, xshape.Right) / TwipsPerPoint
 		If xpd.ActivePage.Landscape Then
-			t = (xpd.ActivePage.Width - Math.Min(xshape.Top, xshape.Bottom)) / 20
+			t = (xpd.ActivePage.Width - Math.Min(xshape.Top, xshape.Bottom)) / TwipsPerPoint
 		Else
-			t = (xpd.ActivePage.Height - Math.Min(xshape.Top, xshape.Bottom)) / 20
+			t = (xpd.ActivePage.Height - Math.Min(xshape.Top, xshape.Bottom)) / TwipsPerPoint
 		End If
-		w = Math.Abs(xshape.Width) / 20
-		h = Math.Abs(xshape.Height) / 20
+		w = Math.Abs(xshape.Width) / TwipsPerPoint
+		h = Math.Abs(xshape.Height) / TwipsPerPoint
 
 		Dim xfield As AFORMAUTLib.Field
 		xfield = xfields.Add(GetPDFSafeName(), "combobox", CType(pagenum, Short), l, t, l + w, t - h)

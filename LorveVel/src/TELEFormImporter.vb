@@ -223,7 +223,7 @@ Public Class TELEFormImporter
         nFontSize = Convert.ToInt32(strSize)
         ' The size is in source units and is turned into points through twips. Example: 4233 gives
         ' 240 twips, which is 12 points.
-        nFontSize = CInt(TELEformToTwips(nFontSize) / 20)
+        nFontSize = CInt(TELEformToTwips(nFontSize) / TwipsPerPoint)
 
         Dim strColor As String = String.Empty
         strColor = GetNodeValue("color", n)
@@ -262,7 +262,7 @@ Public Class TELEFormImporter
         Dim strFontName As String = ""
         If xfont IsNot Nothing Then
             strFontName = xfont.FontFamily.Name
-            nFontSize = CSng(xfont.SizeInPoints * 20)
+            nFontSize = CSng(xfont.SizeInPoints * TwipsPerPoint)
             bBold = xfont.Bold
             bItalic = xfont.Italic
         End If
@@ -315,7 +315,7 @@ Public Class TELEFormImporter
         If bItalic Then
             xFontStyle = xFontStyle Or Drawing.FontStyle.Italic
         End If
-        xrichFont = New Drawing.Font(strFontName, CSng(nFontSize / 20), xFontStyle, Drawing.GraphicsUnit.Point)
+        xrichFont = New Drawing.Font(strFontName, CSng(nFontSize / TwipsPerPoint), xFontStyle, Drawing.GraphicsUnit.Point)
         GetFont = xrichFont
     End Function
 
@@ -1917,7 +1917,7 @@ Public Class TELEFormImporter
         If bCenterVert Then
             ' Centering shifts the text down by half the spare height. Example: h = 400 twips with
             ' a 12-point font (240 twips) gives an offset of 80.
-            offset = CInt(((h) - (nSize) * 20) / 2)
+            offset = CInt(((h) - (nSize) * TwipsPerPoint) / 2)
             y = y + offset
         End If
 

@@ -459,7 +459,6 @@ Module mMain
 		End Sub
 
 		Private Shared Sub MainForm_WndProc(ByVal m As Message, ByRef Cancel As Boolean) Handles g_mainForm.WndProc
-			Const WM_COPYDATA As Integer = &H4A
 			Dim str() As Byte
 			Select Case m.Msg
 				Case WM_COPYDATA

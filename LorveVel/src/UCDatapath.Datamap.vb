@@ -207,7 +207,6 @@ Partial Public Class UCDatapath
 						Me.cbAllFields.Visible = True
 
 				Case MFDatapath.DPType.DPStatic
-						' RAID#217588 
 						Me.CBDPScope.SelectedIndex = 0 : Me.CBDPScope.Visible = False
 						Me.TBDPDatabase.Visible = False : Me.CBDPExtension.Visible = False
 						Me.TBDPHostname.Visible = False : Me.TBDPUsername.Visible = False

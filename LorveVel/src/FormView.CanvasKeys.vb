@@ -508,8 +508,8 @@ Partial Public Class FormView
             If s = "" Then
                 s = Globals.rm.GetString("Shape")
             End If
-            s = s & ": " & CStr(dx.ToString(fmat)) & " x " & CStr(dy.ToString(fmat)) _
-                & " at " & CStr(x.ToString(fmat)) & ", " & CStr(y.ToString(fmat))
+            s = s & ": " & dx.ToString(fmat) & " x " & dy.ToString(fmat) _
+                & " at " & x.ToString(fmat) & ", " & y.ToString(fmat)
 
         End If
 

@@ -509,7 +509,7 @@ Imports TalroVel.MiForms
         ngroupcomponentcount = 0
         ' The caption space is added to y before the boxes are laid out; lncaptiony then marks the
         ' top of the boxes, and the caption is placed above that point.
-        If bCaption And CStr(m_strCaption) <> "" Then y = y + GetCaptionVSpace(xprefs)
+        If bCaption And m_strCaption <> "" Then y = y + GetCaptionVSpace(xprefs)
         rngraphicsbounds.X = x
         rngraphicsbounds.Y = y
 
@@ -701,7 +701,7 @@ Imports TalroVel.MiForms
         xgpd.Lock.AgainstRotation = True
         xgpd.Managed = True
 
-        If bCaption And CStr(m_strCaption) <> "" Then
+        If bCaption And m_strCaption <> "" Then
             xgvar = xpd.ActivePage.Shapes.Add(POLARDRAW20Lib.polShapeType.polShapeText, x, lncaptiony - 26 * xprefs.FontSize, x + 1, lncaptiony + 1)
             xgvar.Lock.AgainstResize = True
             xgvar.Text.Plain = m_strCaption

@@ -33,7 +33,7 @@ Public Class MFDatamap
     ''' <summary>Mi field that is being mapped.</summary>
     Public Property MiField() As String
         Get
-            Return CStr(m_strMiField)
+            Return m_strMiField
         End Get
         Set(ByVal Value As String)
             m_strMiField = Value
@@ -43,7 +43,7 @@ Public Class MFDatamap
     ''' <summary>Custom field that is being mapped to.</summary>
     Public Property CustField() As String
         Get
-            Return CStr(m_strCustField)
+            Return m_strCustField
         End Get
         Set(ByVal Value As String)
             m_strCustField = Value
@@ -75,7 +75,7 @@ Public Class MFDatamap
     ''' <summary>Value of this datamap if applicable.</summary>
     Public Property Value() As String
         Get
-            Return CStr(m_strValue)
+            Return m_strValue
         End Get
         Set(ByVal Value As String)
             m_strValue = Value
@@ -85,7 +85,7 @@ Public Class MFDatamap
     ''' <summary>GroupID of this datamap if it is part of a grid.</summary>
     Public Property GroupID() As String
         Get
-            Return CStr(m_strGroupID)
+            Return m_strGroupID
         End Get
         Set(ByVal Value As String)
             m_strGroupID = Value
@@ -108,8 +108,8 @@ Public Class MFDatamap
         'Writes XML for this datamap to xfile the XmlTextWriter
         xfile.WriteStartElement("DATAMAP")
         xfile.WriteAttributeString("SEQ_NUM", CStr(m_nSeqNum))
-        xfile.WriteAttributeString("MI_FIELD", CStr(m_strMiField))
-        xfile.WriteAttributeString("CUST_FIELD", CStr(m_strCustField))
+        xfile.WriteAttributeString("MI_FIELD", m_strMiField)
+        xfile.WriteAttributeString("CUST_FIELD", m_strCustField)
         If m_nType = DMType.Int Then
             xfile.WriteAttributeString("TYPE", "INTEGER")
         ElseIf m_nType = DMType.Bit Then
@@ -120,8 +120,8 @@ Public Class MFDatamap
         If m_nType = DMType.Text Then
             If m_nSize > 0 Then xfile.WriteAttributeString("SIZE", CStr(m_nSize))
         End If
-        If m_strValue <> "" Then xfile.WriteAttributeString("VALUE", CStr(m_strValue))
-        If m_strGroupID <> "" Then xfile.WriteAttributeString("GROUP_ID", CStr(m_strGroupID))
+        If m_strValue <> "" Then xfile.WriteAttributeString("VALUE", m_strValue)
+        If m_strGroupID <> "" Then xfile.WriteAttributeString("GROUP_ID", m_strGroupID)
         If m_bUnique Then
             xfile.WriteAttributeString("UNIQUE", "YES")
         Else

@@ -117,7 +117,7 @@ Public Class MFDatapath
     ''' <summary>Name of this datapath.</summary>
     Public Property Name() As String
         Get
-            Name = CStr(m_strName)
+            Name = m_strName
         End Get
         Set(ByVal value As String)
             m_strName = value
@@ -137,7 +137,7 @@ Public Class MFDatapath
     ''' <summary>Description of this datapath.</summary>
     Public Property Description() As String
         Get
-            Description = CStr(m_strDescription)
+            Description = m_strDescription
         End Get
         Set(ByVal value As String)
             m_strDescription = value
@@ -570,7 +570,7 @@ Public Class MFDatapath
     Public Sub WriteXML(ByVal xfile As System.Xml.XmlTextWriter)
         'Writes XML for this datapath to xfile the XmlTextWriter
         xfile.WriteStartElement("DATAPATH")
-        xfile.WriteAttributeString("NAME", CType(m_strName, String))
+        xfile.WriteAttributeString("NAME", m_strName)
         If m_nScope = 0 Then
             xfile.WriteAttributeString("SCOPE", "CLIENT")
         Else
@@ -593,7 +593,7 @@ Public Class MFDatapath
            Not m_nType = DPType.Outlook_Contact And _
            Not m_nType = DPType.Outlook_Mail And _
            Not m_nType = DPType.Outlook_Task Then
-            xfile.WriteAttributeString("DATABASENAME", CType(m_strDatabasename, String))
+            xfile.WriteAttributeString("DATABASENAME", m_strDatabasename)
         End If
 
         If m_nType = MFDatapath.DPType.PDF Then
@@ -670,18 +670,18 @@ Public Class MFDatapath
         End If
 
         If m_nType = DPType.MSJet Or m_nType = DPType.ODBC Then
-            xfile.WriteAttributeString("TABLE", CType(m_strTable, String))
-            xfile.WriteAttributeString("KEY_QUERY", CType(m_strKeyQuery, String))
-            xfile.WriteAttributeString("WHERE", CType(m_strWhere, String))
-            xfile.WriteAttributeString("ORDERBY", CType(m_strOrderBy, String))
+            xfile.WriteAttributeString("TABLE", m_strTable)
+            xfile.WriteAttributeString("KEY_QUERY", m_strKeyQuery)
+            xfile.WriteAttributeString("WHERE", m_strWhere)
+            xfile.WriteAttributeString("ORDERBY", m_strOrderBy)
         End If
         If m_nType = DPType.ODBC Then
-            xfile.WriteAttributeString("HOSTNAME", CType(m_strHostname, String))
-            xfile.WriteAttributeString("USERNAME", CType(m_strUsername, String))
-            xfile.WriteAttributeString("PASSWORD", CType(m_strPassword, String))
+            xfile.WriteAttributeString("HOSTNAME", m_strHostname)
+            xfile.WriteAttributeString("USERNAME", m_strUsername)
+            xfile.WriteAttributeString("PASSWORD", m_strPassword)
         End If
         If m_nType = DPType.Extension Then
-            xfile.WriteAttributeString("EXTENSION_NAME", CType(m_strExtension, String))
+            xfile.WriteAttributeString("EXTENSION_NAME", m_strExtension)
         End If
 
         If m_nType = DPType.Session_Export Then

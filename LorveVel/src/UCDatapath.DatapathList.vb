@@ -46,7 +46,7 @@ Partial Public Class UCDatapath
                 ' A mutex group yields one value, so it maps by the group name. Otherwise each
                 ' checkbox holds its own value and is listed on its own.
                 If control.ShapeType = MFForm.ShapeType.CheckboxGroup Then
-                    Dim cbg As MFCheckboxGroup = DirectCast(CObj(control), MFCheckboxGroup)
+                    Dim cbg As MFCheckboxGroup = DirectCast(control, MFCheckboxGroup)
                     If cbg.Mutex Then
                         xList.Add(control.Name)
                         m_xListTabOrder.Add(control.Name)

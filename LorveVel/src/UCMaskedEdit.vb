@@ -45,7 +45,7 @@ Public Class UCMaskedEdit
     '
     Public Overrides Property Text() As String
         Get
-            Return CStr(TextBox.Text)
+            Return TextBox.Text
         End Get
         Set(ByVal Value As String)
             ' The flag is raised only when the text really changes. Assigning the same text

@@ -117,7 +117,7 @@ Partial Public Class FormView
                 Dim pgCnt As Integer = pdfDoc.GetNumPages
 
                 ' Make sure all the pages are being deleted.
-                Dim deletests As Long = pdfDoc.DeletePages(m_form.PageCount, m_form.PageCount * 2 - 1)
+                pdfDoc.DeletePages(m_form.PageCount, m_form.PageCount * 2 - 1)
 
                 If Not frmStatus Is Nothing Then
                     frmStatus.pbStatus.PerformStep()
@@ -448,7 +448,7 @@ Partial Public Class FormView
                 Dim EPSfs As New IO.FileStream(zfile, IO.FileMode.Open, IO.FileAccess.Read)
                 Dim lng As Integer = EPSfs.Length
                 Dim EPSBytes(lng - 1) As Byte
-                Dim czz As Integer = EPSfs.Read(EPSBytes, 0, lng)
+                EPSfs.Read(EPSBytes, 0, lng)
                 EPSfs.Close()
                 System.IO.File.Delete(ztmp)
                 xpage.EPSData = EPSBytes

@@ -561,7 +561,6 @@ Imports System.Xml
     'Serialize excludes the parent form control, so
     'you must call SetForm yourself after deserialize
     Public Function Serialize(ByVal xbf As BinaryFormatter) As Byte()
-        Dim bAR() As Byte
         Dim ms As New MemoryStream
         Dim xform As MFForm
 
@@ -571,8 +570,7 @@ Imports System.Xml
         m_xForm = Nothing 'avoid infinite recursion
         xbf.Serialize(ms, Me)
         m_xForm = xform
-        bAR = ms.ToArray
-        Return bAR
+        Return ms.ToArray
 
     End Function
 

@@ -304,9 +304,6 @@ Partial Public Class ScriptEditorActipro
         End If
 
         If _bMobile = True Then
-            Dim strAssemblyPath As String = String.Empty
-            Dim bCreatedTempDir As Boolean = False
-            Dim bCreatTempFiles As Boolean = False
             If hshLoadedAssemblies.Contains("TalroVel.MiForms.MiFormsComponentWM") Then
                 aryAssemblies.Add(hshLoadedAssemblies("TalroVel.MiForms.MiFormsComponentWM"))
             Else

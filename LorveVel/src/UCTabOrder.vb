@@ -20,7 +20,6 @@ Public Class UCTabOrder
         Private _xpositions As New Hashtable
 
         Public Function Compare(x As Object, y As Object) As Integer Implements System.Collections.IComparer.Compare
-            Dim retval As Integer
             Dim xpos As Drawing.Point
             Dim ypos As Drawing.Point
             Dim tempval As Integer
@@ -35,8 +34,7 @@ Public Class UCTabOrder
                 tempval = xpos.X.CompareTo(ypos.X)
 
             End If
-            retval = tempval
-            Return retval
+            Return tempval
         End Function
 
         Private Sub GetPositions(xpd As AxPOLARDraw)

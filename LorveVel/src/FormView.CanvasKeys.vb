@@ -114,7 +114,7 @@ Partial Public Class FormView
     End Sub
 
     ''' <summary>
-    ''' Moves the selection one grid step per press, or VERTRES units when snapping is off or Ctrl
+    ''' Moves the selection one grid step per press, or 10 units when snapping is off or Ctrl
     ''' is held. The move is bracketed as a single undo step.
     ''' </summary>
     Private Sub Nudge(ByVal dx As Integer, ByVal dy As Integer, ByVal controlKey As Boolean)
@@ -125,7 +125,7 @@ Partial Public Class FormView
             ' HorizontalGrid of 1440000 moves 144 units per press; CInt rounds.
             CType(CType(CType(PDCtl.ActivePage, IPDPage).Selection, IPDSelection).ShapeRange, IPDShapeRange).Move(CInt(PDCtl.HorizontalGrid * dx / 10000), CInt(PDCtl.VerticalGrid * dy / 10000))
         Else
-            CType(CType(CType(PDCtl.ActivePage, IPDPage).Selection, IPDSelection).ShapeRange, IPDShapeRange).Move(VERTRES * dx, VERTRES * dy)
+            CType(CType(CType(PDCtl.ActivePage, IPDPage).Selection, IPDSelection).ShapeRange, IPDShapeRange).Move(10 * dx, 10 * dy)
         End If
         FinishUndoStep()
     End Sub

@@ -196,7 +196,7 @@ Partial Public Class FormView
         m_scratchPD.RecordUndo = False
 
         m_scratchPD.ActivePage.Shapes.Delete()
-        m_scratchPD.ActivePage.Shapes.Add(polShapeType.polRectangle, 0, 0, VERTRES, VERTRES)
+        m_scratchPD.ActivePage.Shapes.Add(polShapeType.polRectangle, 0, 0, 10, 10)
         m_scratchPD.ActivePage.Shapes.SelectAll()
         m_scratchPD.Copy(True)
         m_scratchPD.Paste(True)

@@ -255,7 +255,7 @@ Partial Public Class FormView
 
             Dim bUpdated As Boolean = False
             Dim nAttempts As Integer = 0
-            While nAttempts < VERTRES And Not bUpdated
+            While nAttempts < 10 And Not bUpdated
                 Try
                     Dim b() As Byte
                     Using fs As FileStream = File.Open(strProjectFilename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
@@ -275,7 +275,7 @@ Partial Public Class FormView
                     If strProjFilePath = "MFDProjectWM.vbproj" Then
                         targetScript = m_form.ScriptWM
                     End If
-                    ' Any exception while reading or parsing costs one of the VERTRES (10)
+                    ' Any exception while reading or parsing costs one of the 10
                     ' attempts, with no pause between them. The reference list is cleared and
                     ' refilled only after the whole file has parsed.
                     prjDocument.LoadXml(strXML)

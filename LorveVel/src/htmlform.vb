@@ -125,8 +125,8 @@ Public Class HTMLForm
 
         ' Abs keeps sizes positive for shapes with a negative extent. For example, a height of
         ' 3600 gives 180.
-        Dim nWidthPt As Integer = CInt(Math.Abs(xsh.Width) / 20)
-        Dim nHeightPt As Integer = CInt(Math.Abs(xsh.Height) / 20)
+        Dim nWidthPt As Integer = CInt(Math.Abs(xsh.Width) / TwipsPerPoint)
+        Dim nHeightPt As Integer = CInt(Math.Abs(xsh.Height) / TwipsPerPoint)
         ' A row is taken as 1.5 times the font size. For example, 180 / (1.5 * 10) gives 12 rows,
         ' and one row or fewer gives a single-line input.
         Dim nrows As Integer = CInt(nHeightPt / (1.5 * xprefs.FontSize))

@@ -149,12 +149,12 @@ Partial Public Class FormView
     ''' </summary>
     ''' <param name="xfile">XML file to write form in MFT format to</param>
     ''' <remarks></remarks>
-    Private Sub WriteMFForm(ByRef xfile As XmlTextWriter, ByRef frmStatus As FrmUploadStatus, ByVal wpfExport As Boolean)
+    Private Function WriteMFForm(ByRef xfile As XmlTextWriter, ByRef frmStatus As FrmUploadStatus, ByVal wpfExport As Boolean) As Boolean
         xfile.Indentation = 4
         xfile.Formatting = Formatting.Indented
-        ' A missing or zero resolution falls back to 300 and is written back, so the registry
+        ' A missing, empty or zero resolution falls back to 300 and is written back, so the registry
         ' holds a value after the first export.
-        Dim res As Long = RegMgr.ReadStrValue("MFTImageResolution", "")
+        Dim res As Long = Val(RegMgr.ReadStrValue("MFTImageResolution", ""))
         If res = 0 Then
             res = 300
             RegMgr.WriteStrValue("MFTImageResolution", res, "")
@@ -172,9 +172,11 @@ Partial Public Class FormView
 
         Dim xPDFAttachmentList As New ArrayList
         ' The PDF attachments created here are removed again after writing. They end up in the
-        ' exported file but not in the open form.
+        ' exported file but not in the open form. A failed check closes the writer and fails the
+        ' export.
         If Not CheckForPDFDatatpaths(xPDFAttachmentList) Then
-            Exit Sub
+            xfile.Close()
+            Return False
         End If
 
         m_form.WriteXML(xfile, m_scratchPD, res, useTiff, frmStatus, wpfExport)
@@ -184,8 +186,8 @@ Partial Public Class FormView
         For Each data As String In xPDFAttachmentList
             m_form.RemoveAttachmentData(data)
         Next
-
-    End Sub
+        Return True
+    End Function
 
     ''' <summary>
     ''' Checks form for any datapaths of type PDF and re-exports if necessary; returns true if all PDF datapaths are processed successfully
@@ -263,7 +265,7 @@ Partial Public Class FormView
 
     Public Sub ExportHTMLForm(ByRef filename As String)
         Dim html As New HTMLForm
-        CommitVectorRepresentations()
+        If Not CommitVectorRepresentations() Then Return
         If Not html.Export(filename, m_form, m_scratchPD, m_form.DPrefs) Then
             MFDMsgBox(rm.GetString("Err_HTMLFormExportFailed"))
         End If
@@ -476,7 +478,7 @@ Partial Public Class FormView
     ''' <returns>True if successful; false otherwise</returns>
     ''' <remarks></remarks>
     Public Function ExportMFForm(ByRef filename As String, wpfExport As Boolean) As Boolean
-        CommitVectorRepresentations() ' the pages are written from their stored drawings
+        If Not CommitVectorRepresentations() Then Return False ' the pages are written from their stored drawings
         Dim frmStatus As New FrmUploadStatus
         frmStatus.Owner = Me
         frmStatus.Show()
@@ -567,10 +569,12 @@ Partial Public Class FormView
             xfile = New XmlTextWriter(filename, utf8WithoutBOM)
             'additional parameter of encoder object 'utf8WithoutBOM' creates UTF-8 file without BOM signature. 
         Catch ex As UnauthorizedAccessException
+            Me.RemoveDataPathsFromDataPalettes()
             frmStatus.Close()
             MFDMsgBox(rm.GetString("Err_FileExportReadOnly"), MsgBoxStyle.Critical)
             Return False
         Catch ex As Exception
+            Me.RemoveDataPathsFromDataPalettes()
             frmStatus.Close()
             MFDMsgBox(String.Format(rm.GetString("Err_FileExportFailed"), ex.ToString), MsgBoxStyle.Critical)
             Return False
@@ -584,7 +588,10 @@ Partial Public Class FormView
         Try
             ' The Finally removes the palette-generated datapaths whether writing succeeds or
             ' fails.
-            WriteMFForm(xfile, frmStatus, wpfExport)
+            If Not WriteMFForm(xfile, frmStatus, wpfExport) Then
+                frmStatus.Close()
+                Return False
+            End If
         Catch ex As Exception
             frmStatus.Close()
             MFDMsgBox(String.Format(rm.GetString("Err_FileExportFailed"), ex.ToString), MsgBoxStyle.Critical)

@@ -86,9 +86,10 @@ Partial Public Class FormView
         Return
 
 ErrHandler:
-        ' The undo step opened above is closed on failure too, so begin and finish calls stay
-        ' paired.
-        FinishUndoStep()
+        ' The undo step, begun only once the bitmap has loaded, is closed on failure too, so
+        ' begin and finish calls stay paired; paused rendering is resumed.
+        If Not bm Is Nothing Then FinishUndoStep()
+        If Not m_strPictureFilename Is Nothing Then Me.PDCtl.EnableRendering = True
         m_strPictureFilename = Nothing
         Globals.MFDMsgBox(String.Format(Globals.rm.GetString("Err_CouldNotOpen"), strFilename), MsgBoxStyle.OkOnly)
         Cursor.Current = Cursors.Default
@@ -436,7 +437,7 @@ ErrHandler:
                 End Try
             End If
         Next
-
+        Return True
     End Function
 
 
@@ -491,8 +492,12 @@ ErrHandler:
         End Try
 
         ' Runs after the stream opens and before serializing, so loaded pages store their current
-        ' drawing; pages without a loaded control keep the bytes they already hold.
-        CommitVectorRepresentations()
+        ' drawing; pages without a loaded control keep the bytes they already hold. A page that
+        ' cannot be stored stops the save, which leaves the existing file untouched.
+        If Not CommitVectorRepresentations() Then
+            fs.Close()
+            Return False
+        End If
 
         Try
             m_xmlser.Serialize(fs, Me.m_form)
@@ -696,7 +701,10 @@ ErrHandler:
         PBSaveIcon.Visible = True
         PBSaveIcon.Update()
 
-        CommitVectorRepresentations() ' the pages print from their stored drawings
+        If Not CommitVectorRepresentations() Then ' the pages print from their stored drawings
+            frmStatus.Close()
+            Return strResult
+        End If
         'Print the form to a PostScript file through the Acrobat print driver
         m_PrintDoc.PrintController = New StandardPrintController()
         m_PrintDoc.PrinterSettings.PrinterName = Globals.AcrobatPrintDriverName

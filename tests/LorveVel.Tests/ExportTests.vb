@@ -187,6 +187,28 @@ Public Class ExportTests
         Assert.Empty(doc.SelectNodes("/MI-FORM/ANOTO_INFO/ANOTO_PAD_FILE"))
     End Sub
 
+    ' An empty stored resolution exports at 300 dpi. A target that cannot be opened fails the
+    ' export and leaves no palette datapath on the form; so does a bad PDF datapath.
+    <Fact>
+    Public Sub ExportMFTFailsOnAnUnwritableTargetOrABadPdfDatapath()
+        RegMgr.WriteStrValue("MFTImageResolution", "", "")
+        Dim texts As New List(Of String)
+        Using mf As MainForm = StartDesigner()
+            Dim fv As FormView = NewForm(mf)
+            Assert.True(fv.ExportMFForm(Path.Combine(Dir, "resolution.mft"), False))
+            Assert.Equal("300", RegMgr.ReadStrValue("MFTImageResolution", ""))
+            fv.Form.DataPalettes.Add(New XSDDataPalette With {.Name = "Order", .AutoExport = True})
+            OnMessageBox(DialogResult.OK, texts)
+            Assert.False(fv.ExportMFForm(Path.Combine(Dir, "missing", "export.mft"), False))
+            Assert.Empty(fv.Form.Datapaths)
+            fv.Form.Datapaths.Add(New MFDatapath With {.Name = "Scan", .Type = MFDatapath.DPType.PDF, .PDFType = MFDatapath.PDFTypeEnum.Vector, .PDFPageRange = "5"})
+            OnMessageBox(DialogResult.OK, texts)
+            Assert.False(fv.ExportMFForm(Path.Combine(Dir, "pdfpath.mft"), False))
+            Assert.Equal(1, fv.Form.Datapaths.Count)
+        End Using
+        Assert.Equal(2, texts.Count)
+    End Sub
+
     <Fact>
     Public Sub ExportPDFFormPrintsThePagesAndHandsTheFieldsToAcrobat()
         Dim strFile As String = Path.Combine(Dir, "export.pdf")

@@ -1188,8 +1188,6 @@ Public Class MFForm
             Next
         Next
 
-        'For multiselect checkbox item...
-        strOld = strOld.Replace("[]", "\\[\\]")
         ' Ver 9.1 update
         If m_xScript IsNot Nothing Then
             ' Only markers of the form <MiCode(Control..."name")> are rewritten. The text before
@@ -1708,9 +1706,8 @@ Public Class MFForm
             If ScriptWM IsNot Nothing Then ScriptWM.UpdateAutoScript(Me)
             If ScriptJS IsNot Nothing Then ScriptJS.UpdateAutoScript(Me)
 
-            ' Script must not be Nothing on this branch; unlike ScriptWM and ScriptJS, it is not
-            ' checked.
-            Script.UpdateAutoScript(Me)
+            ' A 4.x save leaves Script as Nothing.
+            If Script IsNot Nothing Then Script.UpdateAutoScript(Me)
         End If
     End Sub
 

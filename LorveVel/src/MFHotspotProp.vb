@@ -227,8 +227,7 @@ Public Class MFHotspotProp
             _xIndicesToTypes.Add(6, "PenProperties")
             _xIndicesToTypes.Add(7, "Script")
             _xIndicesToTypes.Add(8, "Web Validations Update")
-            ' Only indices 0 to 7 reach the combo and the reverse map.
-            For i = 0 To 7
+            For i = 0 To 8
                 _xTypesToIndices.Add(_xIndicesToTypes(i), i)
                 CBType.Items.Add(_xIndicesToTypes(i))
             Next
@@ -427,6 +426,7 @@ Public Class MFHotspotProp
 
             Case Convert.ToInt32(_xTypesToIndices.Item("AnnotationStop"))
                 xhs.Type = HotspotType.AnnotationStop
+                strVal = CBAudioAnnotation.SelectedItem
 
             Case Convert.ToInt32(_xTypesToIndices.Item("AnnotationPlay"))
                 xhs.Type = HotspotType.AnnotationPlay

@@ -72,8 +72,7 @@ Public Class MFInkEditProp
         fields.SingleLine = cbSingleLine.Checked
 		fields.InkEnabled = cbInkEnabled.Checked
 		fields.Typeface = CBTypeface.SelectedItem
-        ' CBTypeSize accepts free text, so non-integer text such as "10.5" or an empty box throws
-        ' here.
+        ' Parse relies on ValidateForm having accepted the text first.
         fields.TypeSize = Integer.Parse(CBTypeSize.Text)
         fields.TypeColor = LBTypeColor.BackColor.ToArgb
         fields.Bold = cbBold.Checked
@@ -88,5 +87,15 @@ Public Class MFInkEditProp
             LBTypeColor.BackColor = m_cdlg.Color
         End If
     End Sub
+
+    ' CBTypeSize accepts free text, so an empty box or a size such as "10.5" is refused here.
+    Protected Overrides Function ValidateForm() As Boolean
+        Dim xsize As Integer
+        If Not Integer.TryParse(CBTypeSize.Text, xsize) OrElse xsize < 1 Then
+            MFDMsgBox(rm.GetString("ValErr_FontNotNumeric"), MsgBoxStyle.OkOnly)
+            Return False
+        End If
+        Return MyBase.ValidateForm()
+    End Function
 
 End Class

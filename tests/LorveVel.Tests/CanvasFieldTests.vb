@@ -49,6 +49,17 @@ Public Class CanvasFieldTests
         Accept(d.TabControl1, d.rowNumber, d.BtnOK)
     End Sub
 
+    ' A font size that is not a whole number is refused with a message, and the dialog stays.
+    Private Shared Sub AcceptInkEdit(ByVal d As MFInkEditProp)
+        Dim texts As New List(Of String)
+        d.CBTypeSize.Text = "10.5"
+        OnMessageBox(DialogResult.OK, texts)
+        d.BtnOK.PerformClick()
+        Assert.Single(texts)
+        d.CBTypeSize.Text = "10"
+        AcceptProp(d)
+    End Sub
+
     <Fact>
     Public Sub EachFieldToolOpensItsDialogAndPlacesTheField()
         Dim tools As New List(Of Tuple(Of String, Action, Boolean, Type)) From {
@@ -56,7 +67,7 @@ Public Class CanvasFieldTests
             Tuple.Create(Of String, Action, Boolean, Type)("Checkbox Group", Sub() OnDialog(Of MFCheckboxGroupProp)(AddressOf AcceptCheckboxGroup), False, GetType(MFCheckboxGroup)),
             Tuple.Create(Of String, Action, Boolean, Type)("Freeform", Sub() OnDialog(Of MFFreeformProp)(AddressOf AcceptProp), True, GetType(MFFreeform)),
             Tuple.Create(Of String, Action, Boolean, Type)("Picklist", Sub() OnDialog(Of MFPicklistProp)(AddressOf AcceptProp), True, GetType(MFPicklist)),
-            Tuple.Create(Of String, Action, Boolean, Type)("Ink Edit", Sub() OnDialog(Of MFInkEditProp)(AddressOf AcceptProp), True, GetType(MFInkEdit)),
+            Tuple.Create(Of String, Action, Boolean, Type)("Ink Edit", Sub() OnDialog(Of MFInkEditProp)(AddressOf AcceptInkEdit), True, GetType(MFInkEdit)),
             Tuple.Create(Of String, Action, Boolean, Type)("GPS", Sub() OnDialog(Of MFGPSProp)(AddressOf AcceptProp), False, GetType(MFGPS)),
             Tuple.Create(Of String, Action, Boolean, Type)("Hidden Field", Sub() OnDialog(Of MFHiddenProp)(AddressOf AcceptProp), False, GetType(MFHidden)),
             Tuple.Create(Of String, Action, Boolean, Type)("Hotspot", Sub() OnDialog(Of MFHotspotProp)(AddressOf AcceptProp), True, GetType(MFHotspot)),
@@ -158,6 +169,10 @@ Public Class CanvasFieldTests
             Application.DoEvents()
             Assert.Equal("Notes", ff.Name)
             Assert.Contains("""Notes"")>", fv.Form.Script.Source)
+            ' A multiselect item's name keeps its brackets in the script.
+            fv.Form.Script.Source = "<MiCode(ControlScriptEventType.Click, ""Pick[]"")> Sub B()"
+            fv.Form.ControlNameChange("Pick[]", "Choice[]")
+            Assert.Contains("""Choice[]"")>", fv.Form.Script.Source)
         End Using
     End Sub
     Private Shared Function Names(ByVal fv As FormView) As String
@@ -363,6 +378,26 @@ Public Class CanvasFieldTests
             Dim hs As MFHotspot = CType(fv.Form.Pages(0).ControlList, ArrayList)(1)
             Assert.Equal(MFHotspot.HotspotType.Section, hs.Type)
             Assert.Equal("Vitals", hs.Value)
+
+            ' Opened and saved again, a web validations update hotspot keeps its type.
+            hs.Type = MFHotspot.HotspotType.WebValidation
+            OnDialog(Of MFHotspotProp)(Sub(d) d.BtnOK.PerformClick())
+            DoubleClickFreeform(fv, 120, 140)
+            Assert.Equal(MFHotspot.HotspotType.WebValidation, hs.Type)
+            ' On a 4.x form an annotation stop hotspot keeps the audio annotation it stops.
+            fv.Form.SystemVersion = MFForm.SystemVersions.Version4_x
+            OnDialog(Of MFAudioAnnotationProp)(AddressOf AcceptProp)
+            ClickMenu(mf, "Insert", "Audio Annotation")
+            Drag(fv.PDCtl, 40, 200, 200, 240)
+            Dim strAudio As String = CType(fv.Form.Pages(0).ControlList, ArrayList).Cast(Of MFFormControl)().Last().Name
+            OnDialog(Of MFHotspotProp)(Sub(d)
+                                           d.CBType.SelectedItem = "AnnotationStop"
+                                           d.CBAudioAnnotation.SelectedItem = strAudio
+                                           d.BtnOK.PerformClick()
+                                       End Sub)
+            DoubleClickFreeform(fv, 120, 140)
+            Assert.Equal(MFHotspot.HotspotType.AnnotationStop, hs.Type)
+            Assert.Equal(strAudio, hs.Value)
         End Using
     End Sub
 End Class

@@ -436,6 +436,9 @@ Public Class SettingsTests
             fv.Form.BusinessRules.Add(New MFBusinessRule With {.Name = "Adult", .Type = MFBusinessRule.BusinessRuleType.Validation, .Expression = "[age] >= 18 && [age] != 99", .Description = "Adults only"})
             fv.Form.SystemVersion = MFForm.SystemVersions.Version4_x
             fv.SaveMFForm(strFile, False)
+            ' Switched to a newer system, the form saves again without the script the 4.x save dropped.
+            fv.Form.SystemVersion = MFForm.SystemVersions.Version10_0
+            Assert.True(fv.SaveMFForm(Path.Combine(Work, "oldform10.mfd"), False))
 
             Dim questions As New List(Of String)
             OnMessageBox(DialogResult.Yes, questions)

@@ -396,6 +396,7 @@ Partial Public Class UCDatapath
     ''' selecting it doesn't save anything. With no datapaths, all buttons are shown and enabled.
     ''' </summary>
     Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+        MyBase.OnVisibleChanged(e)
         If Not Visible Then Exit Sub
 
         If (m_bPicklistMode) Then
@@ -428,7 +429,7 @@ Partial Public Class UCDatapath
         If (e.Column.Ordinal = 0) AndAlso (CBDPType.SelectedIndex = _xTypesToIndices("DPType_MSJet")) Then
             Dim s As String
             With e.Row
-                s = CStr(.Item(0))
+                s = .Item(0).ToString()
                 If s.StartsWith("MF:") Then
                     .Item(3) = Globals.rm.GetString("DMType_Text")
                     .Item(4) = "255"

@@ -245,8 +245,17 @@ Public Class DocumentTests
                         dlg.TBLexicon.Text = "Aire"
 
                         ' A datapath's file typed and cleared, then a second datapath that runs a picked extension.
+                        Dim nShown As Integer
+                        AddHandler dlg.ucd.VisibleChanged, Sub() nShown += 1
                         dlg.TabControl1.SelectedTab = dlg.TPDatapath
+                        seen("shown") = nShown.ToString()
                         dlg.ucd.BtnDPAddNew.PerformClick()
+                        ' While it is MS Jet, a source cell cleared in its map reads as empty.
+                        dlg.ucd.CBDPType.SelectedIndex = 2
+                        Dim dm As System.Data.DataRow = CType(dlg.ucd.DGDatamap.DataSource, System.Data.DataTable).Rows.Add("MF:Name")
+                        dm(0) = DBNull.Value
+                        dm.Delete()
+                        dlg.ucd.CBDPType.SelectedIndex = 0
                         dlg.ucd.TBDPDatabase.Text = strPad
                         dlg.ucd.TBDPDatabase.Text = ""
                         dlg.ucd.cbAllFields.Checked = True
@@ -288,6 +297,7 @@ Public Class DocumentTests
             Assert.Equal("7.8.9.253-254", seen("range"))
             Assert.Equal("False", seen("locked"))
             Assert.Equal("tool.exe", seen("extension"))
+            Assert.Equal("1", seen("shown"))
 
             Assert.Equal("Survey 2", xform.Name)
             Assert.True(xform.CustomPageSize)

@@ -337,9 +337,10 @@ Partial Public Class MiJSBuiltInFunctions
 
         ' Plain text search for the exact marker "///!BEGIN_AUTO_EVENTS", so a marker written as
         ' "/// !BEGIN_AUTO_EVENTS" is not found here even though the regex patterns allow that
-        ' spacing. With several blocks, the last begin and last end markers are used.
+        ' spacing. With several blocks, the last begin and last end markers are used; a begin
+        ' marker with no end marker after it is left to the pattern below.
         Dim beginAutoEventsBegin = OldScript.LastIndexOf(AUTO_EVENTS_BEGIN)
-        If beginAutoEventsBegin > -1 Then
+        If beginAutoEventsBegin > -1 AndAlso OldScript.LastIndexOf(AUTO_EVENTS_END) > beginAutoEventsBegin Then
 
             Dim beginAutoEventEnd = OldScript.LastIndexOf(AUTO_EVENTS_END)
             Dim fullEvents = OldScript.Substring(beginAutoEventsBegin,

@@ -88,6 +88,7 @@ Public Class ValidationHelper
             hasInkFunction = ""
             hasInkCalculation = ""
             hasRecordingsFunction = "_" & xctl.Name & ".HasRecordings"
+            hasRecordingsCalculation = "_Form.hasRecordings('" & xctl.Name & "')"
         End If
 
         ' The value expressions are always filled in. canSummarize is always False at this

@@ -110,6 +110,8 @@ Public Class RulesScriptTests
             Assert.True(File.Exists(strDll))
             Directory.Delete(Path.GetDirectoryName(strDll), True)
         End Using
+        ' A rule on an audio annotation's recordings has a JavaScript form too.
+        Assert.Equal("_Form.hasRecordings('Memo')", ValidationHelper.GenerateValidationField(New MFAudioAnnotation With {.Name = "Memo"}).RecordingsCalc)
     End Sub
 
     <Fact>
@@ -299,6 +301,9 @@ Public Class RulesScriptTests
         Assert.DoesNotContain("setForm: setForm," & vbLf & "    autoValidate", strNew)
         Assert.Contains("return {" & vbLf & "///!BEGIN_AUTO_EVENTS" & vbLf & "// autoValidate: MFAutoValidate,", strNew)
         Assert.Contains("// beforeDiscard: MFBeforeDiscard" & vbLf & "///!END_AUTO_EVENTS" & vbLf & "};", strNew)
+        ' A begin marker with no end marker after it leaves the script as it was.
+        Dim strOpen As String = "return {" & vbLf & "///!BEGIN_AUTO_EVENTS" & vbLf & "};"
+        Assert.Equal(strOpen, MiJSBuiltInFunctions.ReplaceEventWireup(strOpen, "///!BEGIN_AUTO_EVENTS" & vbLf & "///!END_AUTO_EVENTS"))
     End Sub
 
     <Fact>

@@ -1192,7 +1192,7 @@ Public Class TELEFormImporter
 
         ' The template must be known before SizeX is set, because the character cell width is the
         ' field width divided by the number of character specs. Example: 1440 twips over "NNNNNN"
-        ' gives 240 twips per cell.
+        ' gives 240 twips per cell. An empty template gives one cell as wide as the field.
         GetCTextTemplate(n, strTemplate, strDateFormat, bTreatAsNumber)
         ctg.Template = strTemplate
         ctg.DateFormat = strDateFormat
@@ -1211,7 +1211,7 @@ Public Class TELEFormImporter
 
         'Now, i need to traverse all children of the node checking for a format tag
         'we can also check for comb specs
-        ctg.SizeX = CType(w / TalroVel.MiForms.CharSpec.GetCharSpecs(strTemplate).Count, Single)
+        ctg.SizeX = CType(w / Math.Max(1, TalroVel.MiForms.CharSpec.GetCharSpecs(strTemplate).Count), Single)
         ctg.SizeY = h
         bGetLabel = False
 

@@ -1036,8 +1036,8 @@ Public Class XTFFormImporter
 			If currency Then tg.Template = cursym & tg.Template
 
 			' The field width is divided evenly among the cells of the template as counted by
-			' CharSpec.
-			tg.SizeX = CMToTwips(w) / CharSpec.GetCharSpecs(tg.Template).Count
+			' CharSpec; an empty template gives one cell as wide as the field.
+			tg.SizeX = CMToTwips(w) / Math.Max(1, CharSpec.GetCharSpecs(tg.Template).Count)
 			tg.SizeY = CMToTwips(h)
 			' With pen entry, 0.05 cm is about 28 twips of inset.
 			If _EntryDevice = EntryDevices.Pen Then tg.Inset = CMToTwips(0.05)
@@ -2246,7 +2246,7 @@ Public Class XTFFormImporter
 			ReDim data(65535)
 
 			Dim bytesRead As Integer
-			dataFile = File.Open(strFile, FileMode.Open)
+			dataFile = File.OpenRead(strFile)
 
 			Dim ms As MemoryStream = New MemoryStream()
 			bytesRead = -1

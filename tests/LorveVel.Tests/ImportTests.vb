@@ -30,6 +30,7 @@ Public Class ImportTests
         "<Paragraph text-align=""left""><Span>Thank </Span><Span font-weight=""bold"">you</Span></Paragraph></CSRichText></Entity></Entity>" &
         "</Page><Page><Name>Back</Name><Width>215900</Width><Height>279400</Height>" &
         "<Entity type=""Entry"" name=""MFDL_Total""><Pos x=""25400"" y=""25400"" width=""50800"" height=""12700""/><tf:object type=""Image Zone"" id=""MFDL_Total""/></Entity>" &
+        "<Entity type=""Entry"" name=""Remark""><Pos x=""25400"" y=""76200"" width=""50800"" height=""12700""/><tf:object type=""Print Field"" id=""""/></Entity>" &
         "<Entity type=""Text""><Pos x=""25400"" y=""50800"" width=""127000"" height=""12700""/><CSRichText font-family=""Arial"" font-size=""4233"">" &
         "<Paragraph text-align=""left""><Span font-weight=""normal"" font-style=""normal"">Plain </Span><Span font-weight=""normal"" font-style=""normal"">text</Span></Paragraph></CSRichText></Entity>" &
         "</Page></Form>"
@@ -71,7 +72,9 @@ Public Class ImportTests
             Assert.True(cbg.Mutex)
             Assert.Equal({"Y", "N"}, cbg.Checkboxes.Cast(Of MFCheckbox)().Select(Function(c) c.Value))
             Assert.IsType(Of MFStatic)(CType(fv.Form.Pages(1), MFFormPage).ControlList(0))
-            Assert.Equal({7, 1}, fv.FieldList.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Nodes.Count))
+            Assert.Equal({7, 2}, fv.FieldList.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Nodes.Count))
+            ' An entry field with no format has no template: one cell as wide as the field.
+            Assert.False(Single.IsInfinity(CType(CType(fv.Form.Pages(1), MFFormPage).ControlList(1), MFCTextGroup).SizeX))
 
             ' Both checkboxes stand where the file puts them; the box drawn inside the text field
             ' is gone, the one outside stays; the picture comes from 00042_files.

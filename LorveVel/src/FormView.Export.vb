@@ -9,7 +9,7 @@ Partial Public Class FormView
     'AND IS ADDITIVE WITH THE FORMSERVER.  THIS WAY WE HAVE ONE FORM LIBRARY -- BOTH
     'since essentially designer is the superset that includes server browsing
 
-    Private Sub BuildPDFForm(ByVal strFilename As String, ByVal bFAS As Boolean, ByVal bInsertDLD As Boolean, ByRef frmStatus As FrmUploadStatus)
+    Private Function BuildPDFForm(ByVal strFilename As String, ByVal bFAS As Boolean, ByVal bInsertDLD As Boolean, ByRef frmStatus As FrmUploadStatus) As Boolean
 
         Dim avDoc As Acrobat.CAcroAVDoc
         Dim pdfDoc As Acrobat.CAcroPDDoc
@@ -36,18 +36,18 @@ Partial Public Class FormView
                 System.IO.File.Copy(strFilename, strFormCopy, True)
             Catch excp As Exception
                 MFDMsgBox(String.Format(rm.GetString("Err_PDFCopyFile"), strFilename, strFormCopy, excp.ToString))
-                Exit Sub
+                Return False
             End Try
             Try
                 System.IO.File.Copy(strDLDfile, strFilename, True)
             Catch ioexcp As IO.IOException
                 MFDMsgBox(String.Format(rm.GetString("Err_FileToPDFFailed_IO"), strDLDfile, strFilename, ioexcp.Message), MsgBoxStyle.Critical)
                 DumpException(ioexcp)
-                Exit Sub
+                Return False
             Catch excp As Exception
                 MFDMsgBox(String.Format(rm.GetString("Err_PDFCopyFile"), strDLDfile, strFilename, excp.ToString))
                 DumpException(excp)
-                Exit Sub
+                Return False
             End Try
             ' The form ID and version are stamped into the blank copy before Acrobat opens it.
             fasOps.AdjustFormID(strFilename, m_form.FormID, m_form.Version)
@@ -137,12 +137,14 @@ Partial Public Class FormView
                 frmStatus.pbStatus.PerformStep()
             End If
         Catch ex As Exception
-            ' Errors here are only logged. The method returns normally, and the caller cannot tell
-            ' that the PDF was left incomplete.
+            ' The error is shown and the caller told that the PDF was left incomplete.
+            MFDMsgBox(String.Format(rm.GetString("Err_FileToPDFFailed_AcroExch"), ex.Message), MsgBoxStyle.Critical)
             DumpException(ex)
+            Return False
         End Try
+        Return True
 
-    End Sub
+    End Function
 
     ''' <summary>
     ''' Writes the current form to an XML file in MFT format
@@ -467,6 +469,9 @@ Partial Public Class FormView
             Else
                 m_PrintDoc.DefaultPageSettings = pageSettingsBackup
             End If
+            ' As on success, the page list is cleared and the EPS printer settings are dropped.
+            _PrintPageList = Nothing
+            m_PrintDoc = New Drawing.Printing.PrintDocument()
             Return False
         End Try
     End Function

@@ -760,8 +760,12 @@ ErrHandler:
         frmStatus.lblStatus.Text = Globals.rm.GetString("PDFStatus_BuildingPDF")
         frmStatus.lblStatus.Update()
 
-        If bPDFForm Then
-            BuildPDFForm(strPDFFile, bFAS, bMakeFAS, frmStatus)
+        If bPDFForm AndAlso Not BuildPDFForm(strPDFFile, bFAS, bMakeFAS, frmStatus) Then
+            acroApp.Exit()
+            frmStatus.Close()
+            PBSaveIcon.Visible = False
+            Cursor.Current = Cursors.Default
+            Return strResult
         End If
 
         acroApp.Exit()

@@ -657,21 +657,25 @@ Public Class XTFFormImporter
 
 		Dim useSimpleText As Boolean
 		Dim numSegments As Integer = 0
+		Dim singleSegment As XmlElement = Nothing
 
 		For Each textChildElement In textElement.ChildNodes
 			If String.Compare(textChildElement.Name, "seg", True) = 0 Then
 				numSegments = numSegments + 1
+				singleSegment = textChildElement
 			ElseIf String.Compare(textChildElement.Name, "segs", True) = 0 Then
 				For Each textSegmentElement In textChildElement.ChildNodes
 					If String.Compare(textSegmentElement.Name, "seg", True) = 0 Then
 						numSegments = numSegments + 1
+						singleSegment = textSegmentElement
 					End If
 				Next
 			End If
 		Next
 
-		' Don't create text if its in NonCreateTextList
+		' Don't create text if its in NonCreateTextList; a text with no seg has nothing to draw.
 		If numSegments = 1 And _NonCreateText.Contains(Name) Then Exit Sub
+		If numSegments = 0 Then Exit Sub
 
 		useSimpleText = False
 		' useSimpleText stays False, so multi-segment text always builds one RTF string inside a
@@ -722,9 +726,8 @@ Public Class XTFFormImporter
 				shapeText.Text.RTFText = segmentString
 			End If
 		Else
-			' This branch handles zero or one segment, and it reads the first child node as the
-			' segment element.
-			segmentElement = CType(textElement.ChildNodes(0), XmlElement)
+			' This branch handles the one segment, a seg child or the seg inside segs.
+			segmentElement = singleSegment
 			For Each textSegmentAttribute In segmentElement.Attributes
 				If String.Compare(textSegmentAttribute.Name, "bold", True) = 0 Then
 					bold = GetBool(textSegmentAttribute.Value)

@@ -205,8 +205,25 @@ Public Class ExportTests
             OnMessageBox(DialogResult.OK, texts)
             Assert.False(fv.ExportMFForm(Path.Combine(Dir, "pdfpath.mft"), False))
             Assert.Equal(1, fv.Form.Datapaths.Count)
+
+            ' A print-on-demand form whose EPS printer fails; a later print goes to the printer again.
+            fv.Form.POD = True
+            RegMgr.WriteStrValue("EPSPrinter", "NoSuchEPSPrinter", "")
+            Try
+                OnMessageBox(DialogResult.OK, texts)
+                Assert.False(fv.ExportMFForm(Path.Combine(Dir, "pod.mft"), False))
+            Finally
+                RegMgr.WriteStrValue("EPSPrinter", "", "")
+            End Try
+            Dim printer As String = Nothing
+            OnCommonDialog(Of PrintDialog)(Sub(dlg, f)
+                                                printer = dlg.PrinterSettings.PrinterName & ":" & dlg.PrinterSettings.PrintToFile
+                                                f.Close()
+                                            End Sub)
+            ClickMenu(mf, "File", "Print")
+            Assert.Equal(New Drawing.Printing.PrinterSettings().PrinterName & ":False", printer)
         End Using
-        Assert.Equal(2, texts.Count)
+        Assert.Equal(3, texts.Count)
     End Sub
 
     <Fact>
@@ -238,16 +255,23 @@ Public Class ExportTests
     End Sub
 
     ' Err_FileToPDFFailed_IO has three places, and the copy to the chosen file filled only one.
+    ' A FAS PDF with no blank DLD file for its page count is not written either.
     <Fact>
     Public Sub ExportPDFReportsAFileItCannotWrite()
         Dim strFile As String = Path.Combine(Dir, "missing", "export.pdf")
         Dim texts As New List(Of String)
         Using mf As MainForm = StartDesigner()
-            BuildForm(mf)
+            Dim fv As FormView = BuildForm(mf)
             OnMessageBox(DialogResult.OK, texts)
-            Assert.Equal("", ActiveView(mf).ExportPDF(False, False, False, strFile))
+            Assert.Equal("", fv.ExportPDF(False, False, False, strFile))
+            While fv.Form.PageCount < 11
+                fv.InsertPage(FormView.PageInsertType.Last)
+            End While
+            OnMessageBox(DialogResult.OK, texts)
+            Assert.Equal("", fv.ExportPDF(True, True, False, Path.Combine(Dir, "fas.pdf")))
         End Using
-        Assert.Contains("'" & strFile & "'", texts.Single())
+        Assert.Contains("'" & strFile & "'", texts(0))
+        Assert.Contains("fdk_blank11.pdf", texts(1))
     End Sub
     <Fact>
     Public Sub ExportHTMLFormAndFieldReportWriteTheFields()

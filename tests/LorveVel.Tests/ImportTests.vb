@@ -154,13 +154,15 @@ Public Class ImportTests
     End Sub
 
     ' A print layout after the display layout: its pages follow on, named with "pl", and take their own
-    ' size and tab order; an empty radio group is passed over.
+    ' size and tab order; an empty radio group is passed over, as is a text with no seg, while a
+    ' lone seg inside segs gives its text and font.
     <Fact>
     Public Sub XtfPrintLayoutPagesFollowTheDisplayLayout()
         Dim strFile As String = Path.Combine(Work, "layouts.xtf")
         WriteXtf(strFile, "<form><formlayouts><formlayout layouttype=""display""><pages><page number=""1"" name=""Screen""><layout>" &
             "<field name=""A"" xs=""7200"" ys=""7200"" wd=""14400"" ht=""2160"" tab=""1""/><field name=""B"" xs=""7200"" ys=""14400"" wd=""14400"" ht=""2160"" tab=""2""/>" &
             "<radiogroup name=""Empty""><radiobuttons/></radiogroup>" &
+            "<text xs=""7200"" ys=""21600"" wd=""14400"" ht=""1800""/><text xs=""7200"" ys=""25200"" wd=""14400"" ht=""1800""><segs><seg bold=""1"">Head</seg></segs></text>" &
             "</layout></page></pages></formlayout><formlayout layouttype=""print""><pages><page number=""1"" name=""Paper"" wd=""59529"" ht=""84189""><layout>" &
             "<field name=""A"" xs=""7200"" ys=""7200"" wd=""14400"" ht=""2160"" tab=""2""/><field name=""B"" xs=""7200"" ys=""14400"" wd=""14400"" ht=""2160"" tab=""1""/>" &
             "</layout></page></pages></formlayout></formlayouts></form>")
@@ -173,6 +175,9 @@ Public Class ImportTests
             Assert.Equal({11906, 16838}, {CInt(pg.PaperSizeWidth), CInt(pg.PaperSizeHeight)})
             Assert.Equal({"plB", "plA"}, pg.ControlList.Cast(Of MFFormControl)().Select(Function(c) c.Name))
             Assert.Equal(2, CType(fv.Form.Pages(0), MFFormPage).ControlList.Count)
+            fv.GotoPage(0, False)
+            Dim texts = Enumerable.Range(1, fv.PDCtl.ActivePage.Shapes.Count).Select(Function(i) fv.PDCtl.ActivePage.Shapes.Item(i).Text).Where(Function(t) t.Plain <> "")
+            Assert.Equal({"Head:True"}, texts.Select(Function(t) t.Plain & ":" & t.Font.Bold))
         End Using
     End Sub
 
